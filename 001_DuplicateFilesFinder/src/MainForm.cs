@@ -1,0 +1,1175 @@
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Diagnostics;
+using System.Drawing;
+using System.IO;
+using System.Threading;
+using System.Windows.Forms;
+
+public sealed class MainForm : Form
+{
+	private ProgressForm progressForm;
+
+	private StatusStrip statusStrip;
+
+	public ImageList DriveImages;
+
+	public ToolStripStatusLabel StatusLabel;
+
+	private long totalFreeSpace;
+
+	private long totalSize;
+
+	private long processedCount;
+
+	private bool isLoadingDrives;
+
+	private IContainer components = null;
+
+	private System.Windows.Forms.Timer timer;
+
+	private FolderBrowserDialog folderBrowserDialog;
+
+	public ImageList FileImages;
+
+	private SplitContainer splitContainer;
+	private LinkLabel browseFolderLinkLabel;
+	private ListView driveListView;
+	private ColumnHeader driveColumn;
+	private ColumnHeader typeColumn;
+	private ColumnHeader labelColumn;
+	private ColumnHeader formatColumn;
+	private ColumnHeader sizeColumn;
+	private ColumnHeader freeSpaceColumn;
+	private Button drivesHeaderButton;
+	public DataGridView ResultGrid;
+	private Button resultsHeaderButton;
+	private MenuStrip menuStrip;
+	private ToolStripMenuItem fileMenuItem;
+	private ToolStripMenuItem exitMenuItem;
+	private ToolStripMenuItem actionsMenuItem;
+	private ToolStripMenuItem searchMenuItem;
+	private ToolStripSeparator actionsSeparator1;
+	private ToolStripMenuItem selectAllMenuItem;
+	private ToolStripMenuItem unselectAllMenuItem;
+	private ToolStripSeparator actionsSeparator2;
+	private ToolStripMenuItem deleteSelectedMenuItem;
+	private ToolStripMenuItem toolsMenuItem;
+	private ToolStripMenuItem helpMenuItem;
+	private ToolStripMenuItem aboutMenuItem;
+	private ContextMenuStrip resultContextMenu;
+	private ToolStripMenuItem deleteContextMenuItem;
+	private ToolStripSeparator contextSeparator1;
+	private ToolStripMenuItem checkContextMenuItem;
+	private ToolStripMenuItem uncheckContextMenuItem;
+	private ToolStripSeparator contextSeparator2;
+	private ToolStripMenuItem openFolderContextMenuItem;
+	private ToolStripMenuItem openFileContextMenuItem;
+	private ToolStripButton searchToolButton;
+	private ToolStripSeparator toolSeparator1;
+	private ToolStripButton selectAllToolButton;
+	private ToolStripButton unselectAllToolButton;
+	private ToolStripSeparator toolSeparator2;
+	private ToolStripButton deleteSelectedToolButton;
+	private ToolStrip toolStrip;
+	private ToolStripMenuItem optionsMenuItem;
+	private ToolStripMenuItem preferencesMenuItem;
+	private ToolStripMenuItem drivesMenuItem;
+	private DataGridViewCheckBoxColumn checkColumn;
+	private DataGridViewTextBoxColumn fileNameColumn;
+	private DataGridViewTextBoxColumn filePathColumn;
+	private DataGridViewTextBoxColumn fileSizeColumn;
+	private DataGridViewTextBoxColumn fileTypeColumn;
+	private DataGridViewTextBoxColumn groupColumn;
+
+	public MainForm()
+	{
+		InitializeComponent();
+		LoadImages();
+	}
+
+	private static string trialNoticeText = StringTable.nk(1331106370);
+
+	private static string trialLimitText = StringTable.nk(1331105146);
+
+	private void LoadImages()
+	{
+		Text = ApplicationInfo.GetProductName();
+		Icon = LocalizedResources.GetIconEntry02();
+		exitMenuItem.Image = LocalizedResources.GetIconEntry03().ToBitmap();
+		searchMenuItem.Image = LocalizedResources.GetIconEntry14().ToBitmap();
+		selectAllMenuItem.Image = LocalizedResources.GetIconEntry15().ToBitmap();
+		unselectAllMenuItem.Image = LocalizedResources.GetIconEntry06().ToBitmap();
+		deleteSelectedMenuItem.Image = LocalizedResources.GetIconEntry05().ToBitmap();
+		drivesMenuItem.Image = LocalizedResources.GetIconEntry04().ToBitmap();
+		preferencesMenuItem.Image = LocalizedResources.GetIconEntry17().ToBitmap();
+		optionsMenuItem.Image = LocalizedResources.GetIconEntry13().ToBitmap();
+		aboutMenuItem.Image = LocalizedResources.GetIconEntry01().ToBitmap();
+		searchToolButton.Image = LocalizedResources.GetIconEntry14().ToBitmap();
+		selectAllToolButton.Image = LocalizedResources.GetIconEntry15().ToBitmap();
+		unselectAllToolButton.Image = LocalizedResources.GetIconEntry06().ToBitmap();
+		deleteSelectedToolButton.Image = LocalizedResources.GetIconEntry05().ToBitmap();
+		deleteContextMenuItem.Image = LocalizedResources.GetIconEntry05().ToBitmap();
+		checkContextMenuItem.Image = LocalizedResources.GetIconEntry15().ToBitmap();
+		uncheckContextMenuItem.Image = LocalizedResources.GetIconEntry06().ToBitmap();
+		openFolderContextMenuItem.Image = LocalizedResources.GetIconEntry09().ToBitmap();
+		openFileContextMenuItem.Image = LocalizedResources.GetIconEntry11().ToBitmap();
+		UpdateCommandStates();
+	}
+
+	private void SetAllChecked(bool selectAll)
+	{
+		foreach (DataGridViewRow row in ResultGrid.Rows)
+		{
+			((DataGridViewCheckBoxCell)row.Cells[0]).Value = selectAll;
+		}
+		UpdateCommandStates();
+	}
+
+	private void LoadDrives()
+	{
+		// isLoadingDrives suppresses driveListView_ItemChecked while items are checked here, so
+		// loading does not overwrite the saved selection.
+		isLoadingDrives = true;
+		driveListView.Items.Clear();
+		driveListView.BeginUpdate();
+		DriveInfo[] drives = DriveInfo.GetDrives();
+		for (int i = 0; i < drives.Length; i++)
+		{
+			DriveInfo driveInfo = drives[i];
+			// Only ready fixed and removable drives are listed; optical, network and not-ready
+			// drives are skipped.
+			if (!driveInfo.IsReady || (driveInfo.DriveType != DriveType.Fixed && driveInfo.DriveType != DriveType.Removable))
+			{
+				Application.DoEvents();
+				continue;
+			}
+			unchecked
+			{
+				totalSize += driveInfo.TotalSize;
+				totalFreeSpace += driveInfo.TotalFreeSpace;
+				string[] items = new string[6]
+				{
+					driveInfo.Name,
+					driveInfo.DriveType.ToString(),
+					driveInfo.VolumeLabel,
+					driveInfo.DriveFormat,
+					"",
+					""
+				};
+				// Free space and size are round-tripped through the gigabyte string, so the ratio
+				// uses the rounded values; e.g. 12.5 free of 50 total gives 0.25. A size that
+				// formats as zero makes the ratio infinite or NaN.
+				double num = double.Parse(SizeFormatter.FormatGigabytes(driveInfo.TotalFreeSpace));
+				double num2 = double.Parse(SizeFormatter.FormatGigabytes(driveInfo.TotalSize));
+				double num3 = num / num2;
+				items[4] = SizeFormatter.FormatGigabytes(driveInfo.TotalSize) + StringTable.nk(1331109513);
+				items[5] = SizeFormatter.FormatGigabytes(driveInfo.TotalFreeSpace) + StringTable.nk(1331109507) + string.Format(StringTable.nk(1331109558), num3);
+				ListViewItem listViewItem = new ListViewItem(items);
+				try
+				{
+					// A drive without an extractable icon is still listed, just with no image
+					// index.
+					Icon icon = IconHelper.ExtractFileIconToFile(items[0], IconHelper.AttributeFlags.IconAsBitmap, string.Empty);
+					DriveImages.Images.Add(icon);
+					listViewItem.ImageIndex = DriveImages.Images.Count - 1;
+				}
+				catch
+				{
+				}
+				driveListView.Items.Add(listViewItem);
+				Application.DoEvents();
+				Application.DoEvents();
+			}
+		}
+		if (driveListView.Items.Count > 0)
+		{
+			driveListView.SelectedIndices.Add(0);
+		}
+		// With no saved selection, only the drive holding the system directory is checked, by
+		// comparing first letters case-insensitively.
+		if (AppContext.mu.nb.Count == 0)
+		{
+			char systemDriveLetter = Environment.SystemDirectory.ToLower()[0];
+			foreach (ListViewItem item in driveListView.Items)
+			{
+				if (item.Text.ToLower()[0] == systemDriveLetter)
+				{
+					item.Checked = true;
+				}
+				Application.DoEvents();
+			}
+		}
+		else
+		{
+			foreach (ListViewItem item2 in driveListView.Items)
+			{
+				if (AppContext.mu.nb.Contains(item2.Text.Trim()))
+				{
+					item2.Checked = true;
+					Application.DoEvents();
+				}
+				Application.DoEvents();
+			}
+		}
+		driveListView.EndUpdate();
+		isLoadingDrives = false;
+	}
+
+	private void RemoveResultRow(DuplicateFileEntry entry)
+	{
+		foreach (DataGridViewRow row in ResultGrid.Rows)
+		{
+			// Rows are matched by the three fields of the entry, not by reference, and only the
+			// first match is removed.
+			if (entry.jp == ((DuplicateFileEntry)row.Tag).jp && entry.jm == ((DuplicateFileEntry)row.Tag).jm && entry.jo == ((DuplicateFileEntry)row.Tag).jo)
+			{
+				ResultGrid.Rows.Remove(row);
+				break;
+			}
+		}
+	}
+
+	private void DeleteCheckedFiles()
+	{
+		List<DuplicateFileEntry> list = new List<DuplicateFileEntry>();
+		foreach (DataGridViewRow row in ResultGrid.Rows)
+		{
+			DataGridViewCheckBoxCell dataGridViewCheckBoxCell = (DataGridViewCheckBoxCell)row.Cells[0];
+			// Parsing the cell text means every row must hold a true/false value in column 0; a
+			// null value throws here.
+			if (bool.Parse(dataGridViewCheckBoxCell.Value.ToString()))
+			{
+				DuplicateFileEntry item = (DuplicateFileEntry)row.Tag;
+				list.Add(item);
+			}
+		}
+		if (list.Count == 0)
+		{
+			MessageBox.Show(this, StringTable.nk(1331109543), StringTable.nk(1331108122), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+		}
+		else
+		{
+			ProcessFiles(list);
+			UpdateCommandStates();
+		}
+	}
+
+	private void CloseProgressForm()
+	{
+		try
+		{
+			// Runs at most once, since progressForm is set to null inside; errors from Dispose are
+			// swallowed so the limit message can still be shown.
+			while (progressForm != null)
+			{
+				progressForm.Dispose();
+				progressForm = null;
+				Application.DoEvents();
+				Application.DoEvents();
+			}
+		}
+		catch
+		{
+			Application.DoEvents();
+			Application.DoEvents();
+		}
+	}
+
+	private void ProcessFiles(List<DuplicateFileEntry> filesToDelete)
+	{
+		if (MessageBox.Show(this, StringTable.nk(1331108100), StringTable.nk(1331108192), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) == DialogResult.No)
+		{
+			return;
+		}
+		// skipWarning gates the five-file limit: when UserPrompts.bv() returns false,
+		// processedCount may reach at most 5 for one search, counted across every call until
+		// StartSearch or a folder scan resets it.
+		bool skipWarning = UserPrompts.bv();
+		// Checked before any dialog, so a second batch after the limit is hit stops here without
+		// showing the progress form.
+		if (!skipWarning && processedCount >= 5)
+		{
+			MessageBox.Show(this, trialLimitText, StringTable.nk(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+			StatusLabel.Text = StringTable.nk(1331108283);
+			return;
+		}
+		if (!skipWarning)
+		{
+			DialogResult dialogResult = MessageBox.Show(this, trialNoticeText, StringTable.nk(1331108229), MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation);
+			StatusLabel.Text = StringTable.nk(1331108295);
+			if (dialogResult == DialogResult.Cancel)
+			{
+				return;
+			}
+		}
+		// The whole form is disabled for the batch so the grid and menus cannot change while
+		// Application.DoEvents pumps messages inside the loops; the finally block turns it back
+		// on.
+		Enabled = false;
+		try
+		{
+			int result = 0;
+			progressForm = new ProgressForm();
+			if (AppContext.mu.my == DuplicateFilesFinder.DupDeleteType.Delete)
+			{
+				progressForm.kf(ProgressForm.ProgressAction.Delete);
+				progressForm.kf(0, StringTable.nk(1331107882), StringTable.nk(1331107927));
+				Application.DoEvents();
+				StatusLabel.Text = StringTable.nk(1331107942);
+				Application.DoEvents();
+				foreach (DuplicateFileEntry item in filesToDelete)
+				{
+					// A true return from kf ends the batch; the rows already removed stay removed.
+					if (progressForm.kf(result, filesToDelete.Count, StringTable.nk(1331107973) + item.jm))
+					{
+						break;
+					}
+					try
+					{
+						// The limit is re-checked per file because processedCount grows inside the
+						// loop; e.g. with 3 already done and 4 checked, two more files are handled
+						// and the third attempt stops the batch.
+						if (!skipWarning && processedCount >= 5)
+						{
+							CloseProgressForm();
+							MessageBox.Show(this, trialLimitText, StringTable.nk(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+							StatusLabel.Text = StringTable.nk(1331108283);
+							break;
+						}
+						string str = item.jm;
+						// processedCount only grows when the call returns 0; a non-zero result or
+						// an exception still removes the row below, so the grid can lose rows for
+						// files that were not handled.
+						if (FileOperations.lt(ref str, false) == 0)
+						{
+							processedCount++;
+						}
+					}
+					catch
+					{
+					}
+					RemoveResultRow(item);
+					StatusLabel.Text = processedCount + StringTable.nk(1331108021);
+					result++;
+					Application.DoEvents();
+				}
+			}
+			else if (AppContext.mu.my == DuplicateFilesFinder.DupDeleteType.Recycle)
+			{
+				if (MessageBox.Show(this, StringTable.nk(1331108003), StringTable.nk(1331108081), MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
+				{
+					ShellHelper.bj();
+					// Fixed three-second pause after ShellHelper.bj() before the first file is
+					// recycled.
+					Thread.Sleep(3000);
+				}
+				progressForm.kf(ProgressForm.ProgressAction.Recycle);
+				progressForm.kf(0, StringTable.nk(1331107882), StringTable.nk(1331108637), filesToDelete.Count);
+				Application.DoEvents();
+				StatusLabel.Text = StringTable.nk(1331108659);
+				Application.DoEvents();
+				foreach (DuplicateFileEntry item2 in filesToDelete)
+				{
+					if (progressForm.kf(result, filesToDelete.Count, StringTable.nk(1331107973) + item2.jm))
+					{
+						break;
+					}
+					try
+					{
+						if (!skipWarning && processedCount >= 5)
+						{
+							CloseProgressForm();
+							MessageBox.Show(this, trialLimitText, StringTable.nk(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+							StatusLabel.Text = StringTable.nk(1331108283);
+							break;
+						}
+						string str2 = item2.jm;
+						if (FileOperations.ls(ref str2, false) == 0)
+						{
+							processedCount++;
+						}
+					}
+					catch
+					{
+					}
+					RemoveResultRow(item2);
+					StatusLabel.Text = processedCount + StringTable.nk(1331108021);
+					result++;
+					Application.DoEvents();
+				}
+			}
+			else if (AppContext.mu.my == DuplicateFilesFinder.DupDeleteType.MoveToFolder)
+			{
+				// An empty target folder falls back to a folder under the startup path, and the
+				// choice is stored back in AppContext.mu.mz for later runs.
+				if (AppContext.mu.mz == string.Empty)
+				{
+					AppContext.mu.mz = Application.StartupPath + StringTable.nk(1331108721);
+				}
+				if (!Directory.Exists(AppContext.mu.mz))
+				{
+					try
+					{
+						Directory.CreateDirectory(AppContext.mu.mz);
+					}
+					catch
+					{
+						// If the chosen folder cannot be created, the startup-path folder is
+						// created instead, but AppContext.mu.mz still names the failed folder for
+						// the moves below.
+						Directory.CreateDirectory(Application.StartupPath + StringTable.nk(1331108721));
+					}
+				}
+				progressForm.kf(ProgressForm.ProgressAction.Move);
+				progressForm.kf(0, StringTable.nk(1331108704), StringTable.nk(1331108755));
+				Application.DoEvents();
+				StatusLabel.Text = StringTable.nk(1331108771);
+				Application.DoEvents();
+				foreach (DuplicateFileEntry item3 in filesToDelete)
+				{
+					if (progressForm.kf(result, filesToDelete.Count, StringTable.nk(1331108832) + item3.jm))
+					{
+						break;
+					}
+					try
+					{
+						if (!skipWarning && processedCount >= 5)
+						{
+							CloseProgressForm();
+							MessageBox.Show(this, trialLimitText, StringTable.nk(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+							StatusLabel.Text = StringTable.nk(1331108283);
+							break;
+						}
+						if (FileOperations.lt(item3.jm, AppContext.mu.mz, false, true) == 0)
+						{
+							processedCount++;
+						}
+					}
+					catch
+					{
+					}
+					RemoveResultRow(item3);
+					Application.DoEvents();
+					StatusLabel.Text = processedCount + StringTable.nk(1331108021);
+					result++;
+				}
+			}
+		}
+		finally
+		{
+			try
+			{
+				Application.DoEvents();
+				// The finally block always reports processedCount, even after a cancel or the
+				// limit message, and reloads the drive list so sizes and free space are refreshed.
+				MessageBox.Show(this, StringTable.nk(1331108374) + processedCount + StringTable.nk(1331108363), StringTable.nk(1331108122), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+				StatusLabel.Text = StringTable.nk(1331108374) + processedCount + StringTable.nk(1331108363);
+				if (progressForm != null)
+				{
+					// progressForm may already be disposed by CloseProgressForm, in which case it
+					// is null here and skipped.
+					progressForm.Dispose();
+				}
+				Enabled = true;
+				// LoadDrives adds to totalSize and totalFreeSpace without resetting them, so each
+				// reload counts every drive again.
+				LoadDrives();
+				Application.DoEvents();
+			}
+			catch
+			{
+			}
+		}
+	}
+
+	/// <summary>
+	/// Enables select-all, unselect-all and delete by how many of the rows are checked: none, all,
+	/// or some. An empty grid disables all three.
+	/// </summary>
+	private void UpdateCommandStates()
+	{
+		int rowCount = ResultGrid.Rows.Count;
+		int num = 0;
+		foreach (DataGridViewRow row in ResultGrid.Rows)
+		{
+			DataGridViewCheckBoxCell dataGridViewCheckBoxCell = (DataGridViewCheckBoxCell)row.Cells[0];
+			if (bool.Parse(dataGridViewCheckBoxCell.Value.ToString()))
+			{
+				unchecked
+				{
+					num++;
+				}
+			}
+		}
+		ResultGrid.RefreshEdit();
+		if (rowCount == 0)
+		{
+			selectAllToolButton.Enabled = false;
+			unselectAllToolButton.Enabled = false;
+			deleteSelectedToolButton.Enabled = false;
+			selectAllMenuItem.Enabled = false;
+			unselectAllMenuItem.Enabled = false;
+			deleteSelectedMenuItem.Enabled = false;
+		}
+		else if (num == 0)
+		{
+			selectAllToolButton.Enabled = true;
+			unselectAllToolButton.Enabled = false;
+			deleteSelectedToolButton.Enabled = false;
+			selectAllMenuItem.Enabled = true;
+			unselectAllMenuItem.Enabled = false;
+			deleteSelectedMenuItem.Enabled = false;
+		}
+		else if (rowCount == num)
+		{
+			selectAllToolButton.Enabled = false;
+			unselectAllToolButton.Enabled = true;
+			deleteSelectedToolButton.Enabled = true;
+			selectAllMenuItem.Enabled = false;
+			unselectAllMenuItem.Enabled = true;
+			deleteSelectedMenuItem.Enabled = true;
+		}
+		else
+		{
+			selectAllToolButton.Enabled = true;
+			unselectAllToolButton.Enabled = true;
+			deleteSelectedToolButton.Enabled = true;
+			selectAllMenuItem.Enabled = true;
+			unselectAllMenuItem.Enabled = true;
+			deleteSelectedMenuItem.Enabled = true;
+		}
+	}
+
+	private void StartSearch()
+	{
+		try
+		{
+			if (driveListView.CheckedItems.Count == 0)
+			{
+				MessageBox.Show(this, StringTable.nk(1331108401), StringTable.nk(1331108122), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+				return;
+			}
+			// The saved selection is rebuilt from checked items in lower case before scanning, and
+			// the previous results and count are cleared.
+			AppContext.mu.nb.Clear();
+			foreach (ListViewItem item in driveListView.Items)
+			{
+				if (item.Checked)
+				{
+					AppContext.mu.nb.Add(new ExcludedPath(item.Text.ToLower()));
+				}
+			}
+			processedCount = 0L;
+			StatusLabel.Text = StringTable.nk(1331108459);
+			ResultGrid.Rows.Clear();
+			new ScanForm().ShowDialog(this);
+			UpdateCommandStates();
+		}
+		catch (Exception ex)
+		{
+			MessageBox.Show(this, ex.Message, StringTable.nk(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+		}
+	}
+
+	private void MainForm_Load(object sender, EventArgs e)
+	{
+		// Turns off cross-thread checks for every control, so other threads can touch these
+		// controls without an exception; ScanForm.mc is given this form before any scan starts.
+		Control.CheckForIllegalCrossThreadCalls = false;
+		ScanForm.mc = this;
+		StatusLabel.Text = StringTable.nk(1331108537) + ApplicationInfo.GetProductName() + StringTable.nk(1331108523);
+		LoadDrives();
+	}
+
+	private void searchToolButton_Click(object sender, EventArgs e)
+	{
+		StartSearch();
+	}
+
+	private void selectAllToolButton_Click(object sender, EventArgs e)
+	{
+		SetAllChecked(selectAll: true);
+	}
+
+	private void unselectAllToolButton_Click(object sender, EventArgs e)
+	{
+		SetAllChecked(selectAll: false);
+	}
+
+	private void deleteSelectedToolButton_Click(object sender, EventArgs e)
+	{
+		DeleteCheckedFiles();
+	}
+
+	private void timer_Tick(object sender, EventArgs e)
+	{
+		timer.Enabled = false;
+		// When the timer ticks it stops itself and drops TopMost, so the form stays topmost only
+		// until the first tick.
+		TopMost = false;
+	}
+
+	private void exitMenuItem_Click(object sender, EventArgs e)
+	{
+		Close();
+	}
+
+	private void searchMenuItem_Click(object sender, EventArgs e)
+	{
+		StartSearch();
+	}
+
+	private void selectAllMenuItem_Click(object sender, EventArgs e)
+	{
+		SetAllChecked(selectAll: true);
+	}
+
+	private void unselectAllMenuItem_Click(object sender, EventArgs e)
+	{
+		SetAllChecked(selectAll: false);
+	}
+
+	private void deleteSelectedMenuItem_Click(object sender, EventArgs e)
+	{
+		DeleteCheckedFiles();
+	}
+
+	private void aboutMenuItem_Click(object sender, EventArgs e)
+	{
+		DialogResult dialogResult = new AboutForm().ShowDialog(this);
+	}
+
+	private void browseFolderLinkLabel_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
+	{
+		if (folderBrowserDialog.ShowDialog(this) == DialogResult.OK)
+		{
+			// A folder scan temporarily replaces the drive selection with the chosen path and
+			// restores the previous set after the scan dialog closes.
+			DuplicateFilesFinder.SelectedDrives value = AppContext.mu.nb.Clone();
+			AppContext.mu.nb.Clear();
+			AppContext.mu.nb.Add(new ExcludedPath(folderBrowserDialog.SelectedPath));
+			processedCount = 0L;
+			StatusLabel.Text = StringTable.nk(1331108459);
+			ResultGrid.Rows.Clear();
+			new ScanForm().ShowDialog(this);
+			AppContext.mu.nb = value;
+			UpdateCommandStates();
+		}
+	}
+
+	private void ResultGrid_KeyDown(object sender, KeyEventArgs e)
+	{
+		if (ResultGrid.SelectedRows.Count > 0 && e.KeyCode == Keys.Space)
+		{
+			bool selected = bool.Parse(ResultGrid.SelectedRows[0].Cells[0].Value.ToString());
+			ResultGrid.SelectedRows[0].Cells[0].Value = !selected;
+			UpdateCommandStates();
+		}
+	}
+
+	private void ResultGrid_MouseDown(object sender, MouseEventArgs e)
+	{
+		DataGridView.HitTestInfo hitTest = ResultGrid.HitTest(e.X, e.Y);
+		if (hitTest.RowIndex != -1)
+		{
+			DataGridViewRow dataGridViewRow = ResultGrid.Rows[hitTest.RowIndex];
+			dataGridViewRow.Selected = true;
+			// The hit row is selected first so SelectedRows[0] is that row; a left click only
+			// toggles when it lands on the checkbox column, because the column itself is
+			// read-only.
+			DataGridViewCheckBoxCell dataGridViewCheckBoxCell = (DataGridViewCheckBoxCell)ResultGrid.SelectedRows[0].Cells[0];
+			bool flag = bool.Parse(dataGridViewCheckBoxCell.Value.ToString());
+			if (e.Button == MouseButtons.Left && hitTest.ColumnIndex == 0)
+			{
+				dataGridViewCheckBoxCell.Value = !flag;
+				UpdateCommandStates();
+			}
+			if (e.Button == MouseButtons.Right)
+			{
+				if (flag)
+				{
+					checkContextMenuItem.Enabled = false;
+					uncheckContextMenuItem.Enabled = true;
+				}
+				else
+				{
+					checkContextMenuItem.Enabled = true;
+					uncheckContextMenuItem.Enabled = false;
+				}
+				// The context menu is attached only when a row is hit, and removed for clicks on
+				// empty space or headers.
+				ResultGrid.ContextMenuStrip = resultContextMenu;
+			}
+		}
+		else
+		{
+			ResultGrid.ContextMenuStrip = null;
+		}
+	}
+
+	private void deleteContextMenuItem_Click(object sender, EventArgs e)
+	{
+		// Assumes a selected row exists, which holds when the menu was opened through
+		// ResultGrid_MouseDown.
+		DataGridViewRow dataGridViewRow = ResultGrid.SelectedRows[0];
+		List<DuplicateFileEntry> filesToDelete = new List<DuplicateFileEntry>
+		{
+			(DuplicateFileEntry)dataGridViewRow.Tag
+		};
+		ProcessFiles(filesToDelete);
+		UpdateCommandStates();
+	}
+
+	private void checkContextMenuItem_Click(object sender, EventArgs e)
+	{
+		if (ResultGrid.SelectedRows.Count > 0)
+		{
+			DataGridViewRow dataGridViewRow = ResultGrid.SelectedRows[0];
+			dataGridViewRow.Cells[0].Value = true;
+			UpdateCommandStates();
+		}
+	}
+
+	private void uncheckContextMenuItem_Click(object sender, EventArgs e)
+	{
+		if (ResultGrid.SelectedRows.Count > 0)
+		{
+			DataGridViewRow dataGridViewRow = ResultGrid.SelectedRows[0];
+			dataGridViewRow.Cells[0].Value = false;
+			UpdateCommandStates();
+		}
+	}
+
+	private void openFolderContextMenuItem_Click(object sender, EventArgs e)
+	{
+		if (ResultGrid.SelectedRows.Count > 0)
+		{
+			DataGridViewRow dataGridViewRow = ResultGrid.SelectedRows[0];
+			DuplicateFileEntry entry = (DuplicateFileEntry)dataGridViewRow.Tag;
+			try
+			{
+				Process.Start(StringTable.nk(1331107127), StringTable.nk(1331107110) + entry.jm);
+			}
+			catch (Exception ex)
+			{
+				MessageBox.Show(this, ex.Message, StringTable.nk(1331107154), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+			}
+		}
+	}
+
+	private void openFileContextMenuItem_Click(object sender, EventArgs e)
+	{
+		if (ResultGrid.SelectedRows.Count > 0)
+		{
+			DataGridViewRow dataGridViewRow = ResultGrid.SelectedRows[0];
+			DuplicateFileEntry entry = (DuplicateFileEntry)dataGridViewRow.Tag;
+			try
+			{
+				FileLauncher.bi(entry.jm);
+			}
+			catch (Exception ex)
+			{
+				MessageBox.Show(this, ex.Message, StringTable.nk(1331107136), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+			}
+		}
+	}
+
+	private void optionsMenuItem_Click(object sender, EventArgs e)
+	{
+		OptionsForm optionsForm = new OptionsForm();
+		DialogResult dialogResult = optionsForm.ShowDialog(this);
+	}
+
+	private void preferencesMenuItem_Click(object sender, EventArgs e)
+	{
+		PreferencesForm preferencesForm = new PreferencesForm();
+		DialogResult dialogResult = preferencesForm.ShowDialog(this);
+	}
+
+	private void drivesMenuItem_Click(object sender, EventArgs e)
+	{
+		DriveSelectionForm driveSelectionForm = new DriveSelectionForm();
+		DialogResult dialogResult = driveSelectionForm.ShowDialog(this);
+	}
+
+	private void driveListView_ItemChecked(object sender, ItemCheckedEventArgs e)
+	{
+		if (!isLoadingDrives)
+		{
+			// Any user check or uncheck replaces the saved selection with the current checked
+			// items, kept as displayed rather than lowered.
+			AppContext.mu.nb.Clear();
+			foreach (ListViewItem checkedItem in driveListView.CheckedItems)
+			{
+				AppContext.mu.nb.Add(new ExcludedPath(checkedItem.Text));
+			}
+		}
+	}
+
+	protected override void Dispose(bool disposing)
+	{
+		// The loop runs at most once; it only disposes components when disposing is true.
+		while (disposing)
+		{
+			if (components != null)
+			{
+				components.Dispose();
+			}
+			break;
+		}
+		base.Dispose(disposing);
+	}
+
+	private void InitializeComponent()
+	{
+		components = new Container();
+		System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(MainForm));
+		statusStrip = new StatusStrip();
+		StatusLabel = new ToolStripStatusLabel();
+		DriveImages = new ImageList(components);
+		timer = new System.Windows.Forms.Timer(components);
+		folderBrowserDialog = new FolderBrowserDialog();
+		FileImages = new ImageList(components);
+		splitContainer = new SplitContainer();
+		browseFolderLinkLabel = new LinkLabel();
+		driveListView = new ListView();
+		driveColumn = new ColumnHeader();
+		typeColumn = new ColumnHeader();
+		labelColumn = new ColumnHeader();
+		formatColumn = new ColumnHeader();
+		sizeColumn = new ColumnHeader();
+		freeSpaceColumn = new ColumnHeader();
+		drivesHeaderButton = new Button();
+		ResultGrid = new DataGridView();
+		checkColumn = new DataGridViewCheckBoxColumn();
+		fileNameColumn = new DataGridViewTextBoxColumn();
+		filePathColumn = new DataGridViewTextBoxColumn();
+		fileSizeColumn = new DataGridViewTextBoxColumn();
+		fileTypeColumn = new DataGridViewTextBoxColumn();
+		groupColumn = new DataGridViewTextBoxColumn();
+		resultsHeaderButton = new Button();
+		menuStrip = new MenuStrip();
+		fileMenuItem = new ToolStripMenuItem();
+		exitMenuItem = new ToolStripMenuItem();
+		actionsMenuItem = new ToolStripMenuItem();
+		searchMenuItem = new ToolStripMenuItem();
+		actionsSeparator1 = new ToolStripSeparator();
+		selectAllMenuItem = new ToolStripMenuItem();
+		unselectAllMenuItem = new ToolStripMenuItem();
+		actionsSeparator2 = new ToolStripSeparator();
+		deleteSelectedMenuItem = new ToolStripMenuItem();
+		toolsMenuItem = new ToolStripMenuItem();
+		drivesMenuItem = new ToolStripMenuItem();
+		preferencesMenuItem = new ToolStripMenuItem();
+		optionsMenuItem = new ToolStripMenuItem();
+		helpMenuItem = new ToolStripMenuItem();
+		aboutMenuItem = new ToolStripMenuItem();
+		resultContextMenu = new ContextMenuStrip(components);
+		deleteContextMenuItem = new ToolStripMenuItem();
+		contextSeparator1 = new ToolStripSeparator();
+		checkContextMenuItem = new ToolStripMenuItem();
+		uncheckContextMenuItem = new ToolStripMenuItem();
+		contextSeparator2 = new ToolStripSeparator();
+		openFolderContextMenuItem = new ToolStripMenuItem();
+		openFileContextMenuItem = new ToolStripMenuItem();
+		searchToolButton = new ToolStripButton();
+		toolSeparator1 = new ToolStripSeparator();
+		selectAllToolButton = new ToolStripButton();
+		unselectAllToolButton = new ToolStripButton();
+		toolSeparator2 = new ToolStripSeparator();
+		deleteSelectedToolButton = new ToolStripButton();
+		toolStrip = new ToolStrip();
+		statusStrip.SuspendLayout();
+		splitContainer.Panel1.SuspendLayout();
+		splitContainer.Panel2.SuspendLayout();
+		splitContainer.SuspendLayout();
+		((System.ComponentModel.ISupportInitialize)ResultGrid).BeginInit();
+		menuStrip.SuspendLayout();
+		resultContextMenu.SuspendLayout();
+		toolStrip.SuspendLayout();
+		SuspendLayout();
+		statusStrip.Items.AddRange(new ToolStripItem[1] { StatusLabel });
+		statusStrip.Location = new System.Drawing.Point(0, 444);
+		statusStrip.Name = StringTable.nk(1331107182);
+		statusStrip.Size = new Size(806, 22);
+		statusStrip.TabIndex = 1;
+		statusStrip.Text = StringTable.nk(1331107182);
+		StatusLabel.Name = StringTable.nk(1331107225);
+		StatusLabel.Size = new Size(52, 17);
+		StatusLabel.Text = StringTable.nk(1331107225);
+		DriveImages.ColorDepth = ColorDepth.Depth32Bit;
+		DriveImages.ImageSize = new Size(16, 16);
+		DriveImages.TransparentColor = Color.Transparent;
+		timer.Tick += timer_Tick;
+		FileImages.ColorDepth = ColorDepth.Depth32Bit;
+		FileImages.ImageSize = new Size(16, 16);
+		FileImages.TransparentColor = Color.Transparent;
+		splitContainer.BorderStyle = BorderStyle.FixedSingle;
+		splitContainer.Dock = DockStyle.Fill;
+		splitContainer.Location = new System.Drawing.Point(0, 49);
+		splitContainer.Name = StringTable.nk(1331107209);
+		splitContainer.Orientation = Orientation.Horizontal;
+		splitContainer.Panel1.Controls.Add(browseFolderLinkLabel);
+		splitContainer.Panel1.Controls.Add(driveListView);
+		splitContainer.Panel1.Controls.Add(drivesHeaderButton);
+		splitContainer.Panel2.Controls.Add(ResultGrid);
+		splitContainer.Panel2.Controls.Add(resultsHeaderButton);
+		splitContainer.Size = new Size(806, 395);
+		splitContainer.SplitterDistance = 121;
+		splitContainer.TabIndex = 2;
+		browseFolderLinkLabel.AutoSize = true;
+		browseFolderLinkLabel.Location = new System.Drawing.Point(3, 5);
+		browseFolderLinkLabel.Name = StringTable.nk(1331107255);
+		browseFolderLinkLabel.Size = new Size(96, 13);
+		browseFolderLinkLabel.TabIndex = 9;
+		browseFolderLinkLabel.TabStop = true;
+		browseFolderLinkLabel.Text = StringTable.nk(1331107293);
+		browseFolderLinkLabel.LinkClicked += browseFolderLinkLabel_LinkClicked;
+		driveListView.CheckBoxes = true;
+		driveListView.Columns.AddRange(new ColumnHeader[6] { driveColumn, typeColumn, labelColumn, formatColumn, sizeColumn, freeSpaceColumn });
+		driveListView.Dock = DockStyle.Fill;
+		driveListView.FullRowSelect = true;
+		driveListView.Location = new System.Drawing.Point(0, 23);
+		driveListView.MultiSelect = false;
+		driveListView.Name = StringTable.nk(1331107271);
+		driveListView.Size = new Size(804, 96);
+		driveListView.SmallImageList = DriveImages;
+		driveListView.TabIndex = 7;
+		driveListView.UseCompatibleStateImageBehavior = false;
+		driveListView.View = View.Details;
+		driveListView.ItemChecked += driveListView_ItemChecked;
+		driveColumn.Text = StringTable.nk(1331107318);
+		driveColumn.Width = 80;
+		typeColumn.Text = StringTable.nk(1331107305);
+		typeColumn.Width = 80;
+		labelColumn.Text = StringTable.nk(1331106844);
+		labelColumn.Width = 109;
+		formatColumn.Text = StringTable.nk(1331106831);
+		formatColumn.Width = 77;
+		sizeColumn.Text = StringTable.nk(1331106873);
+		freeSpaceColumn.Text = StringTable.nk(1331106856);
+		freeSpaceColumn.Width = 100;
+		drivesHeaderButton.Dock = DockStyle.Top;
+		drivesHeaderButton.Enabled = false;
+		drivesHeaderButton.FlatStyle = FlatStyle.Popup;
+		drivesHeaderButton.Location = new System.Drawing.Point(0, 0);
+		drivesHeaderButton.Name = StringTable.nk(1331106905);
+		drivesHeaderButton.Size = new Size(804, 23);
+		drivesHeaderButton.TabIndex = 8;
+		drivesHeaderButton.Text = StringTable.nk(1331106895);
+		drivesHeaderButton.UseVisualStyleBackColor = true;
+		ResultGrid.AllowUserToAddRows = false;
+		ResultGrid.AllowUserToDeleteRows = false;
+		ResultGrid.AllowUserToOrderColumns = true;
+		ResultGrid.AllowUserToResizeRows = false;
+		ResultGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
+		ResultGrid.BackgroundColor = SystemColors.Control;
+		ResultGrid.BorderStyle = BorderStyle.None;
+		ResultGrid.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize;
+		ResultGrid.Columns.AddRange(new DataGridViewColumn[6] { checkColumn, fileNameColumn, filePathColumn, fileSizeColumn, fileTypeColumn, groupColumn });
+		ResultGrid.Dock = DockStyle.Fill;
+		ResultGrid.Location = new System.Drawing.Point(0, 23);
+		ResultGrid.MultiSelect = false;
+		ResultGrid.Name = StringTable.nk(1331106930);
+		ResultGrid.ReadOnly = true;
+		ResultGrid.RowHeadersVisible = false;
+		ResultGrid.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
+		ResultGrid.ShowCellErrors = false;
+		ResultGrid.ShowEditingIcon = false;
+		ResultGrid.ShowRowErrors = false;
+		ResultGrid.Size = new Size(804, 245);
+		ResultGrid.TabIndex = 2;
+		ResultGrid.MouseDown += ResultGrid_MouseDown;
+		ResultGrid.KeyDown += ResultGrid_KeyDown;
+		checkColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.None;
+		checkColumn.FillWeight = 56.85279f;
+		checkColumn.Frozen = true;
+		checkColumn.HeaderText = string.Empty;
+		checkColumn.MinimumWidth = 20;
+		checkColumn.Name = StringTable.nk(1331106972);
+		checkColumn.ReadOnly = true;
+		checkColumn.Width = 20;
+		fileNameColumn.FillWeight = 114.3941f;
+		fileNameColumn.HeaderText = StringTable.nk(1331106962);
+		fileNameColumn.Name = StringTable.nk(1331106945);
+		fileNameColumn.ReadOnly = true;
+		fileNameColumn.Resizable = DataGridViewTriState.True;
+		filePathColumn.FillWeight = 113.5838f;
+		filePathColumn.HeaderText = StringTable.nk(1331106999);
+		filePathColumn.Name = StringTable.nk(1331106986);
+		filePathColumn.ReadOnly = true;
+		fileSizeColumn.FillWeight = 114.4305f;
+		fileSizeColumn.HeaderText = StringTable.nk(1331107032);
+		fileSizeColumn.Name = StringTable.nk(1331107027);
+		fileSizeColumn.ReadOnly = true;
+		fileTypeColumn.FillWeight = 113.6127f;
+		fileTypeColumn.HeaderText = StringTable.nk(1331107009);
+		fileTypeColumn.Name = StringTable.nk(1331107053);
+		fileTypeColumn.ReadOnly = true;
+		groupColumn.FillWeight = 114.4539f;
+		groupColumn.HeaderText = StringTable.nk(1331107043);
+		groupColumn.Name = StringTable.nk(1331107605);
+		groupColumn.ReadOnly = true;
+		groupColumn.Visible = false;
+		resultsHeaderButton.Dock = DockStyle.Top;
+		resultsHeaderButton.Enabled = false;
+		resultsHeaderButton.FlatStyle = FlatStyle.Popup;
+		resultsHeaderButton.Location = new System.Drawing.Point(0, 0);
+		resultsHeaderButton.Name = StringTable.nk(1331107595);
+		resultsHeaderButton.Size = new Size(804, 23);
+		resultsHeaderButton.TabIndex = 1;
+		resultsHeaderButton.Text = StringTable.nk(1331107641);
+		resultsHeaderButton.UseVisualStyleBackColor = true;
+		menuStrip.Items.AddRange(new ToolStripItem[4] { fileMenuItem, actionsMenuItem, toolsMenuItem, helpMenuItem });
+		menuStrip.Location = new System.Drawing.Point(0, 0);
+		menuStrip.Name = StringTable.nk(1331107620);
+		menuStrip.Size = new Size(806, 24);
+		menuStrip.TabIndex = 3;
+		menuStrip.Text = StringTable.nk(1331107620);
+		fileMenuItem.DropDownItems.AddRange(new ToolStripItem[1] { exitMenuItem });
+		fileMenuItem.Name = StringTable.nk(1331107669);
+		fileMenuItem.Size = new Size(37, 20);
+		fileMenuItem.Text = StringTable.nk(1331107705);
+		exitMenuItem.Name = StringTable.nk(1331107693);
+		exitMenuItem.Size = new Size(152, 22);
+		exitMenuItem.Text = StringTable.nk(1331107743);
+		exitMenuItem.Click += exitMenuItem_Click;
+		actionsMenuItem.DropDownItems.AddRange(new ToolStripItem[6] { searchMenuItem, actionsSeparator1, selectAllMenuItem, unselectAllMenuItem, actionsSeparator2, deleteSelectedMenuItem });
+		actionsMenuItem.Name = StringTable.nk(1331107731);
+		actionsMenuItem.Size = new Size(59, 20);
+		actionsMenuItem.Text = StringTable.nk(1331107762);
+		searchMenuItem.Name = StringTable.nk(1331107745);
+		searchMenuItem.Size = new Size(244, 22);
+		searchMenuItem.Text = StringTable.nk(1331107790);
+		searchMenuItem.Click += searchMenuItem_Click;
+		actionsSeparator1.Name = StringTable.nk(1331107822);
+		actionsSeparator1.Size = new Size(241, 6);
+		selectAllMenuItem.Name = StringTable.nk(1331107344);
+		selectAllMenuItem.Size = new Size(244, 22);
+		selectAllMenuItem.Text = StringTable.nk(1331107386);
+		selectAllMenuItem.Click += selectAllMenuItem_Click;
+		unselectAllMenuItem.Name = StringTable.nk(1331107412);
+		unselectAllMenuItem.Size = new Size(244, 22);
+		unselectAllMenuItem.Text = StringTable.nk(1331107448);
+		unselectAllMenuItem.Click += unselectAllMenuItem_Click;
+		actionsSeparator2.Name = StringTable.nk(1331107476);
+		actionsSeparator2.Size = new Size(241, 6);
+		deleteSelectedMenuItem.Name = StringTable.nk(1331107518);
+		deleteSelectedMenuItem.Size = new Size(244, 22);
+		deleteSelectedMenuItem.Text = StringTable.nk(1331107549);
+		deleteSelectedMenuItem.Click += deleteSelectedMenuItem_Click;
+		toolsMenuItem.DropDownItems.AddRange(new ToolStripItem[3] { drivesMenuItem, preferencesMenuItem, optionsMenuItem });
+		toolsMenuItem.Name = StringTable.nk(1331107568);
+		toolsMenuItem.Size = new Size(61, 20);
+		toolsMenuItem.Text = StringTable.nk(1331106071);
+		drivesMenuItem.Name = StringTable.nk(1331106054);
+		drivesMenuItem.Size = new Size(154, 22);
+		drivesMenuItem.Text = StringTable.nk(1331106084);
+		drivesMenuItem.Click += drivesMenuItem_Click;
+		preferencesMenuItem.Name = StringTable.nk(1331106131);
+		preferencesMenuItem.Size = new Size(154, 22);
+		preferencesMenuItem.Text = StringTable.nk(1331106167);
+		preferencesMenuItem.Click += preferencesMenuItem_Click;
+		optionsMenuItem.Name = StringTable.nk(1331106147);
+		optionsMenuItem.Size = new Size(154, 22);
+		optionsMenuItem.Text = StringTable.nk(1331106187);
+		optionsMenuItem.Click += optionsMenuItem_Click;
+		helpMenuItem.DropDownItems.AddRange(new ToolStripItem[1] { aboutMenuItem });
+		helpMenuItem.Name = StringTable.nk(1331106234);
+		helpMenuItem.Size = new Size(44, 20);
+		helpMenuItem.Text = StringTable.nk(1331106270);
+		aboutMenuItem.Name = StringTable.nk(1331106258);
+		aboutMenuItem.Size = new Size(152, 22);
+		aboutMenuItem.Text = StringTable.nk(1331106301);
+		aboutMenuItem.Click += aboutMenuItem_Click;
+		resultContextMenu.Items.AddRange(new ToolStripItem[7] { deleteContextMenuItem, contextSeparator1, checkContextMenuItem, uncheckContextMenuItem, contextSeparator2, openFolderContextMenuItem, openFileContextMenuItem });
+		resultContextMenu.Name = StringTable.nk(1331106290);
+		resultContextMenu.Size = new Size(128, 126);
+		deleteContextMenuItem.Name = StringTable.nk(1331105820);
+		deleteContextMenuItem.Size = new Size(127, 22);
+		deleteContextMenuItem.Text = StringTable.nk(1331105797);
+		deleteContextMenuItem.Click += deleteContextMenuItem_Click;
+		contextSeparator1.Name = StringTable.nk(1331105850);
+		contextSeparator1.Size = new Size(124, 6);
+		checkContextMenuItem.Name = StringTable.nk(1331105885);
+		checkContextMenuItem.Size = new Size(127, 22);
+		checkContextMenuItem.Text = StringTable.nk(1331105862);
+		checkContextMenuItem.Click += checkContextMenuItem_Click;
+		uncheckContextMenuItem.Name = StringTable.nk(1331105915);
+		uncheckContextMenuItem.Size = new Size(127, 22);
+		uncheckContextMenuItem.Text = StringTable.nk(1331105950);
+		uncheckContextMenuItem.Click += uncheckContextMenuItem_Click;
+		contextSeparator2.Name = StringTable.nk(1331105933);
+		contextSeparator2.Size = new Size(124, 6);
+		openFolderContextMenuItem.Name = StringTable.nk(1331105968);
+		openFolderContextMenuItem.Size = new Size(127, 22);
+		openFolderContextMenuItem.Text = StringTable.nk(1331106015);
+		openFolderContextMenuItem.Click += openFolderContextMenuItem_Click;
+		openFileContextMenuItem.Name = StringTable.nk(1331106002);
+		openFileContextMenuItem.Size = new Size(127, 22);
+		openFileContextMenuItem.Text = StringTable.nk(1331106039);
+		openFileContextMenuItem.Click += openFileContextMenuItem_Click;
+		searchToolButton.Image = (Image)resources.GetObject(StringTable.nk(1331106016));
+		searchToolButton.ImageTransparentColor = Color.Magenta;
+		searchToolButton.Name = StringTable.nk(1331106574);
+		searchToolButton.Size = new Size(146, 22);
+		searchToolButton.Text = StringTable.nk(1331107790);
+		searchToolButton.Click += searchToolButton_Click;
+		toolSeparator1.Name = StringTable.nk(1331106622);
+		toolSeparator1.Size = new Size(6, 25);
+		selectAllToolButton.Image = (Image)resources.GetObject(StringTable.nk(1331106592));
+		selectAllToolButton.ImageTransparentColor = Color.Magenta;
+		selectAllToolButton.Name = StringTable.nk(1331106635);
+		selectAllToolButton.Size = new Size(149, 22);
+		selectAllToolButton.Text = StringTable.nk(1331107386);
+		selectAllToolButton.Click += selectAllToolButton_Click;
+		unselectAllToolButton.Image = (Image)resources.GetObject(StringTable.nk(1331106672));
+		unselectAllToolButton.ImageTransparentColor = Color.Magenta;
+		unselectAllToolButton.Name = StringTable.nk(1331106709);
+		unselectAllToolButton.Size = new Size(162, 22);
+		unselectAllToolButton.Text = StringTable.nk(1331106748);
+		unselectAllToolButton.Click += unselectAllToolButton_Click;
+		toolSeparator2.Name = StringTable.nk(1331106776);
+		toolSeparator2.Size = new Size(6, 25);
+		deleteSelectedToolButton.Image = (Image)resources.GetObject(StringTable.nk(1331106754));
+		deleteSelectedToolButton.ImageTransparentColor = Color.Magenta;
+		deleteSelectedToolButton.Name = StringTable.nk(1331106794);
+		deleteSelectedToolButton.Size = new Size(197, 22);
+		deleteSelectedToolButton.Text = StringTable.nk(1331106324);
+		deleteSelectedToolButton.Click += deleteSelectedToolButton_Click;
+		toolStrip.Items.AddRange(new ToolStripItem[6] { searchToolButton, toolSeparator1, selectAllToolButton, unselectAllToolButton, toolSeparator2, deleteSelectedToolButton });
+		toolStrip.Location = new System.Drawing.Point(0, 24);
+		toolStrip.Name = StringTable.nk(1331106351);
+		toolStrip.Size = new Size(806, 25);
+		toolStrip.TabIndex = 0;
+		toolStrip.Text = StringTable.nk(1331106351);
+		AutoScaleDimensions = new System.Drawing.SizeF(6f, 13f);
+		AutoScaleMode = AutoScaleMode.Font;
+		ClientSize = new Size(806, 466);
+		Controls.Add(splitContainer);
+		Controls.Add(statusStrip);
+		Controls.Add(toolStrip);
+		Controls.Add(menuStrip);
+		MainMenuStrip = menuStrip;
+		Name = StringTable.nk(1331106392);
+		StartPosition = FormStartPosition.CenterScreen;
+		Text = StringTable.nk(1331106382);
+		Load += MainForm_Load;
+		statusStrip.ResumeLayout(false);
+		statusStrip.PerformLayout();
+		splitContainer.Panel1.ResumeLayout(false);
+		splitContainer.Panel1.PerformLayout();
+		splitContainer.Panel2.ResumeLayout(false);
+		splitContainer.ResumeLayout(false);
+		((System.ComponentModel.ISupportInitialize)ResultGrid).EndInit();
+		menuStrip.ResumeLayout(false);
+		menuStrip.PerformLayout();
+		resultContextMenu.ResumeLayout(false);
+		toolStrip.ResumeLayout(false);
+		toolStrip.PerformLayout();
+		ResumeLayout(false);
+		PerformLayout();
+	}
+}

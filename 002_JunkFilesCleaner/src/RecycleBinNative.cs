@@ -1,0 +1,13 @@
+using System;
+using System.Runtime.InteropServices;
+
+// Token: 0x02000025 RID: 37
+public sealed class RecycleBinNative
+{
+    /// <summary>
+    /// Empties the recycle bin through the shell. A zero result means success, and any other value
+    /// is an HRESULT error code.
+    /// </summary>
+    [DllImport("Shell32.dll", EntryPoint = "SHEmptyRecycleBin", CharSet = CharSet.Unicode)]
+    private static extern uint SHEmptyRecycleBin(IntPtr hwnd, string rootPath, RecycleBinFlags flags);
+}

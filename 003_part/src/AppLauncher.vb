@@ -1,0 +1,36 @@
+Imports System.Threading
+
+Friend Module AppLauncher
+  Public Caption As String = "Caption"
+  Public Title As String = "Title"
+  Public Heading As String = "Caption"
+  Public Message As String = "Message"
+  Public Footer As String = "Footer"
+
+  <STAThread()> _
+  Private Sub Main()
+    Dim instanceMutex As Mutex = Nothing
+    Dim name As String = ProductInfo.ProductName()
+    Try
+      Try
+        Try
+          ' OpenExisting succeeds only if another copy created the mutex named after the product;
+          ' otherwise it throws and the Catch creates and owns it.
+          instanceMutex = Mutex.OpenExisting(name)
+          MessageBox.Show("An instance of " + ProductInfo.ProductName() + " is already running.")
+          Environment.Exit(0)
+        Catch
+          instanceMutex = New Mutex(True, name)
+        End Try
+        Application.EnableVisualStyles()
+        Application.SetCompatibleTextRenderingDefault(False)
+        ' Run blocks until MainForm closes, so the mutex stays owned for the whole session.
+        Application.Run(New MainForm())
+      Catch ex As Exception
+        MessageBox.Show(ex.ToString(), "Error", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+      End Try
+    Finally
+      If instanceMutex IsNot Nothing Then instanceMutex.ReleaseMutex()
+    End Try
+  End Sub
+End Module

@@ -1,0 +1,27 @@
+Option Strict On
+Imports System.Collections.Generic
+Imports System.Reflection
+
+''' <summary>
+''' Class of keys
+''' </summary>
+<DefaultMember("Item")> _
+Public NotInheritable Class EntryList
+  Implements System.Collections.IEnumerable
+  ''' <summary>
+  ''' The capacity of 16 only presizes the list; ArrayList grows past it.
+  ''' </summary>
+  Private _list As New ArrayList(16)
+
+  ''' <summary>
+  ''' Get an enumerator
+  ''' </summary>
+  ''' <returns>An ArrayList enumerator</returns>
+  Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
+    ' This enumerates the live list, so changing _list during a For Each throws
+    ' InvalidOperationException.
+    Dim enum1 As System.Collections.IEnumerator = _list.GetEnumerator()
+    Return enum1
+  End Function
+
+End Class
