@@ -3,30 +3,30 @@ using System.Reflection;
 using System.Threading;
 
 // Token: 0x0200003B RID: 59
-public sealed class AppIdentity
+public sealed class AppInfo
 {
     // Token: 0x06000189 RID: 393 RVA: 0x0001C56C File Offset: 0x0001A76C
     public static string GetCompany()
     {
-        return AppIdentity.versionInfo.CompanyName;
+        return AppInfo.versionInfo.CompanyName;
     }
 
     // Token: 0x0600018A RID: 394 RVA: 0x0001C588 File Offset: 0x0001A788
-    public static string GetProduct()
+    public static string ProductName()
     {
-        return AppIdentity.versionInfo.ProductName;
+        return AppInfo.versionInfo.ProductName;
     }
 
     // Token: 0x0600018B RID: 395 RVA: 0x0001C5A4 File Offset: 0x0001A7A4
-    public static int GetMajorVersion()
+    public static int FileMajorPart()
     {
-        return AppIdentity.versionInfo.FileMajorPart;
+        return AppInfo.versionInfo.FileMajorPart;
     }
 
     // Token: 0x0600018C RID: 396 RVA: 0x0001C5C0 File Offset: 0x0001A7C0
-    public static int GetMinorVersion()
+    public static int FileMinorPart()
     {
-        return AppIdentity.versionInfo.FileMinorPart;
+        return AppInfo.versionInfo.FileMinorPart;
     }
 
     // Token: 0x0600018D RID: 397 RVA: 0x0001C5DC File Offset: 0x0001A7DC
@@ -41,7 +41,7 @@ public sealed class AppIdentity
         bool createdNew;
         // The mutex name depends on the process name, so only copies running under the same
         // process name share it. createdNew is false when another copy already owns the name.
-        AppIdentity.instanceMutex = new Mutex(false, "OneApplicationInstance" + AppIdentity.GetProcessName(), out createdNew);
+        AppInfo.instanceMutex = new Mutex(false, "OneApplicationInstance" + AppInfo.GetProcessName(), out createdNew);
         // Returns true when the mutex already existed, meaning another copy is running.
         return !createdNew;
     }

@@ -2,12 +2,12 @@ using System;
 using System.IO;
 
 // Token: 0x0200003E RID: 62
-public sealed class DiskInfo
+public sealed class FileSystem
 {
     // Token: 0x060001B4 RID: 436 RVA: 0x0001DFEC File Offset: 0x0001C1EC
-    public static string FormatGigabytes(long lSize)
+    public static string ByteToGB(long lSize)
     {
-        string arg = "{0:HANGdone}";
+        string arg = "{0:F}";
         // Bytes are divided by 1024 three times, so 2147483648 bytes become 2.0 before formatting.
         string text = string.Format(arg, lSize / 1024d / 1024d / 1024d);
         string result;
@@ -39,7 +39,7 @@ public sealed class DiskInfo
             if (drive.Name.ToLower() == strDrive.ToLower())
             {
                 // A matching drive that is not ready throws IOException when its space is read.
-                return DiskInfo.FormatGigabytes(drive.TotalFreeSpace);
+                return FileSystem.ByteToGB(drive.TotalFreeSpace);
             }
             index++;
         }
@@ -57,7 +57,7 @@ public sealed class DiskInfo
             DriveInfo drive = drives[index];
             if (drive.Name.ToLower() == strDrive.ToLower())
             {
-                return DiskInfo.FormatGigabytes(drive.TotalSize);
+                return FileSystem.ByteToGB(drive.TotalSize);
             }
             index++;
         }

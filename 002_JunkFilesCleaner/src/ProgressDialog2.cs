@@ -2,8 +2,11 @@ using System;
 using System.Runtime.InteropServices;
 using Snippets.System.IO;
 using Snippets.System.Windows.Forms.Interops;
+using ProgressStage = Snippets.System.Windows.Forms.ProgressDialog.StandardProgressAnimations;
 
-public sealed partial class ProgressDialog2 : IDisposable
+namespace Snippets.System.Windows.Forms;
+
+public sealed partial class ProgressDialog : IDisposable
 {
     [DllImport("kernel32", CharSet = CharSet.Ansi, ExactSpelling = true, SetLastError = true)]
     private static extern int FreeLibrary(int module);
@@ -21,7 +24,7 @@ public sealed partial class ProgressDialog2 : IDisposable
     private int animationModule = 0;
     private IProgressDialog progressDialog = null;
 
-    public ProgressDialog2()
+    public ProgressDialog()
     {
         // Created first because every setter below forwards straight to this COM object.
         progressDialog = new ProgressDialogClass();
@@ -87,17 +90,17 @@ public sealed partial class ProgressDialog2 : IDisposable
 
     public void StartWithId(int ownerHandle)
     {
-        this.StartWithIdAndLines(ownerHandle, this.GetTitle(), this.GetLine1());
+        this.Show(ownerHandle, this.GetTitle(), this.GetLine1());
         return;
     }
 
-    public void StartWithIdAndLines(int ownerHandle, string title, string line1)
+    public void Show(int ownerHandle, string title, string line1)
     {
-        this.ShowProgress(ownerHandle, title, line1, this.GetMaximum());
+        this.Show(ownerHandle, title, line1, this.GetMaximum());
         return;
     }
 
-    public void ShowProgress(int ownerHandle, string title, string line1, decimal maximum)
+    public void Show(int ownerHandle, string title, string line1, decimal maximum)
     {
         // While no library is loaded and the default Recycle animation is still selected, it is
         // reapplied so the library gets loaded before the dialog opens.
@@ -121,20 +124,20 @@ public sealed partial class ProgressDialog2 : IDisposable
     public bool Update(decimal value)
     {
         // Falls back to the stored maximum, which is decimal.MaxValue until something sets it.
-        return this.ReportProgress(value, this.GetMaximum(), null);
+        return this.UpdateProgress(value, this.GetMaximum(), null);
     }
 
     public bool UpdateProgress(decimal value, decimal maximum)
     {
-        return this.ReportProgress(value, maximum, null);
+        return this.UpdateProgress(value, maximum, null);
     }
 
     public bool UpdateWithText(decimal value, string text)
     {
-        return this.ReportProgress(value, this.GetMaximum(), text);
+        return this.UpdateProgress(value, this.GetMaximum(), text);
     }
 
-    public bool ReportProgress(decimal value, decimal maximum, string text)
+    public bool UpdateProgress(decimal value, decimal maximum, string text)
     {
         // Stored so later Update and UpdateWithText calls reuse this maximum.
         this.SetMaximum(maximum);

@@ -2,7 +2,7 @@ using System;
 using System.Runtime.InteropServices;
 
 // Token: 0x02000025 RID: 37
-public sealed class RecycleBinNative
+public sealed class EmptyRecycle
 {
     /// <summary>
     /// Empties the recycle bin through the shell. A zero result means success, and any other value
@@ -10,4 +10,19 @@ public sealed class RecycleBinNative
     /// </summary>
     [DllImport("Shell32.dll", EntryPoint = "SHEmptyRecycleBin", CharSet = CharSet.Unicode)]
     private static extern uint SHEmptyRecycleBin(IntPtr hwnd, string rootPath, RecycleBinFlags flags);
+
+    /// <summary>
+    /// Empties the Recycle Bin of every drive; the user has already been asked, so the shell asks
+    /// nothing more.
+    /// </summary>
+    public static void CleanRecyle()
+    {
+        SHEmptyRecycleBin(IntPtr.Zero, null, RecycleBinFlags.NoConfirmation);
+    }
+}
+
+[Flags]
+public enum RecycleBinFlags : uint
+{
+    NoConfirmation = 0x1
 }

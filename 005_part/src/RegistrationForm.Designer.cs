@@ -53,8 +53,8 @@ public sealed class RegistrationForm : Form {
             if (Password.Length != 12) {
                 MessageBox.Show(this, SO.msg_id_10047, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning);
             } else {
-                if (LicenseStore.CheckPassword(UserName, Password)) {
-                    LicenseStore.Registration(UserName, Password);
+                if (JunkFilesCleaner.Registration.IsKeyValid(UserName, Password)) {
+                    JunkFilesCleaner.Registration.Register(UserName, Password);
                     MessageBox.Show(this, SO.msg_id_10048, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     Close();
                 } else {

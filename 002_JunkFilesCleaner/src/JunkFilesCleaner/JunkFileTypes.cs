@@ -25,7 +25,7 @@ namespace JunkFilesCleaner
             info.AddValue("List", this.list, typeof(ArrayList));
         }
 
-        public void Add(FileTypeRule obj)
+        public void Add(JunkFileType obj)
         {
             this.list.Add(obj);
         }
@@ -38,11 +38,11 @@ namespace JunkFilesCleaner
             }
         }
 
-        public FileTypeRule this[int index]
+        public JunkFileType this[int index]
         {
             get
             {
-                return (FileTypeRule)list[index];
+                return (JunkFileType)list[index];
             }
         }
 
@@ -51,8 +51,8 @@ namespace JunkFilesCleaner
         {
             // Exact, case-sensitive match on Name, unlike the other lists. Duplicates are allowed,
             // so the first match decides.
-            foreach (FileTypeRule skip in this.list)
-                if (skip.Name == mask)
+            foreach (JunkFileType skip in this.list)
+                if (skip.Mask == mask)
                     return true;
             return false;
         }
@@ -60,10 +60,10 @@ namespace JunkFilesCleaner
         /// <summary>
         /// Поиск по маске файла
         /// </summary>
-        public FileTypeRule Find(string mask)
+        public JunkFileType Find(string mask)
         {
-            foreach (FileTypeRule junk in this.list)
-                if (junk.Name == mask)
+            foreach (JunkFileType junk in this.list)
+                if (junk.Mask == mask)
                     return junk;
             // No matching mask gives null, so callers must check the result before use.
             return null;

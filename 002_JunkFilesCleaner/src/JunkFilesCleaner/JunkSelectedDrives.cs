@@ -29,7 +29,7 @@ namespace JunkFilesCleaner
             info.AddValue("List", this.list, typeof(ArrayList));
         }
 
-        public void Add(SerializedKey obj)
+        public void Add(JunkSelectedDrive obj)
         {
             this.list.Add(obj);
         }
@@ -42,12 +42,12 @@ namespace JunkFilesCleaner
             }
         }
 
-        public SerializedKey this[int index]
+        public JunkSelectedDrive this[int index]
         {
             get
             {
                 // An index outside 0..Count-1 throws ArgumentOutOfRangeException.
-                return (SerializedKey)list[index];
+                return (JunkSelectedDrive)list[index];
             }
         }
 
@@ -56,8 +56,8 @@ namespace JunkFilesCleaner
         {
             // Case-insensitive, so "C:\" matches "c:\". A null drive throws
             // NullReferenceException.
-            foreach (SerializedKey junk in this.list)
-                if (junk.Key.ToLower() == drive.ToLower())
+            foreach (JunkSelectedDrive junk in this.list)
+                if (junk.Drive.ToLower() == drive.ToLower())
                     return true;
             return false;
         }

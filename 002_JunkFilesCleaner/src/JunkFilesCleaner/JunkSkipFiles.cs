@@ -30,13 +30,13 @@ namespace JunkFilesCleaner
         public bool Contains(string fileName)
         {
             // Whole-name, case-insensitive match. A null fileName throws NullReferenceException.
-            foreach (SerializedText skip in this.list)
-                if (skip.Text.ToLower() == fileName.ToLower())
+            foreach (JunkSkipFile skip in this.list)
+                if (skip.FileName.ToLower() == fileName.ToLower())
                     return true;
             return false;
         }
 
-        public void Add(SerializedText obj)
+        public void Add(JunkSkipFile obj)
         {
             this.list.Add(obj);
         }
@@ -46,8 +46,8 @@ namespace JunkFilesCleaner
         {
             // Removes only the first case-insensitive match, so other duplicates stay. No match
             // leaves the list unchanged.
-            foreach (SerializedText skip in this.list)
-                if (skip.Text.ToLower() == fileName.ToLower())
+            foreach (JunkSkipFile skip in this.list)
+                if (skip.FileName.ToLower() == fileName.ToLower())
                 {
                     this.list.Remove(skip);
                     // Leaving here is required because removing from the ArrayList invalidates the
@@ -65,11 +65,11 @@ namespace JunkFilesCleaner
             }
         }
 
-        public SerializedText this[int index]
+        public JunkSkipFile this[int index]
         {
             get
             {
-                return (SerializedText)list[index];
+                return (JunkSkipFile)list[index];
             }
         }
 

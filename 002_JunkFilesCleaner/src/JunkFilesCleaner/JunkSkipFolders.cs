@@ -31,13 +31,13 @@ namespace JunkFilesCleaner
         {
             // Substring match ignoring case: a stored "temp" skips "C:\Temp\Logs" and also
             // "C:\Temperature".
-            foreach (SerializableText skip in this.list)
-                if (folderName.ToLower().Contains(skip.Value.ToLower() ))
+            foreach (JunkSkipFolder skip in this.list)
+                if (folderName.ToLower().Contains(skip.FolderName.ToLower() ))
                     return true;
             return false;
         }
 
-        public void Add(SerializableText obj)
+        public void Add(JunkSkipFolder obj)
         {
             this.list.Add(obj);
         }
@@ -47,8 +47,8 @@ namespace JunkFilesCleaner
         {
             // Unlike Contains, removal needs the whole value to match, ignoring case. Only the
             // first match is removed.
-            foreach (SerializableText skip in this.list)
-                if (skip.Value.ToLower() == folderName.ToLower())
+            foreach (JunkSkipFolder skip in this.list)
+                if (skip.FolderName.ToLower() == folderName.ToLower())
                 {
                     this.list.Remove(skip);
                     // Exiting right after removal keeps the modified ArrayList's enumerator from
@@ -65,11 +65,11 @@ namespace JunkFilesCleaner
             }
         }
 
-        public SerializableText this[int index]
+        public JunkSkipFolder this[int index]
         {
             get
             {
-                return (SerializableText)list[index];
+                return (JunkSkipFolder)list[index];
             }
         }
 

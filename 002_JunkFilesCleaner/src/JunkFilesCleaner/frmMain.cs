@@ -10,19 +10,7 @@ using System.Windows.Forms;
 using Snippets.System;
 using Snippets.System.Utils;
 using Snippets.System.IO;
-using Snippets.System.Drawing;
-using Snippets.System.Globalization;
 using Snippets.System.Windows.Forms;
-using Snippets.System.Threading;
-using Snippets.System.Diagnostics;
-using Snippets.System.ComponentModel;
-using Snippets.System.Runtime.InteropServices;
-using Snippets.System.Security.Cryptography;
-using Snippets.System.Text;
-using Snippets.System.Resources;
-using Snippets.System.Collections;
-using Snippets.System.Collections.Queues;
-using Snippets.System.Collections.Queues.Generic;
 using Resources = JunkFilesCleaner.Properties.Resources;
 
 namespace JunkFilesCleaner
@@ -288,7 +276,7 @@ namespace JunkFilesCleaner
                         // the last entry in the list.
                         try
                         {
-                            Icon icon = Icons.GetDefaultIcon(ItemRow[0], Icons.IconSize.SmallIcon, "");
+                            Icon icon = IconHelper.ExtractFileIconToFile(ItemRow[0], IconHelper.AttributeFlags.SmallIcon, "");
                             this.ilDrive.Images.Add(icon);
                             lvItem.ImageIndex = this.ilDrive.Images.Count - 1;
                         }
@@ -1284,7 +1272,7 @@ namespace JunkFilesCleaner
 
         private void miHelp_Registration_Click(object sender, System.EventArgs e)
         {
-            frmRegister objFrmRegister = new frmRegister();
+            RegistrationForm objFrmRegister = new RegistrationForm();
             objFrmRegister.ShowDialog(this);
         }
 

@@ -5,7 +5,6 @@ using System.Runtime.Serialization;
 using System.Threading;
 using System.Windows.Forms;
 using JunkFilesCleaner.Properties;
-using Snippets.System.Drawing;
 using Snippets.System.Utils;
 
 namespace JunkFilesCleaner
@@ -123,7 +122,7 @@ namespace JunkFilesCleaner
                 {
                     try
                     {
-                        icon = Icons.GetDefaultIcon(e.FileOrDirectoryName, Icons.IconSize.SmallIcon, "");
+                        icon = IconHelper.ExtractFileIconToFile(e.FileOrDirectoryName, IconHelper.AttributeFlags.SmallIcon, "");
                     }
                     catch { }
                 }
@@ -133,10 +132,10 @@ namespace JunkFilesCleaner
                     // empty folder image.
                     if (e.IsProgramGroup)
                     {
-                        icon = Icons.ImageToIcon(Resources.IMG_NOT_EMPTY_FOLDER);
+                        icon = IconHelper.ConvertToIcon(Resources.IMG_NOT_EMPTY_FOLDER);
                     }
                     else
-                        icon = Icons.ImageToIcon(Resources.IMG_EMPTY_FOLDER);
+                        icon = IconHelper.ConvertToIcon(Resources.IMG_EMPTY_FOLDER);
                 }
                 var dataGridViewImageCell = new DataGridViewImageCell
                 {

@@ -126,8 +126,8 @@ namespace Snippets.System.IO
         {
             // A name matching "found.00?" or starting with "~" is reported as not a system folder,
             // whatever its attributes. The name is lowercased before matching.
-            SearchPattern Pattern1 = new SearchPattern("found.00?", true);
-            SearchPattern Pattern2 = new SearchPattern("~*", true);
+            WildcardMatcher Pattern1 = new WildcardMatcher("found.00?", true);
+            WildcardMatcher Pattern2 = new WildcardMatcher("~*", true);
             bool SIAMatchfound = Pattern1.IsMatch(Path.GetFileName(DirPath).ToLower());
             bool SIAMatchfound1 = Pattern2.IsMatch(Path.GetFileName(DirPath).ToLower());
             if (SIAMatchfound || SIAMatchfound1) return false;

@@ -129,3 +129,24 @@ namespace Snippets.System.Utils
         }
     }
 }
+
+namespace Snippets.System.Utils
+{
+    /// <summary>
+    /// The Windows versions that DetectWindowsVersion tells apart.
+    /// </summary>
+    public enum OSVersion
+    {
+        UnknownOS,
+        Windows95,
+        Windows98,
+        Windows98SE,
+        WindowsMe,
+        WindowsNT3_51,
+        WindowsNT4_0,
+        Windows2000,
+        WindowsXP,
+        Windows2003Server,
+        WindowsVista
+    }
+}

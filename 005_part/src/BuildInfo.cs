@@ -1,0 +1,7 @@
+public sealed partial class BuildInfo
+{
+    public static string GetApplicationName()
+    {
+        return myFileVersionInfo.ProductName;
+    }
+}
