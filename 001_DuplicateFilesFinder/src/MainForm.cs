@@ -6,10 +6,12 @@ using System.Drawing;
 using System.IO;
 using System.Threading;
 using System.Windows.Forms;
+using Snippets.System.IO;
+using Snippets.System.Windows.Forms;
 
 public sealed class MainForm : Form
 {
-	private ProgressForm progressForm;
+	private ProgressDialog progressForm;
 
 	private StatusStrip statusStrip;
 
@@ -89,9 +91,9 @@ public sealed class MainForm : Form
 		LoadImages();
 	}
 
-	private static string trialNoticeText = StringTable.nk(1331106370);
+	private static string trialNoticeText = StringTable.ResolveString(1331106370);
 
-	private static string trialLimitText = StringTable.nk(1331105146);
+	private static string trialLimitText = StringTable.ResolveString(1331105146);
 
 	private void LoadImages()
 	{
@@ -164,8 +166,8 @@ public sealed class MainForm : Form
 				double num = double.Parse(SizeFormatter.FormatGigabytes(driveInfo.TotalFreeSpace));
 				double num2 = double.Parse(SizeFormatter.FormatGigabytes(driveInfo.TotalSize));
 				double num3 = num / num2;
-				items[4] = SizeFormatter.FormatGigabytes(driveInfo.TotalSize) + StringTable.nk(1331109513);
-				items[5] = SizeFormatter.FormatGigabytes(driveInfo.TotalFreeSpace) + StringTable.nk(1331109507) + string.Format(StringTable.nk(1331109558), num3);
+				items[4] = SizeFormatter.FormatGigabytes(driveInfo.TotalSize) + StringTable.ResolveString(1331109513);
+				items[5] = SizeFormatter.FormatGigabytes(driveInfo.TotalFreeSpace) + StringTable.ResolveString(1331109507) + string.Format(StringTable.ResolveString(1331109558), num3);
 				ListViewItem listViewItem = new ListViewItem(items);
 				try
 				{
@@ -188,10 +190,11 @@ public sealed class MainForm : Form
 			driveListView.SelectedIndices.Add(0);
 		}
 		// With no saved selection, only the drive holding the system directory is checked, by
-		// comparing first letters case-insensitively.
-		if (AppContext.mu.nb.Count == 0)
+		// comparing first letters case-insensitively. Mono gives an empty system directory on Linux;
+		// the separator added behind it then stands for the root drive "/".
+		if (AppContext.Instance.Drives.Count == 0)
 		{
-			char systemDriveLetter = Environment.SystemDirectory.ToLower()[0];
+			char systemDriveLetter = (Environment.SystemDirectory + Path.DirectorySeparatorChar).ToLower()[0];
 			foreach (ListViewItem item in driveListView.Items)
 			{
 				if (item.Text.ToLower()[0] == systemDriveLetter)
@@ -205,7 +208,7 @@ public sealed class MainForm : Form
 		{
 			foreach (ListViewItem item2 in driveListView.Items)
 			{
-				if (AppContext.mu.nb.Contains(item2.Text.Trim()))
+				if (AppContext.Instance.Drives.Contains(item2.Text.Trim()))
 				{
 					item2.Checked = true;
 					Application.DoEvents();
@@ -223,7 +226,7 @@ public sealed class MainForm : Form
 		{
 			// Rows are matched by the three fields of the entry, not by reference, and only the
 			// first match is removed.
-			if (entry.jp == ((DuplicateFileEntry)row.Tag).jp && entry.jm == ((DuplicateFileEntry)row.Tag).jm && entry.jo == ((DuplicateFileEntry)row.Tag).jo)
+			if (entry.FileFolder == ((DuplicateFileEntry)row.Tag).FileFolder && entry.FilePath == ((DuplicateFileEntry)row.Tag).FilePath && entry.CreationDate == ((DuplicateFileEntry)row.Tag).CreationDate)
 			{
 				ResultGrid.Rows.Remove(row);
 				break;
@@ -247,7 +250,7 @@ public sealed class MainForm : Form
 		}
 		if (list.Count == 0)
 		{
-			MessageBox.Show(this, StringTable.nk(1331109543), StringTable.nk(1331108122), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+			MessageBox.Show(this, StringTable.ResolveString(1331109543), StringTable.ResolveString(1331108122), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 		}
 		else
 		{
@@ -279,26 +282,26 @@ public sealed class MainForm : Form
 
 	private void ProcessFiles(List<DuplicateFileEntry> filesToDelete)
 	{
-		if (MessageBox.Show(this, StringTable.nk(1331108100), StringTable.nk(1331108192), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) == DialogResult.No)
+		if (MessageBox.Show(this, StringTable.ResolveString(1331108100), StringTable.ResolveString(1331108192), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) == DialogResult.No)
 		{
 			return;
 		}
-		// skipWarning gates the five-file limit: when UserPrompts.bv() returns false,
+		// skipWarning gates the five-file limit: when Registration.IsRegistered() returns false,
 		// processedCount may reach at most 5 for one search, counted across every call until
 		// StartSearch or a folder scan resets it.
-		bool skipWarning = UserPrompts.bv();
+		bool skipWarning = JunkFilesCleaner.Registration.IsRegistered();
 		// Checked before any dialog, so a second batch after the limit is hit stops here without
 		// showing the progress form.
 		if (!skipWarning && processedCount >= 5)
 		{
-			MessageBox.Show(this, trialLimitText, StringTable.nk(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-			StatusLabel.Text = StringTable.nk(1331108283);
+			MessageBox.Show(this, trialLimitText, StringTable.ResolveString(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+			StatusLabel.Text = StringTable.ResolveString(1331108283);
 			return;
 		}
 		if (!skipWarning)
 		{
-			DialogResult dialogResult = MessageBox.Show(this, trialNoticeText, StringTable.nk(1331108229), MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation);
-			StatusLabel.Text = StringTable.nk(1331108295);
+			DialogResult dialogResult = MessageBox.Show(this, trialNoticeText, StringTable.ResolveString(1331108229), MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation);
+			StatusLabel.Text = StringTable.ResolveString(1331108295);
 			if (dialogResult == DialogResult.Cancel)
 			{
 				return;
@@ -311,18 +314,18 @@ public sealed class MainForm : Form
 		try
 		{
 			int result = 0;
-			progressForm = new ProgressForm();
-			if (AppContext.mu.my == DuplicateFilesFinder.DupDeleteType.Delete)
+			progressForm = new ProgressDialog();
+			if (AppContext.Instance.DeleteType == DuplicateFilesFinder.DupDeleteType.Delete)
 			{
-				progressForm.kf(ProgressForm.ProgressAction.Delete);
-				progressForm.kf(0, StringTable.nk(1331107882), StringTable.nk(1331107927));
+				progressForm.ProgressAnimation = ProgressDialog.StandardProgressAnimations.PermanentDelete;
+				progressForm.Show(0, StringTable.ResolveString(1331107882), StringTable.ResolveString(1331107927));
 				Application.DoEvents();
-				StatusLabel.Text = StringTable.nk(1331107942);
+				StatusLabel.Text = StringTable.ResolveString(1331107942);
 				Application.DoEvents();
 				foreach (DuplicateFileEntry item in filesToDelete)
 				{
-					// A true return from kf ends the batch; the rows already removed stay removed.
-					if (progressForm.kf(result, filesToDelete.Count, StringTable.nk(1331107973) + item.jm))
+					// A true return from UpdateProgress ends the batch; the rows already removed stay removed.
+					if (progressForm.UpdateProgress(result, filesToDelete.Count, StringTable.ResolveString(1331107973) + item.FilePath))
 					{
 						break;
 					}
@@ -334,15 +337,15 @@ public sealed class MainForm : Form
 						if (!skipWarning && processedCount >= 5)
 						{
 							CloseProgressForm();
-							MessageBox.Show(this, trialLimitText, StringTable.nk(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-							StatusLabel.Text = StringTable.nk(1331108283);
+							MessageBox.Show(this, trialLimitText, StringTable.ResolveString(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+							StatusLabel.Text = StringTable.ResolveString(1331108283);
 							break;
 						}
-						string str = item.jm;
+						string str = item.FilePath;
 						// processedCount only grows when the call returns 0; a non-zero result or
 						// an exception still removes the row below, so the grid can lose rows for
 						// files that were not handled.
-						if (FileOperations.lt(ref str, false) == 0)
+						if (FileOperate.ShellDirectDelete(ref str, false) == 0)
 						{
 							processedCount++;
 						}
@@ -351,28 +354,28 @@ public sealed class MainForm : Form
 					{
 					}
 					RemoveResultRow(item);
-					StatusLabel.Text = processedCount + StringTable.nk(1331108021);
+					StatusLabel.Text = processedCount + StringTable.ResolveString(1331108021);
 					result++;
 					Application.DoEvents();
 				}
 			}
-			else if (AppContext.mu.my == DuplicateFilesFinder.DupDeleteType.Recycle)
+			else if (AppContext.Instance.DeleteType == DuplicateFilesFinder.DupDeleteType.Recycle)
 			{
-				if (MessageBox.Show(this, StringTable.nk(1331108003), StringTable.nk(1331108081), MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
+				if (MessageBox.Show(this, StringTable.ResolveString(1331108003), StringTable.ResolveString(1331108081), MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
 				{
-					ShellHelper.bj();
-					// Fixed three-second pause after ShellHelper.bj() before the first file is
+					EmptyRecycle.CleanRecyle();
+					// Fixed three-second pause after EmptyRecycle.CleanRecyle() before the first file is
 					// recycled.
 					Thread.Sleep(3000);
 				}
-				progressForm.kf(ProgressForm.ProgressAction.Recycle);
-				progressForm.kf(0, StringTable.nk(1331107882), StringTable.nk(1331108637), filesToDelete.Count);
+				progressForm.ProgressAnimation = ProgressDialog.StandardProgressAnimations.ToRecycleBinDelete;
+				progressForm.Show(0, StringTable.ResolveString(1331107882), StringTable.ResolveString(1331108637), filesToDelete.Count);
 				Application.DoEvents();
-				StatusLabel.Text = StringTable.nk(1331108659);
+				StatusLabel.Text = StringTable.ResolveString(1331108659);
 				Application.DoEvents();
 				foreach (DuplicateFileEntry item2 in filesToDelete)
 				{
-					if (progressForm.kf(result, filesToDelete.Count, StringTable.nk(1331107973) + item2.jm))
+					if (progressForm.UpdateProgress(result, filesToDelete.Count, StringTable.ResolveString(1331107973) + item2.FilePath))
 					{
 						break;
 					}
@@ -381,12 +384,12 @@ public sealed class MainForm : Form
 						if (!skipWarning && processedCount >= 5)
 						{
 							CloseProgressForm();
-							MessageBox.Show(this, trialLimitText, StringTable.nk(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-							StatusLabel.Text = StringTable.nk(1331108283);
+							MessageBox.Show(this, trialLimitText, StringTable.ResolveString(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+							StatusLabel.Text = StringTable.ResolveString(1331108283);
 							break;
 						}
-						string str2 = item2.jm;
-						if (FileOperations.ls(ref str2, false) == 0)
+						string str2 = item2.FilePath;
+						if (FileOperate.ShellDelToRecycled(ref str2, false) == 0)
 						{
 							processedCount++;
 						}
@@ -395,41 +398,41 @@ public sealed class MainForm : Form
 					{
 					}
 					RemoveResultRow(item2);
-					StatusLabel.Text = processedCount + StringTable.nk(1331108021);
+					StatusLabel.Text = processedCount + StringTable.ResolveString(1331108021);
 					result++;
 					Application.DoEvents();
 				}
 			}
-			else if (AppContext.mu.my == DuplicateFilesFinder.DupDeleteType.MoveToFolder)
+			else if (AppContext.Instance.DeleteType == DuplicateFilesFinder.DupDeleteType.MoveToFolder)
 			{
 				// An empty target folder falls back to a folder under the startup path, and the
-				// choice is stored back in AppContext.mu.mz for later runs.
-				if (AppContext.mu.mz == string.Empty)
+				// choice is stored back in AppContext.Instance.Note for later runs.
+				if (AppContext.Instance.Note == string.Empty)
 				{
-					AppContext.mu.mz = Application.StartupPath + StringTable.nk(1331108721);
+					AppContext.Instance.Note = Application.StartupPath + StringTable.ResolveString(1331108721);
 				}
-				if (!Directory.Exists(AppContext.mu.mz))
+				if (!Directory.Exists(AppContext.Instance.Note))
 				{
 					try
 					{
-						Directory.CreateDirectory(AppContext.mu.mz);
+						Directory.CreateDirectory(AppContext.Instance.Note);
 					}
 					catch
 					{
 						// If the chosen folder cannot be created, the startup-path folder is
-						// created instead, but AppContext.mu.mz still names the failed folder for
+						// created instead, but AppContext.Instance.Note still names the failed folder for
 						// the moves below.
-						Directory.CreateDirectory(Application.StartupPath + StringTable.nk(1331108721));
+						Directory.CreateDirectory(Application.StartupPath + StringTable.ResolveString(1331108721));
 					}
 				}
-				progressForm.kf(ProgressForm.ProgressAction.Move);
-				progressForm.kf(0, StringTable.nk(1331108704), StringTable.nk(1331108755));
+				progressForm.ProgressAnimation = ProgressDialog.StandardProgressAnimations.FileMove;
+				progressForm.Show(0, StringTable.ResolveString(1331108704), StringTable.ResolveString(1331108755));
 				Application.DoEvents();
-				StatusLabel.Text = StringTable.nk(1331108771);
+				StatusLabel.Text = StringTable.ResolveString(1331108771);
 				Application.DoEvents();
 				foreach (DuplicateFileEntry item3 in filesToDelete)
 				{
-					if (progressForm.kf(result, filesToDelete.Count, StringTable.nk(1331108832) + item3.jm))
+					if (progressForm.UpdateProgress(result, filesToDelete.Count, StringTable.ResolveString(1331108832) + item3.FilePath))
 					{
 						break;
 					}
@@ -438,11 +441,11 @@ public sealed class MainForm : Form
 						if (!skipWarning && processedCount >= 5)
 						{
 							CloseProgressForm();
-							MessageBox.Show(this, trialLimitText, StringTable.nk(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-							StatusLabel.Text = StringTable.nk(1331108283);
+							MessageBox.Show(this, trialLimitText, StringTable.ResolveString(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+							StatusLabel.Text = StringTable.ResolveString(1331108283);
 							break;
 						}
-						if (FileOperations.lt(item3.jm, AppContext.mu.mz, false, true) == 0)
+						if (FileOperate.ShellMove(item3.FilePath, AppContext.Instance.Note, false, true) == 0)
 						{
 							processedCount++;
 						}
@@ -452,7 +455,7 @@ public sealed class MainForm : Form
 					}
 					RemoveResultRow(item3);
 					Application.DoEvents();
-					StatusLabel.Text = processedCount + StringTable.nk(1331108021);
+					StatusLabel.Text = processedCount + StringTable.ResolveString(1331108021);
 					result++;
 				}
 			}
@@ -464,8 +467,8 @@ public sealed class MainForm : Form
 				Application.DoEvents();
 				// The finally block always reports processedCount, even after a cancel or the
 				// limit message, and reloads the drive list so sizes and free space are refreshed.
-				MessageBox.Show(this, StringTable.nk(1331108374) + processedCount + StringTable.nk(1331108363), StringTable.nk(1331108122), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-				StatusLabel.Text = StringTable.nk(1331108374) + processedCount + StringTable.nk(1331108363);
+				MessageBox.Show(this, StringTable.ResolveString(1331108374) + processedCount + StringTable.ResolveString(1331108363), StringTable.ResolveString(1331108122), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+				StatusLabel.Text = StringTable.ResolveString(1331108374) + processedCount + StringTable.ResolveString(1331108363);
 				if (progressForm != null)
 				{
 					// progressForm may already be disposed by CloseProgressForm, in which case it
@@ -548,38 +551,38 @@ public sealed class MainForm : Form
 		{
 			if (driveListView.CheckedItems.Count == 0)
 			{
-				MessageBox.Show(this, StringTable.nk(1331108401), StringTable.nk(1331108122), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+				MessageBox.Show(this, StringTable.ResolveString(1331108401), StringTable.ResolveString(1331108122), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 				return;
 			}
 			// The saved selection is rebuilt from checked items in lower case before scanning, and
 			// the previous results and count are cleared.
-			AppContext.mu.nb.Clear();
+			AppContext.Instance.Drives.Clear();
 			foreach (ListViewItem item in driveListView.Items)
 			{
 				if (item.Checked)
 				{
-					AppContext.mu.nb.Add(new ExcludedPath(item.Text.ToLower()));
+					AppContext.Instance.Drives.Add(new ExcludedPath(item.Text.ToLower()));
 				}
 			}
 			processedCount = 0L;
-			StatusLabel.Text = StringTable.nk(1331108459);
+			StatusLabel.Text = StringTable.ResolveString(1331108459);
 			ResultGrid.Rows.Clear();
 			new ScanForm().ShowDialog(this);
 			UpdateCommandStates();
 		}
 		catch (Exception ex)
 		{
-			MessageBox.Show(this, ex.Message, StringTable.nk(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+			MessageBox.Show(this, ex.Message, StringTable.ResolveString(1331108229), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 		}
 	}
 
 	private void MainForm_Load(object sender, EventArgs e)
 	{
 		// Turns off cross-thread checks for every control, so other threads can touch these
-		// controls without an exception; ScanForm.mc is given this form before any scan starts.
+		// controls without an exception; ScanForm.MainWindow is given this form before any scan starts.
 		Control.CheckForIllegalCrossThreadCalls = false;
-		ScanForm.mc = this;
-		StatusLabel.Text = StringTable.nk(1331108537) + ApplicationInfo.GetProductName() + StringTable.nk(1331108523);
+		ScanForm.MainWindow = this;
+		StatusLabel.Text = StringTable.ResolveString(1331108537) + ApplicationInfo.GetProductName() + StringTable.ResolveString(1331108523);
 		LoadDrives();
 	}
 
@@ -638,7 +641,7 @@ public sealed class MainForm : Form
 
 	private void aboutMenuItem_Click(object sender, EventArgs e)
 	{
-		DialogResult dialogResult = new AboutForm().ShowDialog(this);
+		DialogResult dialogResult = new JunkFilesCleaner.frmAbout().ShowDialog(this);
 	}
 
 	private void browseFolderLinkLabel_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
@@ -647,14 +650,14 @@ public sealed class MainForm : Form
 		{
 			// A folder scan temporarily replaces the drive selection with the chosen path and
 			// restores the previous set after the scan dialog closes.
-			DuplicateFilesFinder.SelectedDrives value = AppContext.mu.nb.Clone();
-			AppContext.mu.nb.Clear();
-			AppContext.mu.nb.Add(new ExcludedPath(folderBrowserDialog.SelectedPath));
+			DuplicateFilesFinder.SelectedDrives value = AppContext.Instance.Drives.Clone();
+			AppContext.Instance.Drives.Clear();
+			AppContext.Instance.Drives.Add(new ExcludedPath(folderBrowserDialog.SelectedPath));
 			processedCount = 0L;
-			StatusLabel.Text = StringTable.nk(1331108459);
+			StatusLabel.Text = StringTable.ResolveString(1331108459);
 			ResultGrid.Rows.Clear();
 			new ScanForm().ShowDialog(this);
-			AppContext.mu.nb = value;
+			AppContext.Instance.Drives = value;
 			UpdateCommandStates();
 		}
 	}
@@ -750,11 +753,11 @@ public sealed class MainForm : Form
 			DuplicateFileEntry entry = (DuplicateFileEntry)dataGridViewRow.Tag;
 			try
 			{
-				Process.Start(StringTable.nk(1331107127), StringTable.nk(1331107110) + entry.jm);
+				Process.Start(StringTable.ResolveString(1331107127), StringTable.ResolveString(1331107110) + entry.FilePath);
 			}
 			catch (Exception ex)
 			{
-				MessageBox.Show(this, ex.Message, StringTable.nk(1331107154), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+				MessageBox.Show(this, ex.Message, StringTable.ResolveString(1331107154), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 			}
 		}
 	}
@@ -767,11 +770,11 @@ public sealed class MainForm : Form
 			DuplicateFileEntry entry = (DuplicateFileEntry)dataGridViewRow.Tag;
 			try
 			{
-				FileLauncher.bi(entry.jm);
+				ShellLauncher.OpenWithShell(entry.FilePath);
 			}
 			catch (Exception ex)
 			{
-				MessageBox.Show(this, ex.Message, StringTable.nk(1331107136), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+				MessageBox.Show(this, ex.Message, StringTable.ResolveString(1331107136), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 			}
 		}
 	}
@@ -792,6 +795,11 @@ public sealed class MainForm : Form
 	{
 		DriveSelectionForm driveSelectionForm = new DriveSelectionForm();
 		DialogResult dialogResult = driveSelectionForm.ShowDialog(this);
+		// The drive list is checked again from the new selection, which the next search takes.
+		if (dialogResult == DialogResult.OK)
+		{
+			LoadDrives();
+		}
 	}
 
 	private void driveListView_ItemChecked(object sender, ItemCheckedEventArgs e)
@@ -800,10 +808,10 @@ public sealed class MainForm : Form
 		{
 			// Any user check or uncheck replaces the saved selection with the current checked
 			// items, kept as displayed rather than lowered.
-			AppContext.mu.nb.Clear();
+			AppContext.Instance.Drives.Clear();
 			foreach (ListViewItem checkedItem in driveListView.CheckedItems)
 			{
-				AppContext.mu.nb.Add(new ExcludedPath(checkedItem.Text));
+				AppContext.Instance.Drives.Add(new ExcludedPath(checkedItem.Text));
 			}
 		}
 	}
@@ -892,13 +900,13 @@ public sealed class MainForm : Form
 		SuspendLayout();
 		statusStrip.Items.AddRange(new ToolStripItem[1] { StatusLabel });
 		statusStrip.Location = new System.Drawing.Point(0, 444);
-		statusStrip.Name = StringTable.nk(1331107182);
+		statusStrip.Name = StringTable.ResolveString(1331107182);
 		statusStrip.Size = new Size(806, 22);
 		statusStrip.TabIndex = 1;
-		statusStrip.Text = StringTable.nk(1331107182);
-		StatusLabel.Name = StringTable.nk(1331107225);
+		statusStrip.Text = StringTable.ResolveString(1331107182);
+		StatusLabel.Name = StringTable.ResolveString(1331107225);
 		StatusLabel.Size = new Size(52, 17);
-		StatusLabel.Text = StringTable.nk(1331107225);
+		StatusLabel.Text = StringTable.ResolveString(1331107225);
 		DriveImages.ColorDepth = ColorDepth.Depth32Bit;
 		DriveImages.ImageSize = new Size(16, 16);
 		DriveImages.TransparentColor = Color.Transparent;
@@ -909,7 +917,7 @@ public sealed class MainForm : Form
 		splitContainer.BorderStyle = BorderStyle.FixedSingle;
 		splitContainer.Dock = DockStyle.Fill;
 		splitContainer.Location = new System.Drawing.Point(0, 49);
-		splitContainer.Name = StringTable.nk(1331107209);
+		splitContainer.Name = StringTable.ResolveString(1331107209);
 		splitContainer.Orientation = Orientation.Horizontal;
 		splitContainer.Panel1.Controls.Add(browseFolderLinkLabel);
 		splitContainer.Panel1.Controls.Add(driveListView);
@@ -921,11 +929,11 @@ public sealed class MainForm : Form
 		splitContainer.TabIndex = 2;
 		browseFolderLinkLabel.AutoSize = true;
 		browseFolderLinkLabel.Location = new System.Drawing.Point(3, 5);
-		browseFolderLinkLabel.Name = StringTable.nk(1331107255);
+		browseFolderLinkLabel.Name = StringTable.ResolveString(1331107255);
 		browseFolderLinkLabel.Size = new Size(96, 13);
 		browseFolderLinkLabel.TabIndex = 9;
 		browseFolderLinkLabel.TabStop = true;
-		browseFolderLinkLabel.Text = StringTable.nk(1331107293);
+		browseFolderLinkLabel.Text = StringTable.ResolveString(1331107293);
 		browseFolderLinkLabel.LinkClicked += browseFolderLinkLabel_LinkClicked;
 		driveListView.CheckBoxes = true;
 		driveListView.Columns.AddRange(new ColumnHeader[6] { driveColumn, typeColumn, labelColumn, formatColumn, sizeColumn, freeSpaceColumn });
@@ -933,32 +941,32 @@ public sealed class MainForm : Form
 		driveListView.FullRowSelect = true;
 		driveListView.Location = new System.Drawing.Point(0, 23);
 		driveListView.MultiSelect = false;
-		driveListView.Name = StringTable.nk(1331107271);
+		driveListView.Name = StringTable.ResolveString(1331107271);
 		driveListView.Size = new Size(804, 96);
 		driveListView.SmallImageList = DriveImages;
 		driveListView.TabIndex = 7;
 		driveListView.UseCompatibleStateImageBehavior = false;
 		driveListView.View = View.Details;
 		driveListView.ItemChecked += driveListView_ItemChecked;
-		driveColumn.Text = StringTable.nk(1331107318);
+		driveColumn.Text = StringTable.ResolveString(1331107318);
 		driveColumn.Width = 80;
-		typeColumn.Text = StringTable.nk(1331107305);
+		typeColumn.Text = StringTable.ResolveString(1331107305);
 		typeColumn.Width = 80;
-		labelColumn.Text = StringTable.nk(1331106844);
+		labelColumn.Text = StringTable.ResolveString(1331106844);
 		labelColumn.Width = 109;
-		formatColumn.Text = StringTable.nk(1331106831);
+		formatColumn.Text = StringTable.ResolveString(1331106831);
 		formatColumn.Width = 77;
-		sizeColumn.Text = StringTable.nk(1331106873);
-		freeSpaceColumn.Text = StringTable.nk(1331106856);
+		sizeColumn.Text = StringTable.ResolveString(1331106873);
+		freeSpaceColumn.Text = StringTable.ResolveString(1331106856);
 		freeSpaceColumn.Width = 100;
 		drivesHeaderButton.Dock = DockStyle.Top;
 		drivesHeaderButton.Enabled = false;
 		drivesHeaderButton.FlatStyle = FlatStyle.Popup;
 		drivesHeaderButton.Location = new System.Drawing.Point(0, 0);
-		drivesHeaderButton.Name = StringTable.nk(1331106905);
+		drivesHeaderButton.Name = StringTable.ResolveString(1331106905);
 		drivesHeaderButton.Size = new Size(804, 23);
 		drivesHeaderButton.TabIndex = 8;
-		drivesHeaderButton.Text = StringTable.nk(1331106895);
+		drivesHeaderButton.Text = StringTable.ResolveString(1331106895);
 		drivesHeaderButton.UseVisualStyleBackColor = true;
 		ResultGrid.AllowUserToAddRows = false;
 		ResultGrid.AllowUserToDeleteRows = false;
@@ -972,7 +980,7 @@ public sealed class MainForm : Form
 		ResultGrid.Dock = DockStyle.Fill;
 		ResultGrid.Location = new System.Drawing.Point(0, 23);
 		ResultGrid.MultiSelect = false;
-		ResultGrid.Name = StringTable.nk(1331106930);
+		ResultGrid.Name = StringTable.ResolveString(1331106930);
 		ResultGrid.ReadOnly = true;
 		ResultGrid.RowHeadersVisible = false;
 		ResultGrid.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
@@ -988,163 +996,163 @@ public sealed class MainForm : Form
 		checkColumn.Frozen = true;
 		checkColumn.HeaderText = string.Empty;
 		checkColumn.MinimumWidth = 20;
-		checkColumn.Name = StringTable.nk(1331106972);
+		checkColumn.Name = StringTable.ResolveString(1331106972);
 		checkColumn.ReadOnly = true;
 		checkColumn.Width = 20;
 		fileNameColumn.FillWeight = 114.3941f;
-		fileNameColumn.HeaderText = StringTable.nk(1331106962);
-		fileNameColumn.Name = StringTable.nk(1331106945);
+		fileNameColumn.HeaderText = StringTable.ResolveString(1331106962);
+		fileNameColumn.Name = StringTable.ResolveString(1331106945);
 		fileNameColumn.ReadOnly = true;
 		fileNameColumn.Resizable = DataGridViewTriState.True;
 		filePathColumn.FillWeight = 113.5838f;
-		filePathColumn.HeaderText = StringTable.nk(1331106999);
-		filePathColumn.Name = StringTable.nk(1331106986);
+		filePathColumn.HeaderText = StringTable.ResolveString(1331106999);
+		filePathColumn.Name = StringTable.ResolveString(1331106986);
 		filePathColumn.ReadOnly = true;
 		fileSizeColumn.FillWeight = 114.4305f;
-		fileSizeColumn.HeaderText = StringTable.nk(1331107032);
-		fileSizeColumn.Name = StringTable.nk(1331107027);
+		fileSizeColumn.HeaderText = StringTable.ResolveString(1331107032);
+		fileSizeColumn.Name = StringTable.ResolveString(1331107027);
 		fileSizeColumn.ReadOnly = true;
 		fileTypeColumn.FillWeight = 113.6127f;
-		fileTypeColumn.HeaderText = StringTable.nk(1331107009);
-		fileTypeColumn.Name = StringTable.nk(1331107053);
+		fileTypeColumn.HeaderText = StringTable.ResolveString(1331107009);
+		fileTypeColumn.Name = StringTable.ResolveString(1331107053);
 		fileTypeColumn.ReadOnly = true;
 		groupColumn.FillWeight = 114.4539f;
-		groupColumn.HeaderText = StringTable.nk(1331107043);
-		groupColumn.Name = StringTable.nk(1331107605);
+		groupColumn.HeaderText = StringTable.ResolveString(1331107043);
+		groupColumn.Name = StringTable.ResolveString(1331107605);
 		groupColumn.ReadOnly = true;
 		groupColumn.Visible = false;
 		resultsHeaderButton.Dock = DockStyle.Top;
 		resultsHeaderButton.Enabled = false;
 		resultsHeaderButton.FlatStyle = FlatStyle.Popup;
 		resultsHeaderButton.Location = new System.Drawing.Point(0, 0);
-		resultsHeaderButton.Name = StringTable.nk(1331107595);
+		resultsHeaderButton.Name = StringTable.ResolveString(1331107595);
 		resultsHeaderButton.Size = new Size(804, 23);
 		resultsHeaderButton.TabIndex = 1;
-		resultsHeaderButton.Text = StringTable.nk(1331107641);
+		resultsHeaderButton.Text = StringTable.ResolveString(1331107641);
 		resultsHeaderButton.UseVisualStyleBackColor = true;
 		menuStrip.Items.AddRange(new ToolStripItem[4] { fileMenuItem, actionsMenuItem, toolsMenuItem, helpMenuItem });
 		menuStrip.Location = new System.Drawing.Point(0, 0);
-		menuStrip.Name = StringTable.nk(1331107620);
+		menuStrip.Name = StringTable.ResolveString(1331107620);
 		menuStrip.Size = new Size(806, 24);
 		menuStrip.TabIndex = 3;
-		menuStrip.Text = StringTable.nk(1331107620);
+		menuStrip.Text = StringTable.ResolveString(1331107620);
 		fileMenuItem.DropDownItems.AddRange(new ToolStripItem[1] { exitMenuItem });
-		fileMenuItem.Name = StringTable.nk(1331107669);
+		fileMenuItem.Name = StringTable.ResolveString(1331107669);
 		fileMenuItem.Size = new Size(37, 20);
-		fileMenuItem.Text = StringTable.nk(1331107705);
-		exitMenuItem.Name = StringTable.nk(1331107693);
+		fileMenuItem.Text = StringTable.ResolveString(1331107705);
+		exitMenuItem.Name = StringTable.ResolveString(1331107693);
 		exitMenuItem.Size = new Size(152, 22);
-		exitMenuItem.Text = StringTable.nk(1331107743);
+		exitMenuItem.Text = StringTable.ResolveString(1331107743);
 		exitMenuItem.Click += exitMenuItem_Click;
 		actionsMenuItem.DropDownItems.AddRange(new ToolStripItem[6] { searchMenuItem, actionsSeparator1, selectAllMenuItem, unselectAllMenuItem, actionsSeparator2, deleteSelectedMenuItem });
-		actionsMenuItem.Name = StringTable.nk(1331107731);
+		actionsMenuItem.Name = StringTable.ResolveString(1331107731);
 		actionsMenuItem.Size = new Size(59, 20);
-		actionsMenuItem.Text = StringTable.nk(1331107762);
-		searchMenuItem.Name = StringTable.nk(1331107745);
+		actionsMenuItem.Text = StringTable.ResolveString(1331107762);
+		searchMenuItem.Name = StringTable.ResolveString(1331107745);
 		searchMenuItem.Size = new Size(244, 22);
-		searchMenuItem.Text = StringTable.nk(1331107790);
+		searchMenuItem.Text = StringTable.ResolveString(1331107790);
 		searchMenuItem.Click += searchMenuItem_Click;
-		actionsSeparator1.Name = StringTable.nk(1331107822);
+		actionsSeparator1.Name = StringTable.ResolveString(1331107822);
 		actionsSeparator1.Size = new Size(241, 6);
-		selectAllMenuItem.Name = StringTable.nk(1331107344);
+		selectAllMenuItem.Name = StringTable.ResolveString(1331107344);
 		selectAllMenuItem.Size = new Size(244, 22);
-		selectAllMenuItem.Text = StringTable.nk(1331107386);
+		selectAllMenuItem.Text = StringTable.ResolveString(1331107386);
 		selectAllMenuItem.Click += selectAllMenuItem_Click;
-		unselectAllMenuItem.Name = StringTable.nk(1331107412);
+		unselectAllMenuItem.Name = StringTable.ResolveString(1331107412);
 		unselectAllMenuItem.Size = new Size(244, 22);
-		unselectAllMenuItem.Text = StringTable.nk(1331107448);
+		unselectAllMenuItem.Text = StringTable.ResolveString(1331107448);
 		unselectAllMenuItem.Click += unselectAllMenuItem_Click;
-		actionsSeparator2.Name = StringTable.nk(1331107476);
+		actionsSeparator2.Name = StringTable.ResolveString(1331107476);
 		actionsSeparator2.Size = new Size(241, 6);
-		deleteSelectedMenuItem.Name = StringTable.nk(1331107518);
+		deleteSelectedMenuItem.Name = StringTable.ResolveString(1331107518);
 		deleteSelectedMenuItem.Size = new Size(244, 22);
-		deleteSelectedMenuItem.Text = StringTable.nk(1331107549);
+		deleteSelectedMenuItem.Text = StringTable.ResolveString(1331107549);
 		deleteSelectedMenuItem.Click += deleteSelectedMenuItem_Click;
 		toolsMenuItem.DropDownItems.AddRange(new ToolStripItem[3] { drivesMenuItem, preferencesMenuItem, optionsMenuItem });
-		toolsMenuItem.Name = StringTable.nk(1331107568);
+		toolsMenuItem.Name = StringTable.ResolveString(1331107568);
 		toolsMenuItem.Size = new Size(61, 20);
-		toolsMenuItem.Text = StringTable.nk(1331106071);
-		drivesMenuItem.Name = StringTable.nk(1331106054);
+		toolsMenuItem.Text = StringTable.ResolveString(1331106071);
+		drivesMenuItem.Name = StringTable.ResolveString(1331106054);
 		drivesMenuItem.Size = new Size(154, 22);
-		drivesMenuItem.Text = StringTable.nk(1331106084);
+		drivesMenuItem.Text = StringTable.ResolveString(1331106084);
 		drivesMenuItem.Click += drivesMenuItem_Click;
-		preferencesMenuItem.Name = StringTable.nk(1331106131);
+		preferencesMenuItem.Name = StringTable.ResolveString(1331106131);
 		preferencesMenuItem.Size = new Size(154, 22);
-		preferencesMenuItem.Text = StringTable.nk(1331106167);
+		preferencesMenuItem.Text = StringTable.ResolveString(1331106167);
 		preferencesMenuItem.Click += preferencesMenuItem_Click;
-		optionsMenuItem.Name = StringTable.nk(1331106147);
+		optionsMenuItem.Name = StringTable.ResolveString(1331106147);
 		optionsMenuItem.Size = new Size(154, 22);
-		optionsMenuItem.Text = StringTable.nk(1331106187);
+		optionsMenuItem.Text = StringTable.ResolveString(1331106187);
 		optionsMenuItem.Click += optionsMenuItem_Click;
 		helpMenuItem.DropDownItems.AddRange(new ToolStripItem[1] { aboutMenuItem });
-		helpMenuItem.Name = StringTable.nk(1331106234);
+		helpMenuItem.Name = StringTable.ResolveString(1331106234);
 		helpMenuItem.Size = new Size(44, 20);
-		helpMenuItem.Text = StringTable.nk(1331106270);
-		aboutMenuItem.Name = StringTable.nk(1331106258);
+		helpMenuItem.Text = StringTable.ResolveString(1331106270);
+		aboutMenuItem.Name = StringTable.ResolveString(1331106258);
 		aboutMenuItem.Size = new Size(152, 22);
-		aboutMenuItem.Text = StringTable.nk(1331106301);
+		aboutMenuItem.Text = StringTable.ResolveString(1331106301);
 		aboutMenuItem.Click += aboutMenuItem_Click;
 		resultContextMenu.Items.AddRange(new ToolStripItem[7] { deleteContextMenuItem, contextSeparator1, checkContextMenuItem, uncheckContextMenuItem, contextSeparator2, openFolderContextMenuItem, openFileContextMenuItem });
-		resultContextMenu.Name = StringTable.nk(1331106290);
+		resultContextMenu.Name = StringTable.ResolveString(1331106290);
 		resultContextMenu.Size = new Size(128, 126);
-		deleteContextMenuItem.Name = StringTable.nk(1331105820);
+		deleteContextMenuItem.Name = StringTable.ResolveString(1331105820);
 		deleteContextMenuItem.Size = new Size(127, 22);
-		deleteContextMenuItem.Text = StringTable.nk(1331105797);
+		deleteContextMenuItem.Text = StringTable.ResolveString(1331105797);
 		deleteContextMenuItem.Click += deleteContextMenuItem_Click;
-		contextSeparator1.Name = StringTable.nk(1331105850);
+		contextSeparator1.Name = StringTable.ResolveString(1331105850);
 		contextSeparator1.Size = new Size(124, 6);
-		checkContextMenuItem.Name = StringTable.nk(1331105885);
+		checkContextMenuItem.Name = StringTable.ResolveString(1331105885);
 		checkContextMenuItem.Size = new Size(127, 22);
-		checkContextMenuItem.Text = StringTable.nk(1331105862);
+		checkContextMenuItem.Text = StringTable.ResolveString(1331105862);
 		checkContextMenuItem.Click += checkContextMenuItem_Click;
-		uncheckContextMenuItem.Name = StringTable.nk(1331105915);
+		uncheckContextMenuItem.Name = StringTable.ResolveString(1331105915);
 		uncheckContextMenuItem.Size = new Size(127, 22);
-		uncheckContextMenuItem.Text = StringTable.nk(1331105950);
+		uncheckContextMenuItem.Text = StringTable.ResolveString(1331105950);
 		uncheckContextMenuItem.Click += uncheckContextMenuItem_Click;
-		contextSeparator2.Name = StringTable.nk(1331105933);
+		contextSeparator2.Name = StringTable.ResolveString(1331105933);
 		contextSeparator2.Size = new Size(124, 6);
-		openFolderContextMenuItem.Name = StringTable.nk(1331105968);
+		openFolderContextMenuItem.Name = StringTable.ResolveString(1331105968);
 		openFolderContextMenuItem.Size = new Size(127, 22);
-		openFolderContextMenuItem.Text = StringTable.nk(1331106015);
+		openFolderContextMenuItem.Text = StringTable.ResolveString(1331106015);
 		openFolderContextMenuItem.Click += openFolderContextMenuItem_Click;
-		openFileContextMenuItem.Name = StringTable.nk(1331106002);
+		openFileContextMenuItem.Name = StringTable.ResolveString(1331106002);
 		openFileContextMenuItem.Size = new Size(127, 22);
-		openFileContextMenuItem.Text = StringTable.nk(1331106039);
+		openFileContextMenuItem.Text = StringTable.ResolveString(1331106039);
 		openFileContextMenuItem.Click += openFileContextMenuItem_Click;
-		searchToolButton.Image = (Image)resources.GetObject(StringTable.nk(1331106016));
+		searchToolButton.Image = (Image)resources.GetObject(StringTable.ResolveString(1331106016));
 		searchToolButton.ImageTransparentColor = Color.Magenta;
-		searchToolButton.Name = StringTable.nk(1331106574);
+		searchToolButton.Name = StringTable.ResolveString(1331106574);
 		searchToolButton.Size = new Size(146, 22);
-		searchToolButton.Text = StringTable.nk(1331107790);
+		searchToolButton.Text = StringTable.ResolveString(1331107790);
 		searchToolButton.Click += searchToolButton_Click;
-		toolSeparator1.Name = StringTable.nk(1331106622);
+		toolSeparator1.Name = StringTable.ResolveString(1331106622);
 		toolSeparator1.Size = new Size(6, 25);
-		selectAllToolButton.Image = (Image)resources.GetObject(StringTable.nk(1331106592));
+		selectAllToolButton.Image = (Image)resources.GetObject(StringTable.ResolveString(1331106592));
 		selectAllToolButton.ImageTransparentColor = Color.Magenta;
-		selectAllToolButton.Name = StringTable.nk(1331106635);
+		selectAllToolButton.Name = StringTable.ResolveString(1331106635);
 		selectAllToolButton.Size = new Size(149, 22);
-		selectAllToolButton.Text = StringTable.nk(1331107386);
+		selectAllToolButton.Text = StringTable.ResolveString(1331107386);
 		selectAllToolButton.Click += selectAllToolButton_Click;
-		unselectAllToolButton.Image = (Image)resources.GetObject(StringTable.nk(1331106672));
+		unselectAllToolButton.Image = (Image)resources.GetObject(StringTable.ResolveString(1331106672));
 		unselectAllToolButton.ImageTransparentColor = Color.Magenta;
-		unselectAllToolButton.Name = StringTable.nk(1331106709);
+		unselectAllToolButton.Name = StringTable.ResolveString(1331106709);
 		unselectAllToolButton.Size = new Size(162, 22);
-		unselectAllToolButton.Text = StringTable.nk(1331106748);
+		unselectAllToolButton.Text = StringTable.ResolveString(1331106748);
 		unselectAllToolButton.Click += unselectAllToolButton_Click;
-		toolSeparator2.Name = StringTable.nk(1331106776);
+		toolSeparator2.Name = StringTable.ResolveString(1331106776);
 		toolSeparator2.Size = new Size(6, 25);
-		deleteSelectedToolButton.Image = (Image)resources.GetObject(StringTable.nk(1331106754));
+		deleteSelectedToolButton.Image = (Image)resources.GetObject(StringTable.ResolveString(1331106754));
 		deleteSelectedToolButton.ImageTransparentColor = Color.Magenta;
-		deleteSelectedToolButton.Name = StringTable.nk(1331106794);
+		deleteSelectedToolButton.Name = StringTable.ResolveString(1331106794);
 		deleteSelectedToolButton.Size = new Size(197, 22);
-		deleteSelectedToolButton.Text = StringTable.nk(1331106324);
+		deleteSelectedToolButton.Text = StringTable.ResolveString(1331106324);
 		deleteSelectedToolButton.Click += deleteSelectedToolButton_Click;
 		toolStrip.Items.AddRange(new ToolStripItem[6] { searchToolButton, toolSeparator1, selectAllToolButton, unselectAllToolButton, toolSeparator2, deleteSelectedToolButton });
 		toolStrip.Location = new System.Drawing.Point(0, 24);
-		toolStrip.Name = StringTable.nk(1331106351);
+		toolStrip.Name = StringTable.ResolveString(1331106351);
 		toolStrip.Size = new Size(806, 25);
 		toolStrip.TabIndex = 0;
-		toolStrip.Text = StringTable.nk(1331106351);
+		toolStrip.Text = StringTable.ResolveString(1331106351);
 		AutoScaleDimensions = new System.Drawing.SizeF(6f, 13f);
 		AutoScaleMode = AutoScaleMode.Font;
 		ClientSize = new Size(806, 466);
@@ -1153,9 +1161,9 @@ public sealed class MainForm : Form
 		Controls.Add(toolStrip);
 		Controls.Add(menuStrip);
 		MainMenuStrip = menuStrip;
-		Name = StringTable.nk(1331106392);
+		Name = StringTable.ResolveString(1331106392);
 		StartPosition = FormStartPosition.CenterScreen;
-		Text = StringTable.nk(1331106382);
+		Text = StringTable.ResolveString(1331106382);
 		Load += MainForm_Load;
 		statusStrip.ResumeLayout(false);
 		statusStrip.PerformLayout();

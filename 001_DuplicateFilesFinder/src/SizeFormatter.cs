@@ -3,11 +3,12 @@ using System;
 public sealed class SizeFormatter
 {
     /// <summary>
-    /// Divides by 1024 three times and prints two decimals, so 1610612736 bytes shows as "1.50 GB".
+    /// Divides by 1024 three times and prints two decimals, so 1610612736 bytes shows as "1.50"; the
+    /// number alone, since callers parse it and add the unit themselves.
     /// </summary>
     public static string FormatGigabytes(long size)
     {
-        return string.Format("{0:F} GB", size / 1024.0 / 1024.0 / 1024.0);
+        return string.Format("{0:F}", size / 1024.0 / 1024.0 / 1024.0);
     }
     public static string FormatMegabytes(long size)
     {

@@ -206,9 +206,17 @@ internal static class StringTable
                 global::System.Reflection.Assembly calling
                     = global::System.Reflection.Assembly.GetCallingAssembly();
     
+                global::System.IO.Stream table
+                    = executing.GetManifestResourceStream("\u2000\u2001\u2006\u2002\u2002\u2000\u2001\u200B\u2001\u2002\u2003");
+
+                // Stand-in for the hidden-string table, which the repository does not hold: without
+                // it a lookup gives back its own number written in decimal.
+                if (table == null)
+                    return id.ToString();
+
                 global::StringTable.reader = new global::System.IO.BinaryReader
                     (
-                    executing.GetManifestResourceStream("\u2000\u2001\u2006\u2002\u2002\u2000\u2001\u200B\u2001\u2002\u2003"));
+                    table);
     
                 // A decoded header of 0 means keys are stored with the records. Any other value is
                 // the length of one key shared by all records.

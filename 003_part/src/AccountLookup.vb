@@ -158,9 +158,9 @@ Public NotInheritable Class AccountLookup
       ' above and convert the String BOM to a Sid
 
       If (AllocateAndInitializeSid(pidentifierAuthority, _
-        totalElements, subAuthority(0), subAuthority(0), _
-        subAuthority(0), subAuthority(0), subAuthority(0), _
-        subAuthority(0), subAuthority(0), subAuthority(0), ptr) = 0) Then
+        totalElements, subAuthority(0), subAuthority(1), _
+        subAuthority(2), subAuthority(3), subAuthority(4), _
+        subAuthority(5), subAuthority(6), subAuthority(7), ptr) = 0) Then
         ' The import does not set SetLastError, so no Win32 code is available for this message.
         Throw New Exception("AllocateAndInitializeSid failed - No Error")
       End If

@@ -8,7 +8,7 @@ Friend Module AppLauncher
   Public Footer As String = "Footer"
 
   <STAThread()> _
-  Private Sub Main()
+  Public Sub Main()
     Dim instanceMutex As Mutex = Nothing
     Dim name As String = ProductInfo.ProductName()
     Try

@@ -11,4 +11,8 @@ Public NotInheritable Class BuildStamp
     strProduct = String.Empty
     intProductVersionLength = 12
   End Sub
+
+  Public Shared Function Version() As String
+    Return strVersion
+  End Function
 End Class

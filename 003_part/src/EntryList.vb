@@ -24,4 +24,20 @@ Public NotInheritable Class EntryList
     Return enum1
   End Function
 
+  Public ReadOnly Property Item(ByVal index As Integer) As NormalizedName
+    Get
+      Return CType(_list(index), NormalizedName)
+    End Get
+  End Property
+
+  Public Sub Add(ByVal name As NormalizedName)
+    _list.Add(name)
+  End Sub
+
+  Public ReadOnly Property Count() As Integer
+    Get
+      Return _list.Count
+    End Get
+  End Property
+
 End Class

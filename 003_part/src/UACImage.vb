@@ -11,4 +11,12 @@ Partial Public NotInheritable Class UACImage
   Private _index As Integer
   Private _item As ListViewItem
 
+  ''' <summary>
+  ''' A blank placeholder image of the panel's size.
+  ''' </summary>
+  Private Sub InitializeImage()
+    Me.Size = New System.Drawing.Size(_width, _width)
+    Me.BackgroundImage = New System.Drawing.Bitmap(_width, _width)
+  End Sub
+
 End Class

@@ -7,7 +7,7 @@ Public NotInheritable Class ShortcutManager
     'Temp Counter
     Private fileCount As Short
     'Temp Paths
-    Private foundFiles() As String
+    Private foundFiles() As String = New String() {}
     'Start menu files
     Private programfiles() As String
     'Runtime path

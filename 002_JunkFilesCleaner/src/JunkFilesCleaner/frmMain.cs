@@ -301,7 +301,7 @@ namespace JunkFilesCleaner
             if (Config.Instance.JunkSelectedDrives.Count == 0)
             {
                 //choose system drive
-                Char SystemDrive = Environment.SystemDirectory.ToLower()[0];
+                Char SystemDrive = (Environment.SystemDirectory + Path.DirectorySeparatorChar).ToLower()[0];
                 foreach (ListViewItem lv in this.livDrive.Items)
                 {
                     if (lv.Text.ToLower()[0] == SystemDrive)

@@ -1,0 +1,21 @@
+using System;
+
+/// <summary>
+/// One entry of the drive selection (AppContext.Drives): a drive or folder that a scan walks.
+/// SelectedDrives reads it as path, ScanForm as Path.
+/// </summary>
+[Serializable()]
+public sealed class ExcludedPath
+{
+  public string path;
+
+  public ExcludedPath(string _path)
+  {
+    this.path = _path;
+  }
+
+  public string Path
+  {
+    get { return this.path; }
+  }
+}

@@ -1,0 +1,52 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace CSharpTests
+{
+    /// <summary>
+    /// Answers the message boxes that a job shows, in order (then OK), keeping their texts, and
+    /// hands every other modal window to Other (left alone when it is null).
+    /// </summary>
+    internal sealed class Dialogs : IDisposable
+    {
+        private readonly Queue<DialogResult> answers;
+        private readonly Timer timer = new Timer { Interval = 50 };
+        private readonly HashSet<Form> seen = new HashSet<Form>();
+        public readonly List<string> Texts = new List<string>();
+        public Action<Form> Other;
+
+        public Dialogs(params DialogResult[] answers)
+        {
+            this.answers = new Queue<DialogResult>(answers);
+            this.timer.Tick += this.Tick;
+            this.timer.Start();
+        }
+
+        private void Tick(object sender, EventArgs e)
+        {
+            foreach (Form form in Application.OpenForms.Cast<Form>().ToList())
+            {
+                if (!form.Modal || !form.Visible || !this.seen.Add(form))
+                {
+                    continue;
+                }
+                if (form.GetType().Name == "MessageBoxForm")
+                {
+                    this.Texts.Add(Reflect.Get<string>(form, "msgbox_text"));
+                    form.DialogResult = this.answers.Count > 0 ? this.answers.Dequeue() : DialogResult.OK;
+                }
+                else if (this.Other != null)
+                {
+                    this.Other(form);
+                }
+            }
+        }
+
+        public void Dispose()
+        {
+            this.timer.Dispose();
+        }
+    }
+}

@@ -1,0 +1,30 @@
+using System;
+using System.IO;
+using JunkFilesCleaner;
+
+namespace CSharpTests.JunkFilesCleaner
+{
+    internal static class Fresh
+    {
+        /// <summary>
+        /// Moves to a new current folder, where the settings file lives, and starts the settings
+        /// again as the program's start does: the defaults, as no file is there yet.
+        /// </summary>
+        public static string Settings()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "jfc-" + Path.GetRandomFileName());
+            Directory.CreateDirectory(dir);
+            Environment.CurrentDirectory = dir;
+            Restart();
+            return dir;
+        }
+
+        /// <summary>
+        /// Reads the settings again, as the next start of the program does.
+        /// </summary>
+        public static void Restart()
+        {
+            typeof(Config).TypeInitializer.Invoke(null, null);
+        }
+    }
+}

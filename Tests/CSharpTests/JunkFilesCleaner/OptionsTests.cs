@@ -1,0 +1,84 @@
+using System;
+using System.Windows.Forms;
+using JunkFilesCleaner;
+using Xunit;
+
+namespace CSharpTests.JunkFilesCleaner
+{
+    public class OptionsTests
+    {
+        private static string AddMask(frmJunkFilesMasks form, string mask)
+        {
+            using (Dialogs dialogs = new Dialogs())
+            {
+                dialogs.Other = dialog =>
+                {
+                    Reflect.Get<TextBox>(dialog, "tbMask").Text = mask;
+                    dialog.DialogResult = DialogResult.OK;
+                };
+                Reflect.Call(form, "btnAdd_Click", null, EventArgs.Empty);
+                return dialogs.Texts.Count == 0 ? null : dialogs.Texts[0];
+            }
+        }
+
+        [Fact]
+        public void CustomMasksTakeANewMaskAndRefuseAnEmptyOneStarDotStarAndAKnownOne()
+        {
+            Fresh.Settings();
+            using (frmJunkFilesMasks form = new frmJunkFilesMasks())
+            {
+                form.Show();
+                Assert.Equal("You must specified file mask.", AddMask(form, " "));
+                Assert.Equal("The file maks is invalid.", AddMask(form, "*.*"));
+                Assert.Equal("This file maks exists.", AddMask(form, "*.tmp"));
+                Assert.Null(AddMask(form, "*.junk"));
+                Reflect.Call(form, "btnSave_Click", null, EventArgs.Empty);
+            }
+            Fresh.Restart();
+            Assert.True(Config.Instance.JunkFileTypes.Find("*.junk").Enable);
+        }
+
+        [Fact]
+        public void SkipListSavesItsFoldersAndFiles()
+        {
+            Fresh.Settings();
+            using (frmSkipList form = new frmSkipList())
+            {
+                Reflect.Call(form, "InsertSkipFolder", new JunkSkipFolder("/srv/keep"));
+                Reflect.Call(form, "InsertSkipFile", new JunkSkipFile("/srv/keep.tmp"));
+                Reflect.Call(form, "btnSave_Click", null, EventArgs.Empty);
+            }
+            Fresh.Restart();
+            Assert.True(Config.Instance.JunkSkipFolders.Contains("/srv/keep/sub"));
+            Assert.True(Config.Instance.JunkSkipFiles.Contains("/SRV/KEEP.TMP"));
+        }
+
+        [Fact]
+        public void RemovalOptionsKeepTheModeAndRefuseAFolderThatCannotBeMade()
+        {
+            string dir = Fresh.Settings();
+            using (frmRemoval form = new frmRemoval())
+            {
+                Reflect.Get<RadioButton>(form, "radMoveFolder").Checked = true;
+                Reflect.Get<TextBox>(form, "txtMoveFolder").Text = "/proc/cannot-be-made";
+                using (Dialogs dialogs = new Dialogs())
+                {
+                    Reflect.Call(form, "btnSave_Click", null, EventArgs.Empty);
+                    Assert.Equal(new[] { "Specified folder is invalid!" }, dialogs.Texts);
+                }
+                Assert.Equal(JunkDeleteType.Delete, Config.Instance.JunkDeleteType);
+                Reflect.Get<TextBox>(form, "txtMoveFolder").Text = dir + "/moved";
+                Reflect.Call(form, "btnSave_Click", null, EventArgs.Empty);
+            }
+            Fresh.Restart();
+            Assert.Equal(JunkDeleteType.MoveToFolder, Config.Instance.JunkDeleteType);
+            Assert.Equal(dir + "/moved", Config.Instance.JunkDeleteTypeMovePath);
+            using (frmRemoval form = new frmRemoval())
+            {
+                Reflect.Get<RadioButton>(form, "radMoveRB").Checked = true;
+                Reflect.Call(form, "btnSave_Click", null, EventArgs.Empty);
+            }
+            Assert.Equal(JunkDeleteType.RecycleBin, Config.Instance.JunkDeleteType);
+        }
+    }
+}
