@@ -140,8 +140,7 @@ namespace JunkFilesCleaner
                 var dataGridViewImageCell = new DataGridViewImageCell
                 {
                     ImageLayout = DataGridViewImageCellLayout.Zoom,
-                    Value = icon,
-                    ValueIsIcon = true
+                    Value = icon == null ? null : icon.ToBitmap()
                 };
                 dataGridViewRow.Cells.Add(dataGridViewImageCell);
 

@@ -20,6 +20,16 @@ namespace CSharpTests.JunkFilesCleaner
         }
 
         /// <summary>
+        /// Points the stand-ins' log and Recycle Bin (stubs/) into the given folder; gives the log.
+        /// </summary>
+        public static string StubLog(string dir)
+        {
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", dir);
+            Environment.SetEnvironmentVariable("STUBS_LOG", Path.Combine(dir, "stubs.log"));
+            return Path.Combine(dir, "stubs.log");
+        }
+
+        /// <summary>
         /// Reads the settings again, as the next start of the program does.
         /// </summary>
         public static void Restart()
