@@ -237,7 +237,7 @@ public sealed class ScanForm : Form
   {
     foreach (ExcludedPath drive in AppContext.Instance.Drives)
     {
-      ScanFolder(drive.Path, drive.Path);
+      ScanFolder(drive.path, drive.path);
     }
   }
 

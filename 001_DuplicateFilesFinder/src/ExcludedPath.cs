@@ -2,7 +2,6 @@ using System;
 
 /// <summary>
 /// One entry of the drive selection (AppContext.Drives): a drive or folder that a scan walks.
-/// SelectedDrives reads it as path, ScanForm as Path.
 /// </summary>
 [Serializable()]
 public sealed class ExcludedPath
@@ -12,10 +11,5 @@ public sealed class ExcludedPath
   public ExcludedPath(string _path)
   {
     this.path = _path;
-  }
-
-  public string Path
-  {
-    get { return this.path; }
   }
 }
