@@ -14,6 +14,7 @@ namespace CSharpTests
         private readonly Queue<DialogResult> answers;
         private readonly Timer timer = new Timer { Interval = 50 };
         private readonly HashSet<Form> seen = new HashSet<Form>();
+        private readonly DateTime deadline = DateTime.Now.AddMinutes(1);
         public readonly List<string> Texts = new List<string>();
         public Action<Form> Other;
 
@@ -28,6 +29,11 @@ namespace CSharpTests
         {
             foreach (Form form in Application.OpenForms.Cast<Form>().ToList())
             {
+                // A window still open after a minute is closed: a job that never ends fails its test, not the run.
+                if (form.Modal && DateTime.Now > this.deadline)
+                {
+                    form.Close();
+                }
                 if (!form.Modal || !form.Visible || !this.seen.Add(form))
                 {
                     continue;

@@ -120,16 +120,23 @@ namespace JunkFilesCleaner
                         this.OnJunkEntry(new JunkEntryEventArgs(true, file, FileDirInfo.GetFileSize(file), type, false));
                     }
                 }
-                catch (IOException)
+                catch
                 {
                 }
             }
 
             foreach (string sub in dirs)
             {
-                if ((File.GetAttributes(sub) & FileAttributes.ReparsePoint) == 0 && !this.otherDrives.Contains(sub + Path.DirectorySeparatorChar))
+                try
                 {
-                    hasContent |= this.ScanFolder(sub);
+                    if ((File.GetAttributes(sub) & FileAttributes.ReparsePoint) == 0 && !this.otherDrives.Contains(sub + Path.DirectorySeparatorChar))
+                    {
+                        hasContent |= this.ScanFolder(sub);
+                    }
+                }
+                catch
+                {
+                    hasContent = true;
                 }
             }
 

@@ -98,6 +98,11 @@ namespace JunkFilesCleaner
         /// </summary>
         private void Scanner_Tip(object sender, TipEventArgs e)
         {
+            if (InvokeRequired)
+            {
+                Invoke(new EventHandler<TipEventArgs>(Scanner_Tip), sender, e);
+                return;
+            }
             tbTip.Text = e.Path;
             lblJunkCounts.Text = junkfiles.ToString();
         }
@@ -199,6 +204,11 @@ namespace JunkFilesCleaner
         /// </summary>
         private void SetScanState(bool start, bool stop, bool completed)
         {
+            if (InvokeRequired)
+            {
+                Invoke(new Action<bool, bool, bool>(SetScanState), start, stop, completed);
+                return;
+            }
             // Flags are checked in order start, then stop, then completed. Only completion closes
             // the form; the caller closes it after a stop.
             if (start)

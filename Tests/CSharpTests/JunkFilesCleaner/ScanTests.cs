@@ -35,6 +35,8 @@ namespace CSharpTests.JunkFilesCleaner
                 drive.Checked = false;
             }
             drives.Items.Add(new ListViewItem(dir) { Checked = true });
+            // As on Windows: a window touched from the scan thread throws, so the scan must reach it through Invoke.
+            Control.CheckForIllegalCrossThreadCalls = true;
             using (new Dialogs())
             {
                 Reflect.Call(form, "StartScan");
@@ -93,6 +95,9 @@ namespace CSharpTests.JunkFilesCleaner
             };
             List<string> found = new List<string>();
             JunkDirsAndFilesScanner scanner = new JunkDirsAndFilesScanner();
+            // A folder that vanishes while the walk runs (as under /proc) is passed over.
+            DirectoryInfo vanishing = Directory.CreateDirectory(Path.Combine(dir, "vanishing"));
+            scanner.JunkEntry += (sender, e) => { if (Directory.Exists(vanishing.FullName)) vanishing.Delete(); };
             scanner.JunkEntry += (sender, e) => found.Add(e.FileOrDirectoryName.Substring(dir.Length + 1) + ": " + e.FileType);
             scanner.StartScanFileOrFolder(dir);
             Assert.Equal(new[] { "broken.msi: Invalid msi file", "gone.lnk: Invalid shortcut", "useless/zero: Empty file", "useless: Invalid folder" }, found.OrderBy(text => text));
