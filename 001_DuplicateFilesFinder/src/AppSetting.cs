@@ -149,11 +149,14 @@ public sealed class ScanForm : Form
   {
     SearchFiles();
 
-    label1.Text = StringTable.ResolveString(1331103432);
-    UpdateLabelMessage();
+    this.Invoke(new MethodInvoker(delegate
+    {
+      label1.Text = StringTable.ResolveString(1331103432);
+      UpdateLabelMessage();
+    }));
     SaveCollectedData();
 
-    this.Close();
+    this.Invoke(new MethodInvoker(this.Close));
   }
 
   private void btnClose_Click(object sender, EventArgs e)
@@ -309,11 +312,11 @@ public sealed class ScanForm : Form
 
               // Directory is the drive root passed from SearchFiles, so the label shows the drive
               // rather than the current folder.
-              label2.Text = StringTable.ResolveString(1331103460) + Directory + StringTable.ResolveString(1331101972)
-                             + collectedFilesCount + " Items";
-
-              Application.DoEvents();
-              Application.DoEvents();
+              this.Invoke(new MethodInvoker(delegate
+              {
+                label2.Text = StringTable.ResolveString(1331103460) + Directory + StringTable.ResolveString(1331101972)
+                               + collectedFilesCount + " Items";
+              }));
             }
             catch
             {
@@ -325,8 +328,6 @@ public sealed class ScanForm : Form
         {
 
         }
-
-        Application.DoEvents();
       }
     }
     catch { }
@@ -356,8 +357,6 @@ public sealed class ScanForm : Form
           }
         }
         catch { }
-        Application.DoEvents();
-        Application.DoEvents();
       }
     }
     catch
@@ -367,6 +366,11 @@ public sealed class ScanForm : Form
 
   void UpdateLabelMessage()
   {
+    if (this.InvokeRequired)
+    {
+      this.Invoke(new MethodInvoker(UpdateLabelMessage));
+      return;
+    }
     label2.Text = collectedDupFilesCount + StringTable.ResolveString(1331102005);
   }
 
@@ -386,9 +390,12 @@ public sealed class ScanForm : Form
 
     int totalCount = _UserFilesCollection.GetFilesCount();
 
-    progressBar1.Maximum = totalCount;
+    this.Invoke(new MethodInvoker(delegate
+    {
+      progressBar1.Maximum = totalCount;
 
-    progressBar1.Visible = true;
+      progressBar1.Visible = true;
+    }));
     int start_counter = 0;
     int end_counter = 0;
     bool found_equal_key = false;
@@ -405,8 +412,7 @@ public sealed class ScanForm : Form
       {
         // end_counter stays below totalCount, which is the bar's Maximum, so this assignment stays
         // in range.
-        progressBar1.Value = end_counter;
-        Application.DoEvents();
+        this.Invoke(new MethodInvoker(delegate { progressBar1.Value = end_counter; }));
 
         DuplicateFileEntry start = _UserFilesCollection.GetFile(start_counter);
         DuplicateFileEntry end = _UserFilesCollection.GetFile(end_counter);
@@ -445,8 +451,6 @@ public sealed class ScanForm : Form
           found_equal_key = false;
           start_counter = end_counter;
         }
-
-        Application.DoEvents();
       }
       catch
       {
@@ -460,6 +464,11 @@ public sealed class ScanForm : Form
 
   private void OnFinishedSaveCollectedData()
   {
+    if (this.InvokeRequired)
+    {
+      this.Invoke(new MethodInvoker(OnFinishedSaveCollectedData));
+      return;
+    }
     string StringDataValue = string.Empty;
 
     // When nothing was listed, a separate message is shown instead of a count of zero.
