@@ -4,8 +4,8 @@ using Snippets.System.IO;
 using Snippets.System.Windows.Forms.Interops;
 using ProgressStage = Snippets.System.Windows.Forms.ProgressDialog.StandardProgressAnimations;
 
-namespace Snippets.System.Windows.Forms;
-
+namespace Snippets.System.Windows.Forms
+{
 public sealed partial class ProgressDialog : IDisposable
 {
     [DllImport("kernel32", CharSet = CharSet.Ansi, ExactSpelling = true, SetLastError = true)]
@@ -72,7 +72,7 @@ public sealed partial class ProgressDialog : IDisposable
 
     /// <summary>
     /// Start and StartWithAnimation only set the title, first line and animation; nothing is shown
-    /// until ShowProgress.
+    /// until Show.
     /// </summary>
     public void Start(string title, string line1)
     {
@@ -253,4 +253,5 @@ public sealed partial class ProgressDialog : IDisposable
         this.autoEstimate = value;
         return;
     }
+}
 }

@@ -10,14 +10,14 @@ Partial Public NotInheritable Class AboutBox
   ''' Fills the dialog from the executable's version info.
   ''' </summary>
   Private Sub InitializeApp()
-    Me.Text = "About " + ProductInfo.ProductName()
-    Me.LabelProduct.Text = ProductInfo.ProductName()
-    Me.LabelCompany.Text = ProductInfo.CompanyName()
+    Me.Text = "About " + AppInfo.GetProductName()
+    Me.LabelProduct.Text = AppInfo.GetProductName()
+    Me.LabelCompany.Text = AppInfo.GetCompanyName()
     Me.LabelVersionNumber.Text = BuildStamp.Version()
     Me.LabelDateDate.Text = IO.File.GetLastWriteTime(Application.ExecutablePath).ToShortDateString()
     Me.TextBoxBuild.Text = FileVersionInfo.GetVersionInfo(Application.ExecutablePath).FileVersion
-    Me.LabelCopyright.Text = "Copyright (C) " + ProductInfo.CompanyName()
-    Me.RichTextBoxCopyright.Text = ProductInfo.ProductName() + " " + BuildStamp.Version()
+    Me.LabelCopyright.Text = "Copyright (C) " + AppInfo.GetCompanyName()
+    Me.RichTextBoxCopyright.Text = AppInfo.GetProductName() + " " + BuildStamp.Version()
   End Sub
 
 End Class

@@ -5,8 +5,9 @@ Namespace clsShortcut
 
     ''' <summary>
     ''' Reads a shortcut (.lnk) file: its working folder, target path and icon file. It reads the
-    ''' shell-link file itself (002's ShellShortcut in App.cs is the C# twin that asks the shell's COM
-    ''' object). A path that is empty or missing gives empty strings.
+    ''' shell-link file itself (002's ShellShortcut, in 002_JunkFilesCleaner/src/ShellShortcut.cs, is
+    ''' the C# twin that asks the shell's COM object). A path that is empty or missing gives empty
+    ''' strings.
     ''' </summary>
     Public NotInheritable Class ShellShortcut
         Public ReadOnly WorkingDirectory As String = String.Empty

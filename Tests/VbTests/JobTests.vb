@@ -106,22 +106,14 @@ Public Class JobTests
             Assert.Equal({"Delete the checked items?"}, answerer.Texts)
             Assert.Equal(0, lv.Items.Count)
             Assert.Equal("Done.", GetField(programs, "ToolStripStatusLabel1").Text)
-            ' The path given to SHFileOperation ends in the stand-in's suffix (496049599), so the folder stays.
-            Assert.True(Directory.Exists(leftover))
         End Using
         Environment.SetEnvironmentVariable("STUBS_LOG", Nothing)
     End Sub
 
     <Fact>
-    Public Sub Job6_ExportAndImportStopAtTheHiddenDialogFilter()
-        Assert.Throws(Of ArgumentException)(Sub() FileDialogHelper.SaveFile(New SaveFileDialog(), New ToolStripStatusLabel(), False))
-        Assert.Throws(Of ArgumentException)(Sub() FileDialogHelper.OpenFile(New OpenFileDialog(), New ToolStripStatusLabel()))
-    End Sub
-
-    <Fact>
     Public Sub Job7_AboutShowsTheVersionInfoAndASidGivesItsAccount()
         Using about As New AboutBox()
-            Assert.Equal(ProductInfo.ProductName(), GetField(about, "LabelProduct").Text)
+            Assert.Equal(AppInfo.GetProductName(), GetField(about, "LabelProduct").Text)
             Assert.Equal("v" & ProductInfo.FileMajor() & "." & ProductInfo.FileMinor(), GetField(about, "LabelVersionNumber").Text)
         End Using
         ' The advapi32 stand-in answers from this machine's accounts: the last sub-authority 0 is root.

@@ -49,7 +49,7 @@ namespace JunkFilesCleaner
         // Find
         public bool Contains(string mask)
         {
-            // Exact, case-sensitive match on Name, unlike the other lists. Duplicates are allowed,
+            // Exact, case-sensitive match on Mask, unlike the other lists. Duplicates are allowed,
             // so the first match decides.
             foreach (JunkFileType skip in this.list)
                 if (skip.Mask == mask)

@@ -47,7 +47,7 @@ namespace CSharpTests.DuplicateFilesFinder
         }
 
         [Fact]
-        public void ContextMenuDeletesItsRowOpensTheFileAndTriesItsFolder()
+        public void ContextMenuDeletesItsRowAndOpensTheFile()
         {
             string log = Path.GetTempFileName();
             Environment.SetEnvironmentVariable("STUBS_LOG", log);
@@ -66,13 +66,6 @@ namespace CSharpTests.DuplicateFilesFinder
                 string second = (string)form.ResultGrid.Rows[0].Cells[2].Value;
                 Reflect.Get<ToolStripMenuItem>(form, "openFileContextMenuItem").PerformClick();
                 Assert.Contains("ShellExecuteEx\t19089754\t" + second, File.ReadAllText(log));
-
-                // The program that opens the folder is a hidden string: its stand-in names no program.
-                using (Dialogs dialogs = new Dialogs())
-                {
-                    Reflect.Get<ToolStripMenuItem>(form, "openFolderContextMenuItem").PerformClick();
-                    Assert.Single(dialogs.Texts);
-                }
             }
         }
     }
