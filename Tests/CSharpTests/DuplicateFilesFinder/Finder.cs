@@ -54,7 +54,7 @@ namespace CSharpTests.DuplicateFilesFinder
                 drive.Checked = false;
             }
             drives.Items.Add(new ListViewItem(dir) { Checked = true });
-            // As on Windows: a window touched from the scan thread throws, so the scan must reach it through Invoke.
+            // A window touched from the scan thread then throws: the scan must reach it through Invoke.
             Control.CheckForIllegalCrossThreadCalls = true;
             using (new Dialogs())
             {
