@@ -50,6 +50,26 @@ namespace CSharpTests
             }
         }
 
+        /// <summary>
+        /// Checks the folder alone in the window's drive list, as if it were a drive, and scans it
+        /// through the window's own method, answering its message boxes.
+        /// </summary>
+        public static void ScanOnly(Form form, string driveList, string startScan, string dir)
+        {
+            ListView drives = Reflect.Get<ListView>(form, driveList);
+            foreach (ListViewItem drive in drives.Items)
+            {
+                drive.Checked = false;
+            }
+            drives.Items.Add(new ListViewItem(dir) { Checked = true });
+            // A window touched from the scan thread then throws: the scan must reach it through Invoke.
+            Control.CheckForIllegalCrossThreadCalls = true;
+            using (new Dialogs())
+            {
+                Reflect.Call(form, startScan);
+            }
+        }
+
         public void Dispose()
         {
             this.timer.Dispose();

@@ -48,18 +48,7 @@ namespace CSharpTests.DuplicateFilesFinder
                 form = new MainForm();
                 form.Show();
             }
-            ListView drives = Reflect.Get<ListView>(form, "driveListView");
-            foreach (ListViewItem drive in drives.Items)
-            {
-                drive.Checked = false;
-            }
-            drives.Items.Add(new ListViewItem(dir) { Checked = true });
-            // A window touched from the scan thread then throws: the scan must reach it through Invoke.
-            Control.CheckForIllegalCrossThreadCalls = true;
-            using (new Dialogs())
-            {
-                Reflect.Call(form, "StartSearch");
-            }
+            Dialogs.ScanOnly(form, "driveListView", "StartSearch", dir);
             return form;
         }
 

@@ -29,18 +29,7 @@ namespace CSharpTests.JunkFilesCleaner
 
         internal static List<string> Scan(frmMain form, string dir)
         {
-            ListView drives = Reflect.Get<ListView>(form, "livDrive");
-            foreach (ListViewItem drive in drives.Items)
-            {
-                drive.Checked = false;
-            }
-            drives.Items.Add(new ListViewItem(dir) { Checked = true });
-            // A window touched from the scan thread then throws: the scan must reach it through Invoke.
-            Control.CheckForIllegalCrossThreadCalls = true;
-            using (new Dialogs())
-            {
-                Reflect.Call(form, "StartScan");
-            }
+            Dialogs.ScanOnly(form, "livDrive", "StartScan", dir);
             return form.dgvScanFile.Rows.Cast<DataGridViewRow>().Select(row => (string)row.Cells[2].Value).ToList();
         }
 
