@@ -39,11 +39,11 @@ public sealed partial class ShellIcons
         public int Attributes;
 
         // Token: 0x040000E0 RID: 224
-        [MarshalAs(UnmanagedType.LPStr)]
+        [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 260)]
         public string DisplayName;
 
         // Token: 0x040000E1 RID: 225
-        [MarshalAs(UnmanagedType.LPStr)]
+        [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 80)]
         public string TypeName;
     }
 }
