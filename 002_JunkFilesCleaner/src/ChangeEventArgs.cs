@@ -1,22 +1,23 @@
 using System;
 
 /// <summary>
-/// Reports one path's outcome: success, message, category and whether the run was cancelled.
+/// Reports one found item: whether it takes its own shell icon, its path, size and modified time,
+/// and whether it is shown with the deleted image.
 /// </summary>
 public sealed class ChangeEventArgs : EventArgs
 {
-    public bool Succeeded;
-    public string Path;
-    public string Message;
-    public string Category;
-    public bool Cancelled;
+    public bool C_Add_Icon;
+    public string C_FilePath;
+    public string C_Size;
+    public string C_ModifyTime;
+    public bool C_Delete;
 
-    public ChangeEventArgs(bool succeeded, string path, string message, string category, bool cancelled)
+    public ChangeEventArgs(bool addIcon, string filePath, string size, string modifyTime, bool delete)
     {
-        this.Succeeded = succeeded;
-        this.Path = path;
-        this.Message = message;
-        this.Category = category;
-        this.Cancelled = cancelled;
+        this.C_Add_Icon = addIcon;
+        this.C_FilePath = filePath;
+        this.C_Size = size;
+        this.C_ModifyTime = modifyTime;
+        this.C_Delete = delete;
     }
 }

@@ -1,14 +1,14 @@
 using System;
 
 /// <summary>
-/// Event data carrying a single message string, set once at construction.
+/// Event data carrying a single path string, set once at construction.
 /// </summary>
 public sealed class PathFoundEventArgs : EventArgs
 {
-    public string Message;
+    public string Path;
 
-    public PathFoundEventArgs(string message)
+    public PathFoundEventArgs(string path)
     {
-        this.Message = message;
+        this.Path = path;
     }
 }
