@@ -116,6 +116,11 @@ public sealed class CleanerForm : Form
     }
     private void OnPathFound(object sender, PathFoundEventArgs found)
     {
+        if (InvokeRequired)
+        {
+            Invoke(new EventHandler<PathFoundEventArgs>(OnPathFound), sender, found);
+            return;
+        }
         pathTextBox.Text = found.Path;
         // Shows the count of rows added so far, not counting the path reported here.
         countLabel.Text = foundCount.ToString();
@@ -199,6 +204,11 @@ public sealed class CleanerForm : Form
     }
     private void UpdateStatus(bool starting, bool stopped, bool finished)
     {
+        if (InvokeRequired)
+        {
+            Invoke(new Action<bool, bool, bool>(UpdateStatus), starting, stopped, finished);
+            return;
+        }
         if (starting)
         {
             mainView.FileGrid.Rows.Clear();
