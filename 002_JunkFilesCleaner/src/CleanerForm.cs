@@ -256,11 +256,11 @@ public sealed class CleanerForm : Form
                     // enabled rules. The other kinds copy the checked state either way.
                     if (node.Checked)
                     {
-                        foreach (FileTypeRule rule in CleanerSettings.Current.FileTypes)
+                        foreach (JunkFilesCleaner.JunkFileType rule in CleanerSettings.Current.FileTypes)
                         {
-                            if(rule.Enabled)
+                            if(rule.Enable)
                             {
-                                CleanupSettings.AppState.C_Masks.Add(rule.Name.ToLower());
+                                CleanupSettings.AppState.C_Masks.Add(rule.Mask.ToLower());
                             }
                         }
                     }
