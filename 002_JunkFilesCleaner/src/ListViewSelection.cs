@@ -9,7 +9,7 @@ public sealed class ListViewSelection
         if (listView.SelectedItems.Count > 0)
         {
             // Captured before removing, because removed items no longer report an index.
-            short index = (short)listView.SelectedItems[0].Index;
+            int index = listView.SelectedItems[0].Index;
             foreach (ListViewItem item in listView.SelectedItems)
             {
                 item.Remove();
