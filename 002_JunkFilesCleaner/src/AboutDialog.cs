@@ -151,6 +151,9 @@ public sealed class AboutDialog : Form
                 this.moveRadioButton.Enabled = true;
                 break;
         }
+        // The delete button starts checked, so a saved delete mode raises no change event; the
+        // folder controls are set here for every mode.
+        this.ModeRadioButton_CheckedChanged(this, EventArgs.Empty);
         // Any mode other than a move with a saved folder leaves this empty, so a folder under the
         // startup path is offered as the move target.
         if (this.folderTextBox.Text.Length == 0)

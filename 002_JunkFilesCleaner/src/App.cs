@@ -201,6 +201,10 @@ using JunkFilesCleaner;
 				}
 				catch
 				{
+					// An unreadable file leaves the fresh settings, which get the defaults.
+					Current.AddDefaultFileTypes();
+					Current.AddDefaultSkipFolders();
+					Current.AddDefaultDrives();
 				}
 			}
 			else

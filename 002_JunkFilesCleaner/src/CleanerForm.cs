@@ -236,9 +236,9 @@ public sealed class CleanerForm : Form
     }
     private void ApplySearchOptions()
     {
-        // Only the plain masks are reset. Skip folders are appended to the special masks on every
-        // run, so a repeated run adds them again.
+        // The plain and special masks are reset, so a repeated run does not add them again.
         CleanupSettings.AppState.C_Masks.Clear();
+        CleanupSettings.AppState.C_SpecialMasks.Clear();
         // Skip folders and masks are lowercased, so later comparisons against them are expected to
         // use lowercase too.
         foreach (SerializableText folder in CleanerSettings.Current.SkipFolders)

@@ -76,9 +76,9 @@ public sealed class FileSystemHelper
 	public static bool IsIgnoredFileName(string path)
 	{
 		string fileNameWithoutExtension = System.IO.Path.GetFileNameWithoutExtension(path);
-		// Compares the name without its extension, so "Desktop" matches desktop.ini and "Thumbs"
-		// matches Thumbs.db. The test is case-sensitive.
-		bool num = fileNameWithoutExtension == "Desktop" | fileNameWithoutExtension == "desktop.ini" | fileNameWithoutExtension == "Thumbs" | fileNameWithoutExtension == "ehthumbs" | fileNameWithoutExtension == "_Zone.Identifier";
+		// Compares the name without its extension, so "Desktop" and "desktop" match Desktop.ini and
+		// desktop.ini, and "Thumbs" matches Thumbs.db. The test is case-sensitive.
+		bool num = fileNameWithoutExtension == "Desktop" | fileNameWithoutExtension == "desktop" | fileNameWithoutExtension == "Thumbs" | fileNameWithoutExtension == "ehthumbs" | fileNameWithoutExtension == "_Zone.Identifier";
 		return num;
 	}
 

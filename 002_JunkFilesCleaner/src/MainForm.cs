@@ -113,16 +113,18 @@ public sealed class MainForm : Form
 	{
 		if (this.openFileDialog.ShowDialog(this) == DialogResult.OK)
 		{
-			// Multiselect is on, but only FileName, the first selection, is read here.
-			string fileName = this.openFileDialog.FileName;
-			if (CleanerSettings.Current.SkipFiles.Contains(fileName))
+			// Multiselect is on, so every selected file is checked and added.
+			foreach (string fileName in this.openFileDialog.FileNames)
 			{
-				System.Windows.Forms.MessageBox.Show(this, "{ฆ)צ๛G๒<तोภPl=EอO\u0003G:s\u000Bฏthaพe\u001A\u001F\u0001ๅฆ Mty๏\u0010฼&ฯื]\u007Fฺ\u001Eอ้\f>ษz8/ฬxn075nAฏ", "mbHก๔#", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
-			}
-			else
-			{
-				SerializedText file = new SerializedText(fileName);
-				this.AddFileRow(file);
+				if (CleanerSettings.Current.SkipFiles.Contains(fileName))
+				{
+					System.Windows.Forms.MessageBox.Show(this, "{ฆ)צ๛G๒<तोภPl=EอO\u0003G:s\u000Bฏthaพe\u001A\u001F\u0001ๅฆ Mty๏\u0010฼&ฯื]\u007Fฺ\u001Eอ้\f>ษz8/ฬxn075nAฏ", "mbHก๔#", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
+				}
+				else
+				{
+					SerializedText file = new SerializedText(fileName);
+					this.AddFileRow(file);
+				}
 			}
 		}
 	}

@@ -240,6 +240,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         // the check marks set below come from that same selection.
         loadingDiscs = true;
         pnlTargetSelector.Items.Clear();
+        IconList.Images.Clear();
         pnlTargetSelector.BeginUpdate();
         foreach (System.IO.DriveInfo hDrive in System.IO.DriveInfo.GetDrives())
         {
@@ -262,7 +263,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
                 // The free fraction is computed from the formatted gigabyte strings. For example,
                 // 50 free of 200 total gives 0.25.
                 double pn = hd_free / hd_total;
-                arr[4] = DiskInfo.FormatGigabytes(hDrive.TotalSize) + " " + Strings_.CommonJFC("File.Unit.Bytes");
+                arr[4] = DiskInfo.FormatGigabytes(hDrive.TotalSize) + " G" + Strings_.CommonJFC("File.Unit.Bytes");
                 // The % format specifier multiplies by 100, so 0.25 shows as "25%" and 0.123 as
                 // "12.3%". Because of the optional "#" digits, a fraction of zero shows just "%".
                 arr[5] = DiskInfo.FormatGigabytes(hDrive.TotalFreeSpace) + " G" + Strings_.CommonJFC("File.Unit.Bytes") + string.Format(", {0:###.#%}", pn);
@@ -401,13 +402,13 @@ public sealed class MainForm2 : System.Windows.Forms.Form
                                     if (FileOperationNative.DeleteFile(ref safetyOne, false) == 0)
                                     {
                                         this.countCleaned++;
+                                        // Only a cleaned file leaves the results; one that failed
+                                        // or threw stays listed.
+                                        removeEntryFromGrid(fname);
                                     }
                                 }
                                 catch { }
-                                // The row is removed whether or not the operation succeeded or
-                                // threw, because exceptions are swallowed just above. A file that
-                                // could not be cleaned still disappears from the results.
-                                removeEntryFromGrid(fname); StatusLabel.Text = this.countCleaned + Strings_.MainJFC("MainForm.ActionStatusLabel.YMID_i");
+                                StatusLabel.Text = this.countCleaned + Strings_.MainJFC("MainForm.ActionStatusLabel.YMID_i");
                                 i++;
                                 Application.DoEvents();
                                 #endregion
@@ -452,10 +453,11 @@ public sealed class MainForm2 : System.Windows.Forms.Form
                                     if (FileOperationNative.RecycleFile(ref safetyOne, false) == 0)
                                     {
                                         this.countCleaned++;
+                                        removeEntryFromGrid(fname);
                                     }
                                 }
                                 catch { }
-                                removeEntryFromGrid(fname); StatusLabel.Text = this.countCleaned + Strings_.MainJFC("MainForm.ActionStatusLabel.YMID_i");
+                                StatusLabel.Text = this.countCleaned + Strings_.MainJFC("MainForm.ActionStatusLabel.YMID_i");
                                 i++;
                                 Application.DoEvents();
                                 #endregion
@@ -511,10 +513,10 @@ public sealed class MainForm2 : System.Windows.Forms.Form
                                     if (FileOperationNative.MoveFile(fname, CleanupSettings.AppState.TargetFolder, false, true) == 0)
                                     {
                                         this.countCleaned++;
+                                        removeEntryFromGrid(fname);
                                     }
                                 }
                                 catch { }
-                                removeEntryFromGrid(fname);
                                 Application.DoEvents();
                                 StatusLabel.Text = this.countCleaned + Strings_.MainJFC("MainForm.ActionStatusLabel.YMID_i");
                                 i++;
