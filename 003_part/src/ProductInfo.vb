@@ -6,6 +6,10 @@ Public NotInheritable Class ProductInfo
   ''' Read once, when the class is first used, from the entry executable's version resource.
   ''' </summary>
   Private Shared versionInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetEntryAssembly().Location)
+  ''' <summary>
+  ''' Kept for the whole run: once collected, the mutex closes and its name is free for the next copy.
+  ''' </summary>
+  Private Shared instanceMutex As Mutex
 
   Public Shared Function CompanyName() As String
     Return versionInfo.CompanyName
@@ -31,7 +35,7 @@ Public NotInheritable Class ProductInfo
     Dim createdNew As Boolean
     ' Returns True when a mutex with this name already existed. The name follows the process name,
     ' so renaming the executable changes it.
-    Dim instanceMutex As New Mutex(False, "InstanceMutex_" + ProcessName(), createdNew)
+    instanceMutex = New Mutex(False, "InstanceMutex_" + ProcessName(), createdNew)
     If Not createdNew Then
       Return True
     Else

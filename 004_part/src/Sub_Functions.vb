@@ -7,6 +7,10 @@ Public NotInheritable Class AppInfo
     ''' </summary>
     Private Shared ThisFileVersionInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo(Assembly.GetEntryAssembly().Location)
     ''' <summary>
+    ''' Kept for the whole run: once collected, the mutex closes and its name is free for the next copy.
+    ''' </summary>
+    Private Shared appOnlyInstanceMutex As Threading.Mutex
+    ''' <summary>
     ''' Returning the app company.
     ''' </summary>
     Public Shared Function GetCompanyName() As String
@@ -40,9 +44,9 @@ Public NotInheritable Class AppInfo
         ' mutex name below.
         Return Process.GetCurrentProcess().ProcessName
     End Function
-    ' Determines if the application is already running in the background.
+    ' Determines if no other copy of the application is running in the background.
     ' This is done by trying to open a named application mutex.  If the
-    ' mutex does not exist, it is created and a value of False is returned.
+    ' mutex does not exist, it is created and a value of True is returned.
     ''' <summary>
     ''' Checks for another open instance of the app.
     ''' </summary>
@@ -50,12 +54,12 @@ Public NotInheritable Class AppInfo
         Dim appCreatedNew As Boolean
         ' The name starts with the literal text "COMPUTERNAME", not the machine name. For a
         ' process named "App" the name is "COMPUTERNAME_:App".
-        Dim appOnlyInstanceMutex As New Threading.Mutex(False, "COMPUTERNAME" & "_:" & GetProcessName(), appCreatedNew)
+        appOnlyInstanceMutex = New Threading.Mutex(False, "COMPUTERNAME" & "_:" & GetProcessName(), appCreatedNew)
         If Not appCreatedNew Then
-            Return Not appCreatedNew
+            Return appCreatedNew
         End If
-        ' True only when the mutex already existed; False when this call created it.
-        Return Not appCreatedNew
+        ' True only when this call created the mutex; False when it already existed.
+        Return appCreatedNew
     End Function
 End Class
 

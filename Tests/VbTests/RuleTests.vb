@@ -94,4 +94,14 @@ Public Class RuleTests
         Assert.Equal("\", AccountLookup.GetAccountName("S-1-5-21-1-2-3-987654"))
         Assert.Equal("INVALID SID", AccountLookup.GetAccountName("no sid"))
     End Sub
+
+    <Fact>
+    Public Sub ASecondInstanceIsSeenAfterAGarbageCollection()
+        Assert.False(ProductInfo.TryAcquireSingleInstance())
+        Assert.True(AppInfo.IsFirstInstance())
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Assert.True(ProductInfo.TryAcquireSingleInstance())
+        Assert.False(AppInfo.IsFirstInstance())
+    End Sub
 End Class
