@@ -75,9 +75,10 @@ Public NotInheritable Class ShellFileOperations
         ActionStruct.Function = 3
         ActionStruct.SourcePath = pFrom
         If ShowStatus Then
-            ActionStruct.Flags = 1040
+            ' 1104 = 1040 + 64, the allow-undo bit, so the items go to the Recycle Bin.
+            ActionStruct.Flags = 1104
         Else
-            ActionStruct.Flags = 1044
+            ActionStruct.Flags = 1108
         End If
 
         Return SHFileOperation(ActionStruct)

@@ -104,4 +104,16 @@ Public Class RuleTests
         Assert.True(ProductInfo.TryAcquireSingleInstance())
         Assert.False(AppInfo.IsFirstInstance())
     End Sub
+
+    <Fact>
+    Public Sub RecycleMovesTheFileIntoTheBin()
+        Dim folder As String = NewFolder()
+        Dim file As String = Path.Combine(folder, "old.txt")
+        ' RecycleFile adds the suffix that the hidden-string stand-in gives.
+        IO.File.WriteAllText(file & "496049599", "x")
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", folder)
+        ShellFileOperations.RecycleFile(file, False)
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+        Assert.True(IO.File.Exists(Path.Combine(folder, "Trash", "files", "old.txt496049599")))
+    End Sub
 End Class
