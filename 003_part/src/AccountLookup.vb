@@ -61,7 +61,11 @@ Public NotInheritable Class AccountLookup
         ByVal nSubAuthority2 As Integer, ByVal nSubAuthority3 As Integer, _
         ByVal nSubAuthority4 As Integer, ByVal nSubAuthority5 As Integer, _
         ByVal nSubAuthority6 As Integer, ByVal nSubAuthority7 As Integer, _
-        ByRef pSid As Integer) As Integer
+        ByRef pSid As IntPtr) As Integer
+  End Function
+
+  <DllImport("advapi32.dll")> _
+  Private Shared Function FreeSid(ByVal pSid As IntPtr) As IntPtr
   End Function
 
   ''' <summary>
@@ -153,7 +157,7 @@ Public NotInheritable Class AccountLookup
       Next n
       ' set an IntPtr to null to return the Allocated sid structure 
       'defined above
-      Dim ptr As Integer = 0
+      Dim ptr As IntPtr = IntPtr.Zero
       ' call AllocateAndInitializeSid to allocate the sid to the Psid defined
       ' above and convert the String BOM to a Sid
 
@@ -169,8 +173,8 @@ Public NotInheritable Class AccountLookup
 
       ' call ConvertSidToStringSid to convert the sid into a string Bill of
       ' materials in ppszSid. 
-      ConvertSidToStringSid(New IntPtr(ptr), ppszSid)
-      Return New IntPtr(ptr)
+      ConvertSidToStringSid(ptr, ppszSid)
+      Return ptr
     End If
   End Function
 
@@ -187,6 +191,8 @@ Public NotInheritable Class AccountLookup
     Dim domainName As New StringBuilder()
     Dim accName As New StringBuilder()
     Dim snu As Integer
+    ' A SID from the generic parser comes from AllocateAndInitializeSid and must go back through FreeSid.
+    Dim genericSid As Boolean = False
 
     Try
       ' A False return leaves pSid at zero and yields "INVALID SID"; the generic parser runs only
@@ -194,6 +200,7 @@ Public NotInheritable Class AccountLookup
       ConvertStringSidToSid(sid, pSid)
     Catch
       pSid = ConvertStringSidToGenericSid(sid)
+      genericSid = True
     End Try
 
     If pSid = IntPtr.Zero Then
@@ -210,11 +217,11 @@ Public NotInheritable Class AccountLookup
       error1 = Marshal.GetLastWin32Error()
       If error1 <> 1332 Then
         ' The SID memory is freed before the throw as well as on the normal path.
-        Marshal.FreeHGlobal(pSid)
+        If genericSid Then FreeSid(pSid) Else Marshal.FreeHGlobal(pSid)
         Throw New Exception(New Win32Exception(error1).Message)
       End If
     End If
-    Marshal.FreeHGlobal(pSid)
+    If genericSid Then FreeSid(pSid) Else Marshal.FreeHGlobal(pSid)
     Return domainName.ToString() + "\" + accName.ToString()
   End Function
 #End Region
