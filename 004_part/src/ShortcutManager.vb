@@ -104,9 +104,8 @@ Public NotInheritable Class ShortcutManager
                     'to work with Exe file
                     If InStr(File, EmbeddedStringTable.GetString(496044547)) > 0 Then
                         ps = InStr(File, EmbeddedStringTable.GetString(496044547))
-                        ' InStr is 1-based. A match at position 10 takes 13 characters starting at
-                        ' index 1, skipping the first character.
-                        pt = File.Substring(1, ps + 3)
+                        ' InStr is 1-based. A match at position 10 keeps the first 13 characters.
+                        pt = File.Substring(0, ps + 3)
                         'others
                     ElseIf InStr(File, EmbeddedStringTable.GetString(496044592)) > 0 Then
                         ps = InStr(File, EmbeddedStringTable.GetString(496044592))
@@ -235,7 +234,7 @@ Public NotInheritable Class ShortcutManager
             Try
                 ' Exit Try skips this entry, but DoEvents below still runs.
                 If GetAdvancedSetting() AndAlso j.StartsWith(EmbeddedStringTable.GetString(496043344)) Then Exit Try
-                Dim sKey As RegistryKey = regkey.OpenSubKey(j)
+                Using sKey As RegistryKey = regkey.OpenSubKey(j)
                 If sKey.GetValueNames Is Nothing Then Exit Try
                 ' Get value name, uninstall string, icon and dates
                 s(4) = j
@@ -318,6 +317,7 @@ Public NotInheritable Class ShortcutManager
                     curLItem.ForeColor = Color.White
                 End If
                 LV.Items.Add(curLItem)
+                End Using
             Catch Ex As Exception
             End Try
             ' Lets the form handle messages between entries, so user actions can run while
