@@ -116,7 +116,9 @@ Module FileDialogHelper
     ''' </summary>
     Private Function GetUserProgramPath() As String
         Try
-            Return Registry.CurrentUser.OpenSubKey(EmbeddedStringTable.GetString(496042063) & RegistryPaths.CompanyName & EmbeddedStringTable.GetString(496049470) & RegistryPaths.ProductName).GetValue(EmbeddedStringTable.GetString(496042111), String.Empty)
+            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(EmbeddedStringTable.GetString(496042063) & RegistryPaths.CompanyName & EmbeddedStringTable.GetString(496049470) & RegistryPaths.ProductName)
+                Return key.GetValue(EmbeddedStringTable.GetString(496042111), String.Empty)
+            End Using
         Catch ex As Exception
         End Try
         Return String.Empty
@@ -127,7 +129,9 @@ Module FileDialogHelper
     ''' </summary>
     Private Sub SetUserProgramPath(ByVal NewInstallPath As String)
         Try
-            Registry.CurrentUser.CreateSubKey(EmbeddedStringTable.GetString(496042063) & RegistryPaths.CompanyName & EmbeddedStringTable.GetString(496049470) & RegistryPaths.ProductName).SetValue(EmbeddedStringTable.GetString(496042111), NewInstallPath)
+            Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(EmbeddedStringTable.GetString(496042063) & RegistryPaths.CompanyName & EmbeddedStringTable.GetString(496049470) & RegistryPaths.ProductName)
+                key.SetValue(EmbeddedStringTable.GetString(496042111), NewInstallPath)
+            End Using
         Catch ex As Exception
         End Try
     End Sub
