@@ -4,11 +4,11 @@ Imports System.Reflection
 Imports System.IO
 
 Partial Public NotInheritable Class IconExtractor
-    Public Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As Integer) As Integer
+    Public Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Integer
 
     Private Declare Function ExtractIconA Lib "shell32.dll" (ByVal hInst As IntPtr, ByVal lpszExeFileName As String, ByVal nIconIndex As Integer) As IntPtr
 
-    Private Declare Function ExtractIconEx Lib "shell32.dll" Alias "ExtractIconExA" (ByVal lpszFile As String, ByVal nIconIndex As Integer, ByRef phiconLarge As Integer, ByRef phiconSmall As Integer, ByVal nIcons As Integer) As Integer
+    Private Declare Function ExtractIconEx Lib "shell32.dll" Alias "ExtractIconExA" (ByVal lpszFile As String, ByVal nIconIndex As Integer, ByRef phiconLarge As IntPtr, ByRef phiconSmall As IntPtr, ByVal nIcons As Integer) As Integer
 
     ''' <summary>
     ''' Bound by export ordinal rather than by name. Because the declaration is Unicode, nMaxFile
@@ -28,7 +28,10 @@ Partial Public NotInheritable Class IconExtractor
 
             Dim iconHandle As IntPtr = ExtractIconA(Marshal.GetHINSTANCE(Assembly.GetExecutingAssembly().GetModules()(0)), filename, index)
 
-            Return System.Drawing.Bitmap.FromHicon(iconHandle)
+            ' The bitmap keeps its own copy of the image, so the icon is destroyed once it is made.
+            Dim bp As Bitmap = System.Drawing.Bitmap.FromHicon(iconHandle)
+            DestroyIcon(iconHandle)
+            Return bp
         Catch
             Return Nothing
         End Try
@@ -85,8 +88,8 @@ Partial Public NotInheritable Class IconExtractor
 
         Try
 
-            Dim largeIcon As Integer = 0
-            Dim smallIcon As Integer = 0
+            Dim largeIcon As IntPtr = IntPtr.Zero
+            Dim smallIcon As IntPtr = IntPtr.Zero
             Dim iconToExtract As IntPtr = IntPtr.Zero
 
             If index = -1 Then
@@ -100,20 +103,20 @@ Partial Public NotInheritable Class IconExtractor
             If iResult > 0 Then
 
                 If largeSize Then
-                    iconToExtract = New IntPtr(largeIcon)
+                    iconToExtract = largeIcon
                 Else
-                    iconToExtract = New IntPtr(smallIcon)
+                    iconToExtract = smallIcon
                 End If
 
                 ' The bitmap is built before both handles are destroyed below, so it keeps its own
                 ' copy of the image.
                 Dim bp As Bitmap = Bitmap.FromHicon(iconToExtract)
 
-                If largeIcon <> 0 Then
+                If largeIcon <> IntPtr.Zero Then
                     DestroyIcon(largeIcon)
                 End If
 
-                If smallIcon <> 0 Then
+                If smallIcon <> IntPtr.Zero Then
                     DestroyIcon(smallIcon)
                 End If
 
@@ -133,8 +136,11 @@ Partial Public NotInheritable Class IconExtractor
         ' Copying into a new Bitmap lets GetHicon work for any Image type. The icon handle is
         ' separate from the bitmap, so disposing the bitmap is allowed.
         Dim oBMP As New System.Drawing.Bitmap(image1)
+        Dim hIcon As IntPtr = oBMP.GetHicon
+        ' The clone owns a copy of the icon, so the handle from GetHicon is destroyed here.
         Dim oReturnIcon As System.Drawing.Icon = _
-            System.Drawing.Icon.FromHandle(oBMP.GetHicon)
+            CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
         oBMP.Dispose()
         Return oReturnIcon
     End Function
@@ -161,6 +167,7 @@ Partial Public NotInheritable Class IconExtractor
         End If
     End Function
 
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)> _
     Partial Private Structure ShellFileInfo
         ''' <summary>
         ''' Passed ByRef with its marshalled size as cbFileInfo, so reordering or adding fields
@@ -170,10 +177,10 @@ Partial Public NotInheritable Class IconExtractor
         Public IconIndex As Integer
         Public Attributes As Integer
 
-        <MarshalAs(UnmanagedType.LPStr)> _
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> _
         Public DisplayName As String
 
-        <MarshalAs(UnmanagedType.LPStr)> _
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> _
         Public TypeName As String
     End Structure
 
