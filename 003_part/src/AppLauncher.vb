@@ -10,6 +10,7 @@ Friend Module AppLauncher
   <STAThread()> _
   Public Sub Main()
     Dim instanceMutex As Mutex = Nothing
+    Dim createdNew As Boolean
     Dim name As String = ProductInfo.ProductName()
     Try
       Try
@@ -20,7 +21,12 @@ Friend Module AppLauncher
           MessageBox.Show("An instance of " + ProductInfo.ProductName() + " is already running.")
           Environment.Exit(0)
         Catch
-          instanceMutex = New Mutex(True, name)
+          instanceMutex = New Mutex(True, name, createdNew)
+          ' Another copy made the mutex since OpenExisting failed, so this copy does not own it.
+          If Not createdNew Then
+            MessageBox.Show("An instance of " + ProductInfo.ProductName() + " is already running.")
+            Environment.Exit(0)
+          End If
         End Try
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
