@@ -2,6 +2,7 @@ using System;
 using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.IO;
+using System.Windows.Forms;
 
 namespace JunkFilesCleaner
 {
@@ -84,8 +85,9 @@ namespace JunkFilesCleaner
                     bformatter.Serialize(stream, Instance);
                 }
 			}
-			catch
+			catch (Exception ex)
 			{
+				MessageBox.Show("Cannot save settings. " + ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
 			}
 		}
 

@@ -44,7 +44,7 @@ namespace JunkFilesCleaner
 
 				try
 				{
-					// Runs after the main form closes; a failed save is ignored.
+					// Runs after the main form closes; Config.Save tells the user of a failed save.
 					Config.Save();
 				}
 				catch (Exception)

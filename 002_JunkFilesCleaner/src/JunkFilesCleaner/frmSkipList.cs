@@ -331,8 +331,8 @@ namespace JunkFilesCleaner
 					Config.Instance.JunkSkipFiles.Add(file);
 				}
 				
-				// Any exception while rebuilding or saving is swallowed, and the dialog closes
-				// either way.
+				// Config.Save tells the user of a failed save. Any exception while rebuilding is
+				// swallowed, and the dialog closes either way.
 				Config.Save();
 			}
 			catch

@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using System.Windows.Forms;
 using JunkFilesCleaner;
 using Xunit;
@@ -51,6 +52,20 @@ namespace CSharpTests.JunkFilesCleaner
             Fresh.Restart();
             Assert.True(Config.Instance.JunkSkipFolders.Contains("/srv/keep/sub"));
             Assert.True(Config.Instance.JunkSkipFiles.Contains("/SRV/KEEP.TMP"));
+        }
+
+        [Fact]
+        public void SkipListTellsOfASaveThatFails()
+        {
+            string dir = Fresh.Settings();
+            // A folder in the settings file's place: the file cannot be written.
+            Directory.CreateDirectory(Path.Combine(dir, "JunkFilesCleaner.dat"));
+            using (frmSkipList form = new frmSkipList())
+            using (Dialogs dialogs = new Dialogs())
+            {
+                Reflect.Call(form, "btnSave_Click", null, EventArgs.Empty);
+                Assert.StartsWith("Cannot save settings.", Assert.Single(dialogs.Texts));
+            }
         }
 
         [Fact]
