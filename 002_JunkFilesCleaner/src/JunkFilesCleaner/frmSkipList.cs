@@ -255,7 +255,11 @@ namespace JunkFilesCleaner
 			const string caption = "Information";
 			if (fbdSkipFolder.ShowDialog(this) == DialogResult.OK) {
 				string folder = fbdSkipFolder.SelectedPath;
-				if (Config.Instance.JunkSkipFolders.Contains(folder)) {
+				// Checked against the rows, not the saved list: Save turns the rows into the list.
+				JunkSkipFolders listed = new JunkSkipFolders();
+				foreach (DataGridViewRow dgr in dgvSkipFolders.Rows)
+					listed.Add(new JunkSkipFolder(dgr.Cells[0].Value.ToString()));
+				if (listed.Contains(folder)) {
 					MessageBox.Show(this, duplicateFolder, caption, MessageBoxButtons.OK, MessageBoxIcon.Information);
 					return;
 				}
@@ -279,14 +283,18 @@ namespace JunkFilesCleaner
 		void btnAddFile_Click(object sender, EventArgs e)
 		{
 			if (ofdSkipFile.ShowDialog(this) == DialogResult.OK) {             
-                string path = ofdSkipFile.FileName;
-				if (Config.Instance.JunkSkipFiles.Contains(path)) {
-					MessageBox.Show(this , "There is such file in skip list."
-					                , "Information", MessageBoxButtons.OK, MessageBoxIcon.Information);
-					return;
+				JunkSkipFiles listed = new JunkSkipFiles();
+				foreach (DataGridViewRow dgr in dgvSkipFiles.Rows)
+					listed.Add(new JunkSkipFile(dgr.Cells[0].Value.ToString()));
+				foreach (string path in ofdSkipFile.FileNames) {
+					if (listed.Contains(path)) {
+						MessageBox.Show(this , "There is such file in skip list."
+						                , "Information", MessageBoxButtons.OK, MessageBoxIcon.Information);
+						continue;
+					}
+					JunkSkipFile file = new JunkSkipFile(path);
+					InsertSkipFile(file);
 				}
-				JunkSkipFile file = new JunkSkipFile(path);
-				InsertSkipFile(file);
 			}
 		}
 		

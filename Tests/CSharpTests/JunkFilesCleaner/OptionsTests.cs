@@ -55,6 +55,27 @@ namespace CSharpTests.JunkFilesCleaner
         }
 
         [Fact]
+        public void SkipListAddsEveryFilePickedAtOnce()
+        {
+            string dir = Fresh.Settings();
+            File.WriteAllText(Path.Combine(dir, "a.log"), "");
+            File.WriteAllText(Path.Combine(dir, "b.log"), "");
+            using (frmSkipList form = new frmSkipList())
+            using (Dialogs dialogs = new Dialogs())
+            {
+                // The user picks both files: the open dialog writes them quoted in its name box.
+                FileDialog open = Reflect.Get<OpenFileDialog>(form, "ofdSkipFile");
+                dialogs.Other = dialog =>
+                {
+                    ((ComboBox)typeof(FileDialog).GetField("fileNameComboBox", Reflect.Any).GetValue(open)).Text = "\"" + Path.Combine(dir, "a.log") + "\" \"" + Path.Combine(dir, "b.log") + "\"";
+                    ((Button)typeof(FileDialog).GetField("openSaveButton", Reflect.Any).GetValue(open)).PerformClick();
+                };
+                Reflect.Call(form, "btnAddFile_Click", null, EventArgs.Empty);
+                Assert.Equal(2, Reflect.Get<DataGridView>(form, "dgvSkipFiles").Rows.Count);
+            }
+        }
+
+        [Fact]
         public void SkipListTellsOfASaveThatFails()
         {
             string dir = Fresh.Settings();
