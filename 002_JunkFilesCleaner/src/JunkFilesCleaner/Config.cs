@@ -65,6 +65,10 @@ namespace JunkFilesCleaner
                 }
                 catch
                 {
+                    // An unreadable file gives the defaults, as a missing one does.
+                    Instance.InitJunkFileTypes();
+                    Instance.InitJunkSkipFolders();
+                    Instance.InitJunkSelectedDrives();
                 }
             }
             else

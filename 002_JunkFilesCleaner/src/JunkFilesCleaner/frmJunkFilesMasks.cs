@@ -230,6 +230,7 @@ namespace JunkFilesCleaner
 				InsertJunkFileType(file);
 				Application.DoEvents();
 			}
+			UpdateControls();
 		}
 
 		private ArrayList GetCheckedJunkFileMasks()
@@ -342,7 +343,11 @@ namespace JunkFilesCleaner
 					MessageBox.Show(this, "The file maks is invalid.", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information);
 					return;
 				}
-				if (Config.Instance.JunkFileTypes.Contains(mask))
+				// Checked against the rows, not the saved list: Save turns the rows into the list.
+				bool listed = false;
+				foreach (DataGridViewRow row in dgvJunkFileMasks.Rows)
+					listed |= row.Cells[1].Value.ToString() == mask;
+				if (listed)
 				{
 					MessageBox.Show(this, "This file maks exists.", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information);
 					return;
