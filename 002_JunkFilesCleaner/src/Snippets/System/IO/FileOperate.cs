@@ -81,7 +81,7 @@ namespace Snippets.System.IO
             if (CopyEntireDir == true)
                 SHFileOp.pFrom = SourcePath + "\0";
             else
-                SHFileOp.pFrom = SourcePath + @"\*.*";
+                SHFileOp.pFrom = SourcePath + @"\*.*" + "\0";
 
             SHFileOp.pTo = DsintedPath;
 
@@ -167,7 +167,7 @@ namespace Snippets.System.IO
             if (MoveEntireDir == true)
                 SHFileOp.pFrom = SourcePath + "\0";
             else
-                SHFileOp.pFrom = SourcePath + @"\*.*";
+                SHFileOp.pFrom = SourcePath + @"\*.*" + "\0";
 
             SHFileOp.pTo = DsintedPath;
 
