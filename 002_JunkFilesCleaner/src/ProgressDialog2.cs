@@ -36,11 +36,6 @@ public sealed partial class ProgressDialog : IDisposable
 
     public void Dispose()
     {
-        // The animation library stays loaded from its first use until disposal.
-        if (this.animationModule != 0)
-        {
-            FreeLibrary(this.animationModule);
-        }
         if (progressDialog != null)
         {
             // The COM object is released even if stopping the dialog throws.
@@ -52,6 +47,11 @@ public sealed partial class ProgressDialog : IDisposable
             {
                 Marshal.ReleaseComObject(progressDialog);
             }
+        }
+        // The animation library stays loaded from its first use until disposal, after the dialog is stopped.
+        if (this.animationModule != 0)
+        {
+            FreeLibrary(this.animationModule);
         }
     }
 
