@@ -529,9 +529,9 @@ namespace JunkFilesCleaner
                             catch
                             {
                                 // If the configured folder cannot be created, the default folder
-                                // is created instead, while MovePath keeps the configured value
-                                // for the moves.
-                                Directory.CreateDirectory(Application.StartupPath + @"\JFCRemoval");
+                                // is created instead, and the moves go there.
+                                Module1.objOptionsParameter.MovePath = Application.StartupPath + @"\JFCRemoval";
+                                Directory.CreateDirectory(Module1.objOptionsParameter.MovePath);
                             }
                         }
                     }

@@ -44,6 +44,8 @@ namespace JunkFilesCleaner
 					radMoveFolder.Enabled = true;
 					break;
 			}
+			// Checking the already checked radPermanenlty raises no change event.
+			rad_CheckedChanged(this, EventArgs.Empty);
 			
 			// With no saved path, this offers a JFCRemoval folder under the startup directory.
 			if (txtMoveFolder.Text.Length == 0)

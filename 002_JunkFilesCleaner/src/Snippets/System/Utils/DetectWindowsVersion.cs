@@ -43,8 +43,8 @@ namespace Snippets.System.Utils
                         // this holds for Win98 and Win98 SE
                         case 10:
 
-                            // check the revision number to determine if its 98 or 98 SE
-                            if (osInfo.Version.Revision.ToString() == "2222A")
+                            // check the build number (its low word) to determine if its 98 or 98 SE, build 2222 ("2222A")
+                            if ((osInfo.Version.Build & 0xFFFF) == 2222)
                             {
                                 return OSVersion.Windows98SE;
                             }

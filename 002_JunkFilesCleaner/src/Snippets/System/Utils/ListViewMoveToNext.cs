@@ -29,7 +29,7 @@ namespace Snippets.System.Utils
                 // Gets index of the selected item and saves it.
                 // Beacause of SelectedItems collection can be multi-select 
                 // just gets first item's index if multiselection enabled
-                Int16 CurrentIndex = (Int16) ListViewName.SelectedItems[0].Index;
+                int CurrentIndex = ListViewName.SelectedItems[0].Index;
 
                 // now removes all the selected items from the list
                 foreach (ListViewItem singleItem in ListViewName.SelectedItems) singleItem.Remove();
