@@ -439,21 +439,18 @@ namespace JunkFilesCleaner
                                 return;
                             }
                             string permanentPath = path;
-                            // Only a zero return counts as removed; a nonzero result or an
-                            // exception leaves the counter unchanged, but the row is still taken
-                            // out of the results below.
+                            // Only a zero return counts as removed and takes the row out of the
+                            // results; a nonzero result or an exception leaves both as they are.
                             int iret = FileOperate.ShellDirectDelete(ref permanentPath, false);
                             if (iret == 0)
                             {
                                 this.m_iJunkFilesDeletedTotal++;
+                                DeleteRowFromScanResults(path);
                             }
                         }
                         catch
                         {
                         }
-                        // The row is removed whether or not the removal succeeded, so a failed
-                        // item disappears from the list and can only come back with a new scan.
-                        DeleteRowFromScanResults(path);
                         this.lblStatus.Text = this.m_iJunkFilesDeletedTotal + " files deleted.";
 
                         ProgressIndex++;
@@ -496,12 +493,12 @@ namespace JunkFilesCleaner
                             if (iret == 0)
                             {
                                 this.m_iJunkFilesDeletedTotal++;
+                                DeleteRowFromScanResults(path);
                             }
                         }
                         catch
                         {
                         }
-                        DeleteRowFromScanResults(path);
                         this.lblStatus.Text = this.m_iJunkFilesDeletedTotal + " files deleted.";
 
                         ProgressIndex++;
@@ -557,17 +554,17 @@ namespace JunkFilesCleaner
                             }
                             // Items are moved into the target folder as they are; the return code
                             // follows the same rule as the other modes, where only zero adds to
-                            // the count.
+                            // the count and takes the row out.
                             int iret = FileOperate.ShellMove(path, Module1.objOptionsParameter.MovePath, false, true);
                             if (iret == 0)
                             {
                                 this.m_iJunkFilesDeletedTotal++;
+                                DeleteRowFromScanResults(path);
                             }
                         }
                         catch
                         {
                         }
-                        DeleteRowFromScanResults(path);
                         Application.DoEvents();
                         this.lblStatus.Text = this.m_iJunkFilesDeletedTotal + " files deleted.";
 
@@ -1103,8 +1100,8 @@ namespace JunkFilesCleaner
                 return;
             }
 
-            // A failed save is ignored, so the entry stays in the in-memory list for this session
-            // even if it is not written to disk.
+            // Config.Save tells the user of a failed save; the entry stays in the in-memory list
+            // for this session even if it is not written to disk.
             try
             {
                 Config.Save();

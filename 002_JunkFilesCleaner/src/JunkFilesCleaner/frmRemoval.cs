@@ -89,8 +89,8 @@ namespace JunkFilesCleaner
 				}
 			}
 			try {
-				// Save errors are ignored and the dialog closes. The choice already stands in
-				// Config.Instance.
+				// Config.Save tells the user of a failed save, and the dialog closes. The choice
+				// already stands in Config.Instance.
 				Config.Save();
 			}catch{
 			}

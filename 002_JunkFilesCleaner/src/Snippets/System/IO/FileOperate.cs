@@ -71,8 +71,8 @@ namespace Snippets.System.IO
             if (Directory.Exists(DsintedPath) == false) Directory.CreateDirectory(DsintedPath);
             global::System.Windows.Forms.Application.DoEvents();
 
-            if (SourcePath.EndsWith("\\")) SourcePath.Remove(SourcePath.Length - 1, 1);
-            if (DsintedPath.EndsWith("\\")) DsintedPath.Remove(DsintedPath.Length - 1, 1);
+            if (SourcePath.EndsWith("\\")) SourcePath = SourcePath.Remove(SourcePath.Length - 1, 1);
+            if (DsintedPath.EndsWith("\\")) DsintedPath = DsintedPath.Remove(DsintedPath.Length - 1, 1);
             SHFileOp.fAborted = true;
             SHFileOp.wFunc = FO_COPY;
             // pFrom is a list ended by a double null; the added "\0" plus the marshaller's
@@ -158,8 +158,8 @@ namespace Snippets.System.IO
             if (Directory.Exists(DsintedPath) == false) Directory.CreateDirectory(DsintedPath);
             Application.DoEvents();
 
-            if (SourcePath.EndsWith("\\")) SourcePath.Remove(SourcePath.Length - 1, 1);
-            if (DsintedPath.EndsWith("\\")) DsintedPath.Remove(DsintedPath.Length - 1, 1);
+            if (SourcePath.EndsWith("\\")) SourcePath = SourcePath.Remove(SourcePath.Length - 1, 1);
+            if (DsintedPath.EndsWith("\\")) DsintedPath = DsintedPath.Remove(DsintedPath.Length - 1, 1);
             SHFileOp.fAborted = true;
             SHFileOp.wFunc = FO_MOVE;
             // Same pFrom rules as ShellCopy: "\0" moves the whole folder, "\*.*" moves only its
