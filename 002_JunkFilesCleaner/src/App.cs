@@ -340,7 +340,7 @@ using JunkFilesCleaner;
 								result = WindowsVersion.Windows95;
 								break;
 							case 10:
-								if (oSVersion.Version.Revision.ToString() == "2222A")
+								if ((oSVersion.Version.Build & 0xFFFF) == 2222) // 98 SE is build 2222 ("2222A")
 								{
 									result = WindowsVersion.Windows98SE;
 								}
