@@ -7,8 +7,8 @@
  *    user of /etc/passwd (SID_NAME_USE 1, user), else that group of /etc/group (2, group); the domain is this
  *    machine's host name, as for a Windows local account. Error 1332 (ERROR_NONE_MAPPED) when neither exists,
  *    122 (ERROR_INSUFFICIENT_BUFFER) with the sizes needed when a buffer is too small.
- * AccountLookup's fallback (AllocateAndInitializeSid, ConvertSidToStringSid) runs only when ConvertStringSidToSid is
- * missing, so it has no stand-in. Strings are char (CharSet.Auto is UTF-8 on Mono). */
+ * AccountLookup's fallback (AllocateAndInitializeSid, ConvertSidToStringSid, FreeSid) runs only when
+ * ConvertStringSidToSid is missing, so it has no stand-in. Strings are char (CharSet.Auto is UTF-8 on Mono). */
 #include <ctype.h>
 #include <errno.h>
 #include <grp.h>
