@@ -18,16 +18,17 @@ public sealed partial class IconHelper
     private static extern int SHGetFileInfo([MarshalAs(UnmanagedType.VBByRefStr)] ref string path, int fileAttributes, ref NativeFileInfo fileInfo, int fileInfoSize, FileInfoFlags flags);
     /// <summary>
     /// Field order and types must match the native file-info layout, because the call writes into
-    /// it by position and size.
+    /// it by position and size: the names are inline character arrays of the call's character set.
     /// </summary>
+    [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Auto)]
     private struct NativeFileInfo
     {
         public IntPtr IconHandle;
         public int IconIndex;
         public int Attributes;
-        [MarshalAs(UnmanagedType.LPStr)]
+        [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 260)]
         public string DisplayName;
-        [MarshalAs(UnmanagedType.LPStr)]
+        [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 80)]
         public string TypeName;
 
         /// <summary>
@@ -68,9 +69,10 @@ public sealed partial class IconHelper
             // takes this branch and then throws, which yields null.
             if (saveTo != string.Empty)
             {
-                FileStream fileStream = new FileStream(saveTo, FileMode.Create);
-                result.Save(fileStream);
-                fileStream.Close();
+                using (FileStream fileStream = new FileStream(saveTo, FileMode.Create))
+                {
+                    result.Save(fileStream);
+                }
             }
 
             return result;
@@ -82,7 +84,7 @@ public sealed partial class IconHelper
     }
 
     [DllImport("user32.dll", EntryPoint = "DestroyIcon", ExactSpelling = true, CharSet = CharSet.Ansi, SetLastError = true)]
-    public static extern int DestroyIcon(int iconHandle);
+    public static extern int DestroyIcon(IntPtr iconHandle);
 
     public static Bitmap ExtractBitmap(string path, int index)
     {
@@ -96,8 +98,11 @@ public sealed partial class IconHelper
 
             IntPtr instance = Marshal.GetHINSTANCE(Assembly.GetExecutingAssembly().GetModules()[0]);
             // A zero handle from the native call makes FromHicon throw, so a missing icon comes
-            // back as null.
-            return Bitmap.FromHicon(ExtractIconA(instance, ref path, index));
+            // back as null. The bitmap is a copy, so the native handle is destroyed.
+            IntPtr iconHandle = ExtractIconA(instance, ref path, index);
+            Bitmap result = Bitmap.FromHicon(iconHandle);
+            DestroyIcon(iconHandle);
+            return result;
         }
         catch
         {
@@ -171,14 +176,14 @@ public sealed partial class IconHelper
     }
 
     [DllImport("shell32.dll", EntryPoint = "ExtractIconExA", ExactSpelling = true, CharSet = CharSet.Ansi, SetLastError = true)]
-    private static extern int ExtractIconExA([MarshalAs(UnmanagedType.VBByRefStr)] ref string fileName, int iconIndex, ref int largeIcon, ref int smallIcon, int iconCount);
+    private static extern int ExtractIconExA([MarshalAs(UnmanagedType.VBByRefStr)] ref string fileName, int iconIndex, ref IntPtr largeIcon, ref IntPtr smallIcon, int iconCount);
 
     public static Bitmap ExtractBitmapAt(string path, short index, bool large)
     {
         try
         {
-            int largeIcon = 0;
-            int smallIcon = 0;
+            IntPtr largeIcon = IntPtr.Zero;
+            IntPtr smallIcon = IntPtr.Zero;
             if (index == -1)
             {
                 index = 0;
@@ -193,22 +198,22 @@ public sealed partial class IconHelper
             IntPtr iconHandle;
             if (large)
             {
-                iconHandle = new IntPtr(largeIcon);
+                iconHandle = largeIcon;
             }
             else
             {
-                iconHandle = new IntPtr(smallIcon);
+                iconHandle = smallIcon;
             }
 
             // The bitmap is copied before both native handles are destroyed, so the result stays
             // usable afterwards.
             Bitmap result = Bitmap.FromHicon(iconHandle);
-            if (largeIcon != 0)
+            if (largeIcon != IntPtr.Zero)
             {
                 DestroyIcon(largeIcon);
             }
 
-            if (smallIcon != 0)
+            if (smallIcon != IntPtr.Zero)
             {
                 DestroyIcon(smallIcon);
             }
