@@ -10,7 +10,7 @@ public sealed class ListViewHelper
         {
             // The first selected row's position is saved before removal so the row that moves into
             // that place can be selected afterwards.
-            short index = (short)lw.SelectedItems[0].Index;
+            int index = lw.SelectedItems[0].Index;
             foreach (ListViewItem listViewItem in lw.SelectedItems)
             {
                 listViewItem.Remove();

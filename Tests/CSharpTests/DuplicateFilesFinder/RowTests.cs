@@ -68,5 +68,20 @@ namespace CSharpTests.DuplicateFilesFinder
                 Assert.Contains("ShellExecuteEx\t19089754\t" + second, File.ReadAllText(log));
             }
         }
+
+        [Fact]
+        public void RemovingASelectedListRowBeyondPosition32767SelectsTheRowThatTakesItsPlace()
+        {
+            using (Form window = new Form())
+            {
+                ListView list = new ListView { View = View.List, Dock = DockStyle.Fill };
+                window.Controls.Add(list);
+                window.Show();
+                list.Items.AddRange(Enumerable.Range(0, 32770).Select(i => new ListViewItem(i.ToString())).ToArray());
+                list.Items[32768].Selected = true;
+                dff::ListViewHelper.RemoveSelectedItems(list);
+                Assert.Equal(new[] { "32769" }, list.SelectedItems.Cast<ListViewItem>().Select(item => item.Text));
+            }
+        }
     }
 }
