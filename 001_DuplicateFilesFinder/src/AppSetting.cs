@@ -168,7 +168,10 @@ public sealed class ScanForm : Form
       try
       {
         // Exceptions from stopping the worker are ignored, and the summary is shown even when the
-        // scan was cut short.
+        // scan was cut short. A worker not yet started never starts, and a paused one is resumed
+        // first, as a suspended thread cannot be aborted.
+        this.timer1.Enabled = false;
+        SetPaused(false);
         workerThread.Abort();
         workerThread.Join(3000);
       }

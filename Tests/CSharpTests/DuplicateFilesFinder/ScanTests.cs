@@ -1,6 +1,8 @@
 extern alias dff;
+using System;
 using System.IO;
 using System.Linq;
+using System.Threading;
 using System.Windows.Forms;
 using dff::DuplicateFilesFinder;
 using Xunit;
@@ -10,6 +12,7 @@ namespace CSharpTests.DuplicateFilesFinder
     using AppContext = dff::AppContext;
     using FileUtil = dff::FileUtil;
     using MainForm = dff::MainForm;
+    using ScanForm = dff::ScanForm;
 
     public class ScanTests
     {
@@ -48,6 +51,31 @@ namespace CSharpTests.DuplicateFilesFinder
                 Assert.Equal(new[] { "a.txt", "sub/a.txt" }, Finder.Listed(form, dir).OrderBy(path => path));
             }
             settings.Mode = ScanMode.ScanAllFiles;
+        }
+
+        [Fact]
+        public void CloseBeforeTheSearchStartsLeavesItUnstarted()
+        {
+            Finder.Defaults();
+            using (MainForm form = new MainForm())
+            using (ScanForm scan = new ScanForm())
+            {
+                form.Show();
+                AppContext.Instance.Drives.Clear();
+                AppContext.Instance.Drives.Add(new dff::ExcludedPath(Finder.Folder("a.txt=alpha", "b.txt=alpha")));
+                // Close is pressed as soon as the window shows, before its timer starts the search.
+                scan.Shown += (sender, e) => Reflect.Call(scan, "btnClose_Click", scan, EventArgs.Empty);
+                using (new Dialogs())
+                {
+                    scan.ShowDialog(form);
+                    // The window is only hidden: its timer would start the search within this second.
+                    for (DateTime end = DateTime.Now.AddSeconds(1); DateTime.Now < end; Thread.Sleep(20))
+                    {
+                        Application.DoEvents();
+                    }
+                }
+                Assert.Null(Reflect.Get<Thread>(scan, "workerThread"));
+            }
         }
 
         [Fact]
