@@ -135,6 +135,7 @@ public sealed class MainForm : Form
 		// loading does not overwrite the saved selection.
 		isLoadingDrives = true;
 		driveListView.Items.Clear();
+		DriveImages.Images.Clear();
 		driveListView.BeginUpdate();
 		DriveInfo[] drives = DriveInfo.GetDrives();
 		for (int i = 0; i < drives.Length; i++)
@@ -172,10 +173,11 @@ public sealed class MainForm : Form
 				try
 				{
 					// A drive without an extractable icon is still listed, just with no image
-					// index.
+					// index. The image list keeps its own copy, so the shell's icon is destroyed.
 					Icon icon = IconHelper.ExtractFileIconToFile(items[0], IconHelper.AttributeFlags.IconAsBitmap, string.Empty);
 					DriveImages.Images.Add(icon);
 					listViewItem.ImageIndex = DriveImages.Images.Count - 1;
+					IconHelper.DestroyIcon(icon.Handle);
 				}
 				catch
 				{
@@ -342,18 +344,17 @@ public sealed class MainForm : Form
 							break;
 						}
 						string str = item.FilePath;
-						// processedCount only grows when the call returns 0; a non-zero result or
-						// an exception still removes the row below, so the grid can lose rows for
-						// files that were not handled.
+						// processedCount only grows, and the row only leaves the grid, when the call
+						// returns 0; a file that was not handled keeps its row.
 						if (FileOperate.ShellDirectDelete(ref str, false) == 0)
 						{
 							processedCount++;
+							RemoveResultRow(item);
 						}
 					}
 					catch
 					{
 					}
-					RemoveResultRow(item);
 					StatusLabel.Text = processedCount + StringTable.ResolveString(1331108021);
 					result++;
 					Application.DoEvents();
@@ -392,12 +393,12 @@ public sealed class MainForm : Form
 						if (FileOperate.ShellDelToRecycled(ref str2, false) == 0)
 						{
 							processedCount++;
+							RemoveResultRow(item2);
 						}
 					}
 					catch
 					{
 					}
-					RemoveResultRow(item2);
 					StatusLabel.Text = processedCount + StringTable.ResolveString(1331108021);
 					result++;
 					Application.DoEvents();
@@ -411,18 +412,20 @@ public sealed class MainForm : Form
 				{
 					AppContext.Instance.Note = Application.StartupPath + StringTable.ResolveString(1331108721);
 				}
-				if (!Directory.Exists(AppContext.Instance.Note))
+				string moveFolder = AppContext.Instance.Note;
+				if (!Directory.Exists(moveFolder))
 				{
 					try
 					{
-						Directory.CreateDirectory(AppContext.Instance.Note);
+						Directory.CreateDirectory(moveFolder);
 					}
 					catch
 					{
 						// If the chosen folder cannot be created, the startup-path folder is
-						// created instead, but AppContext.Instance.Note still names the failed folder for
-						// the moves below.
-						Directory.CreateDirectory(Application.StartupPath + StringTable.ResolveString(1331108721));
+						// created instead and takes the moves below; AppContext.Instance.Note keeps
+						// the chosen folder.
+						moveFolder = Application.StartupPath + StringTable.ResolveString(1331108721);
+						Directory.CreateDirectory(moveFolder);
 					}
 				}
 				progressForm.ProgressAnimation = ProgressDialog.StandardProgressAnimations.FileMove;
@@ -445,15 +448,15 @@ public sealed class MainForm : Form
 							StatusLabel.Text = StringTable.ResolveString(1331108283);
 							break;
 						}
-						if (FileOperate.ShellMove(item3.FilePath, AppContext.Instance.Note, false, true) == 0)
+						if (FileOperate.ShellMove(item3.FilePath, moveFolder, false, true) == 0)
 						{
 							processedCount++;
+							RemoveResultRow(item3);
 						}
 					}
 					catch
 					{
 					}
-					RemoveResultRow(item3);
 					Application.DoEvents();
 					StatusLabel.Text = processedCount + StringTable.ResolveString(1331108021);
 					result++;
