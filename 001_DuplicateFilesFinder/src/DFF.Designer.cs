@@ -124,7 +124,7 @@ public sealed class WindowsVersionDetector
                     case 0:
                         return WindowsVersion.Windows_95;
                     case 10:
-                        if (Environment.OSVersion.Version.Revision.ToString() == "2222A")
+                        if (Environment.OSVersion.ServicePack.Trim() == "A")
                         {
                             return WindowsVersion.Windows_98SE;
                         }

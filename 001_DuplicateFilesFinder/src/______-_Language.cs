@@ -31,8 +31,8 @@ public sealed class AppContext : System.Runtime.Serialization.ISerializable {
         this.Drives = (global::DuplicateFilesFinder.SelectedDrives) info.GetValue(StringTable.ResolveString(1331101887), typeof (global::DuplicateFilesFinder.SelectedDrives));
     }
     /// <summary>
-    /// Runs once, before the first use of AppContext. A file that exists but cannot be read leaves
-    /// Instance with empty lists, because defaults are added only when no file exists.
+    /// Runs once, before the first use of AppContext. With no file, or one that cannot be read,
+    /// Instance starts from the defaults.
     /// </summary>
     static AppContext () {
         global::AppContext.Instance = new global::AppContext();
@@ -53,7 +53,7 @@ public sealed class AppContext : System.Runtime.Serialization.ISerializable {
                         = new global::System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
 
                     // The binder limits which types the file may name. Anything else throws, is
-                    // caught below, and the fresh empty settings stay in use.
+                    // caught below, and the fresh settings with their defaults stay in use.
                     bf.Binder = new global::AppContext.ConfigBinder();
     
                     // Instance is replaced only when Deserialize returns, so a partial read never
@@ -61,7 +61,11 @@ public sealed class AppContext : System.Runtime.Serialization.ISerializable {
                     global::AppContext.Instance = (global::AppContext) bf.Deserialize(stream);
                 }
             }
-            catch {}
+            catch
+            {
+                global::AppContext.Instance.AddDefaultFileTypes();
+                global::AppContext.Instance.AddDefaultSkipFolders();
+            }
         }
         else
         {
@@ -101,7 +105,7 @@ public sealed class AppContext : System.Runtime.Serialization.ISerializable {
         catch {}
     }
     /// <summary>
-    /// Filled only on first run, when no settings file exists.
+    /// Filled only when no settings file exists or it cannot be read.
     /// </summary>
     private void AddDefaultFileTypes() {
         this.FileTypes.Add(new FolderPair(StringTable.ResolveString(1331101891), StringTable.ResolveString(1331101943), true));
