@@ -124,7 +124,7 @@ public sealed class WindowsVersionDetector
                     case 0:
                         return WindowsVersion.Windows_95;
                     case 10:
-                        if (Environment.OSVersion.ServicePack.Trim() == "A")
+                        if ((Environment.OSVersion.Version.Build & 0xFFFF) == 2222) // 98 SE is build 2222 ("2222A")
                         {
                             return WindowsVersion.Windows_98SE;
                         }
