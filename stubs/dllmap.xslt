@@ -13,6 +13,7 @@
       <dllmap dll="i:shell32.dll" target="libshell32.so"/>
       <dllmap dll="i:kernel32" target="libkernel32.so"/>
       <dllmap dll="i:advapi32.dll" target="libadvapi32.so"/>
+      <dllmap dll="i:user32.dll" target="libuser32.so"/>
     </xsl:copy>
   </xsl:template>
 </xsl:stylesheet>

@@ -267,7 +267,7 @@ int ShellExecuteEx(SHELLEXECUTEINFO *info)
 typedef struct {
     void *hIcon;
     int32_t iIcon, dwAttributes;
-    char *szDisplayName, *szTypeName;  /* pointers, as the callers declare them (LPStr), not Windows' inline arrays */
+    char szDisplayName[260], szTypeName[80];  /* inline, of the callers' character set (CharSet.Auto: char on Mono) */
 } SHFILEINFO;
 
 /* Stand-in for SHGetFileInfo with SHGFI_ICON, as 001 IconHelper and 004 IconExtractor ask it (with
@@ -275,8 +275,7 @@ typedef struct {
  * here, so the icon is a blank (transparent) one of the size asked, 16 pixels with SHGFI_SMALLICON, else 32. On Mono
  * an HICON is a libgdiplus bitmap (Icon.FromHandle copies it with GdipCreateBitmapFromHICON), so it is made with
  * libgdiplus, GDI+ being started first when the process has not started it yet. Only hIcon is written: the callers
- * ask for no names, and their structure holds string pointers where Windows has inline arrays. The handle is left
- * to the caller, as on Windows. */
+ * ask for no names. The handle is left to the caller, as on Windows (the user32 stand-in's DestroyIcon frees it). */
 uintptr_t SHGetFileInfo(const char *path, uint32_t attributes, SHFILEINFO *info, uint32_t size, uint32_t flags)
 {
     static void *gdiplus;
