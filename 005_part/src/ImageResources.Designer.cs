@@ -1,19 +1,19 @@
 [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "2.0.0.0")]
 [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
-internal sealed class Resources2 {
+internal sealed class ImageResources {
 
     private static global::System.Resources.ResourceManager _resourceMan;
 
     private static global::System.Globalization.CultureInfo _resourceCulture;
 
-    internal Resources2() {
+    internal ImageResources() {
     }
 
     internal static global::System.Resources.ResourceManager GetResourceManager() {
         global::System.Resources.ResourceManager temp = _resourceMan;
         if ((temp == null)) {
             temp = new global::System.Resources.ResourceManager("MakeZenlazo.AppResources.Resources.ImageResources",
-                typeof(Resources2).Assembly);
+                typeof(ImageResources).Assembly);
             _resourceMan = temp;
         }
         return temp;
