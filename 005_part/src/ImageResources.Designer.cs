@@ -27,92 +27,92 @@ internal sealed class ImageResources {
         _resourceCulture = value;
     }
 
-    internal static System.Drawing.Icon GetIconResource1() {
+    internal static System.Drawing.Icon GetSearch1() {
         object obj = GetResourceManager().GetObject("search1", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource2() {
+    internal static System.Drawing.Icon GetSearch2() {
         object obj = GetResourceManager().GetObject("search2", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource3() {
+    internal static System.Drawing.Icon GetStart() {
         object obj = GetResourceManager().GetObject("start", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource4() {
+    internal static System.Drawing.Icon GetSettings() {
         object obj = GetResourceManager().GetObject("settings", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource5() {
+    internal static System.Drawing.Icon GetHelp() {
         object obj = GetResourceManager().GetObject("help", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource6() {
+    internal static System.Drawing.Icon GetExit1() {
         object obj = GetResourceManager().GetObject("exit1", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource7() {
+    internal static System.Drawing.Icon GetExit2() {
         object obj = GetResourceManager().GetObject("exit2", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource8() {
+    internal static System.Drawing.Icon GetAboutbox() {
         object obj = GetResourceManager().GetObject("aboutbox", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource9() {
+    internal static System.Drawing.Icon GetAboutbox32() {
         object obj = GetResourceManager().GetObject("aboutbox32", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource10() {
+    internal static System.Drawing.Icon GetFiles() {
         object obj = GetResourceManager().GetObject("files", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource11() {
+    internal static System.Drawing.Icon GetSoicon() {
         object obj = GetResourceManager().GetObject("soicon", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource12() {
+    internal static System.Drawing.Icon GetIcon12() {
         object obj = GetResourceManager().GetObject("icon12", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource13() {
+    internal static System.Drawing.Icon GetIcon13() {
         object obj = GetResourceManager().GetObject("icon13", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource14() {
+    internal static System.Drawing.Icon GetIcon14() {
         object obj = GetResourceManager().GetObject("icon14", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource15() {
+    internal static System.Drawing.Icon GetIcon15() {
         object obj = GetResourceManager().GetObject("icon15", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource16() {
+    internal static System.Drawing.Icon GetIcon16() {
         object obj = GetResourceManager().GetObject("icon16", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Icon GetIconResource17() {
+    internal static System.Drawing.Icon GetIcon17() {
         object obj = GetResourceManager().GetObject("icon17", _resourceCulture);
         return ((System.Drawing.Icon)(obj));
     }
 
-    internal static System.Drawing.Bitmap GetBitmapResource() {
+    internal static System.Drawing.Bitmap GetReg13() {
         object obj = GetResourceManager().GetObject("reg13", _resourceCulture);
         return ((System.Drawing.Bitmap)(obj));
     }

@@ -38,7 +38,7 @@ public sealed class RegistrationForm : Form {
     }
     void Form_Load() {
         Text = BuildInfo.GetApplicationName();
-        Icon = ImageResources.GetIconResource11();
+        Icon = ImageResources.GetSoicon();
         labelNew.Text = SO.msg_id_10044 + BuildInfo.GetApplicationName() + SO.msg_id_10045;
         LinkLabel1.Text = StringTable.WebsiteUrl;
 
