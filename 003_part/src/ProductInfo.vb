@@ -31,7 +31,7 @@ Public NotInheritable Class ProductInfo
     Return Process.GetCurrentProcess().ProcessName
   End Function
 
-  Public Shared Function TryAcquireSingleInstance() As Boolean
+  Public Shared Function IsAnotherInstanceRunning() As Boolean
     Dim createdNew As Boolean
     ' Returns True when a mutex with this name already existed. The name follows the process name,
     ' so renaming the executable changes it.

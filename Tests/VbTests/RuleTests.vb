@@ -97,11 +97,11 @@ Public Class RuleTests
 
     <Fact>
     Public Sub ASecondInstanceIsSeenAfterAGarbageCollection()
-        Assert.False(ProductInfo.TryAcquireSingleInstance())
+        Assert.False(ProductInfo.IsAnotherInstanceRunning())
         Assert.True(AppInfo.IsFirstInstance())
         GC.Collect()
         GC.WaitForPendingFinalizers()
-        Assert.True(ProductInfo.TryAcquireSingleInstance())
+        Assert.True(ProductInfo.IsAnotherInstanceRunning())
         Assert.False(AppInfo.IsFirstInstance())
     End Sub
 
