@@ -20,8 +20,7 @@ Public NotInheritable Class EntryList
   Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
     ' This enumerates the live list, so changing _list during a For Each throws
     ' InvalidOperationException.
-    Dim enum1 As System.Collections.IEnumerator = _list.GetEnumerator()
-    Return enum1
+    Return _list.GetEnumerator()
   End Function
 
   Public ReadOnly Property Item(ByVal index As Integer) As NormalizedName
