@@ -183,7 +183,7 @@ Public NotInheritable Class AccountLookup
   ''' the Win32 message on lookup failure, except code 1332, which falls through to the return.
   ''' </summary>
   Public Shared Function GetAccountName(ByVal sid As String) As String
-    Dim error1 As Integer
+    Dim lastError As Integer
     Dim pSid As IntPtr = IntPtr.Zero
 
     Dim cchName As Integer = 0
@@ -214,11 +214,11 @@ Public NotInheritable Class AccountLookup
     domainName = New StringBuilder(cchReferencedDomainName)
     accName = New StringBuilder(cchName)
     If Not LookupAccountSid(Nothing, pSid, accName, cchName, domainName, cchReferencedDomainName, snu) Then
-      error1 = Marshal.GetLastWin32Error()
-      If error1 <> 1332 Then
+      lastError = Marshal.GetLastWin32Error()
+      If lastError <> 1332 Then
         ' The SID memory is freed before the throw as well as on the normal path.
         If genericSid Then FreeSid(pSid) Else Marshal.FreeHGlobal(pSid)
-        Throw New Exception(New Win32Exception(error1).Message)
+        Throw New Exception(New Win32Exception(lastError).Message)
       End If
     End If
     If genericSid Then FreeSid(pSid) Else Marshal.FreeHGlobal(pSid)
