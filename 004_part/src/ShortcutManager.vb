@@ -9,7 +9,7 @@ Public NotInheritable Class ShortcutManager
     'Temp Paths
     Private foundFiles() As String = New String() {}
     'Start menu files
-    Private programfiles() As String
+    Private startMenuFiles() As String
     'Runtime path
     Private startupPath As String = System.Windows.Forms.Application.StartupPath
     ''' <summary>
@@ -161,7 +161,7 @@ Public NotInheritable Class ShortcutManager
         Return Len
     End Function
     'Collect files
-    Private Sub GetFilesSize(ByVal RootPath As String, ByVal IsBase As Boolean, ByVal Extern As String)
+    Private Sub CollectFiles(ByVal RootPath As String, ByVal IsBase As Boolean, ByVal Extern As String)
         Try
             ' Counting restarts only on a base call; nested and follow-up calls append to
             ' foundFiles.
@@ -172,7 +172,7 @@ Public NotInheritable Class ShortcutManager
                 fileCount += 1
             Next
             For Each d As String In Directory.GetDirectories(RootPath)
-                GetFilesSize(d, False, Extern)
+                CollectFiles(d, False, Extern)
             Next
         Catch ex As Exception
         End Try
@@ -198,7 +198,7 @@ Public NotInheritable Class ShortcutManager
         Return String.Empty
     End Function
     'Get app icon from registry
-    Private Function GetValidApps(File As String) As String
+    Private Function GetAppIconFromRegistry(File As String) As String
         Dim desc As String
         Dim roots(4) As RegistryKey
         roots(0) = Registry.ClassesRoot.OpenSubKey(EmbeddedStringTable.GetString(496044726))
@@ -223,21 +223,21 @@ Public NotInheritable Class ShortcutManager
         ' s is shared by all entries, so every slot that is filled must be reassigned for each
         ' entry or values leak from the previous one.
         Dim s(6) As String
-        programfiles = Walkfs()
-        Dim pp() As String = Nothing
+        startMenuFiles = Walkfs()
+        Dim savedList() As String = Nothing
         ' The saved list is read once before the loop. Entries whose display text is not in it are
         ' painted red, the same rule HighlightListItems uses.
         If GetHighlightSetting() AndAlso File.Exists(startupPath & EmbeddedStringTable.GetString(496043319)) Then
-            pp = ReadRijnSet()
+            savedList = ReadSavedList()
         End If
-        For Each j As String In regkey.GetSubKeyNames
+        For Each keyName As String In regkey.GetSubKeyNames
             Try
                 ' Exit Try skips this entry, but DoEvents below still runs.
-                If GetAdvancedSetting() AndAlso j.StartsWith(EmbeddedStringTable.GetString(496043344)) Then Exit Try
-                Using sKey As RegistryKey = regkey.OpenSubKey(j)
+                If GetAdvancedSetting() AndAlso keyName.StartsWith(EmbeddedStringTable.GetString(496043344)) Then Exit Try
+                Using sKey As RegistryKey = regkey.OpenSubKey(keyName)
                 If sKey.GetValueNames Is Nothing Then Exit Try
                 ' Get value name, uninstall string, icon and dates
-                s(4) = j
+                s(4) = keyName
                 s(0) = sKey.GetValue(EmbeddedStringTable.GetString(496043337), String.Empty)
                 s(3) = sKey.GetValue(EmbeddedStringTable.GetString(496043387), String.Empty)
                 ' Entries lacking either value are not listed.
@@ -254,7 +254,7 @@ Public NotInheritable Class ShortcutManager
                     s(5) = shortcut.WorkingDirectory
                 ElseIf shortcut.Path <> String.Empty Then
                     s(5) = Path.GetDirectoryName(shortcut.Path)
-                ElseIf Not j.StartsWith(EmbeddedStringTable.GetString(496049197)) AndAlso GetAbsPath(s(3)) <> String.Empty Then
+                ElseIf Not keyName.StartsWith(EmbeddedStringTable.GetString(496049197)) AndAlso GetAbsPath(s(3)) <> String.Empty Then
                     s(5) = GetAbsPath(s(3))
                 End If
                 s(2) = GetDate(sKey.GetValue(EmbeddedStringTable.GetString(496043442), String.Empty))
@@ -269,7 +269,7 @@ Public NotInheritable Class ShortcutManager
                 End If
 
                 If iconFile = String.Empty AndAlso s(4).StartsWith(EmbeddedStringTable.GetString(496049197)) Then
-                    iconFile = GetValidApps(s(4))
+                    iconFile = GetAppIconFromRegistry(s(4))
                 End If
                 If iconFile = String.Empty AndAlso shortcut.IconPath <> String.Empty Then
                     iconFile = shortcut.IconPath
@@ -282,7 +282,7 @@ Public NotInheritable Class ShortcutManager
                 End If
                 s(6) = String.Empty
                 If iconFile <> String.Empty Then
-                    Dim a As String
+                    Dim iconName As String
                     If InStr(iconFile, EmbeddedStringTable.GetString(496043458)) > 0 Then
                         Dim iconPath As String = iconFile.Split(",")(0)
                         Dim iconIndex As String = iconFile.Split(",")(1)
@@ -296,9 +296,9 @@ Public NotInheritable Class ShortcutManager
                     ' s(6) gets the icon file's name only for the matched extension, and not when
                     ' the names listed below match.
                     If (Path.GetExtension(iconFile.Split(",")(0)).ToLower = EmbeddedStringTable.GetString(496049746)) AndAlso InStr(iconFile.ToLower, EmbeddedStringTable.GetString(496043514)) <> 3 Then
-                        a = Path.GetFileNameWithoutExtension(iconFile)
-                        If a.ToLower <> EmbeddedStringTable.GetString(496043490) AndAlso a.ToLower <> EmbeddedStringTable.GetString(496043038) AndAlso a.ToLower <> EmbeddedStringTable.GetString(496043022) AndAlso a.ToLower <> EmbeddedStringTable.GetString(496043065) AndAlso a.ToLower <> EmbeddedStringTable.GetString(496043062) AndAlso a.ToLower <> EmbeddedStringTable.GetString(496043099) AndAlso a.ToLower <> EmbeddedStringTable.GetString(496043075) Then
-                            s(6) = a
+                        iconName = Path.GetFileNameWithoutExtension(iconFile)
+                        If iconName.ToLower <> EmbeddedStringTable.GetString(496043490) AndAlso iconName.ToLower <> EmbeddedStringTable.GetString(496043038) AndAlso iconName.ToLower <> EmbeddedStringTable.GetString(496043022) AndAlso iconName.ToLower <> EmbeddedStringTable.GetString(496043065) AndAlso iconName.ToLower <> EmbeddedStringTable.GetString(496043062) AndAlso iconName.ToLower <> EmbeddedStringTable.GetString(496043099) AndAlso iconName.ToLower <> EmbeddedStringTable.GetString(496043075) Then
+                            s(6) = iconName
                         End If
                     End If
                 End If
@@ -312,7 +312,7 @@ Public NotInheritable Class ShortcutManager
                 Else
                     curLItem.ImageIndex = 0
                 End If
-                If pp IsNot Nothing AndAlso Array.IndexOf(pp, s(0)) < 0 Then
+                If savedList IsNot Nothing AndAlso Array.IndexOf(savedList, s(0)) < 0 Then
                     curLItem.BackColor = Color.Red
                     curLItem.ForeColor = Color.White
                 End If
@@ -331,10 +331,10 @@ Public NotInheritable Class ShortcutManager
         ' Turning it off resets every item.
         If GetHighlightSetting() Then
             If File.Exists(startupPath & EmbeddedStringTable.GetString(496043319)) Then
-                Dim pp() As String = ReadRijnSet()
-                If Not pp Is Nothing Then
+                Dim savedList() As String = ReadSavedList()
+                If Not savedList Is Nothing Then
                     For Each item As System.Windows.Forms.ListViewItem In LV.Items
-                        If Array.IndexOf(pp, item.Text) < 0 Then
+                        If Array.IndexOf(savedList, item.Text) < 0 Then
                             item.BackColor = Color.Red
                             item.ForeColor = Color.White
                         End If
@@ -373,35 +373,35 @@ Public NotInheritable Class ShortcutManager
     End Function
     'Save list
     Public Sub ExportListToFile(ByVal LV As System.Windows.Forms.ListView)
-        ' Overwrites the file with one line per item text; ReadRijnSet reads it back.
-        Dim reader As System.IO.StreamWriter = New System.IO.StreamWriter(startupPath & EmbeddedStringTable.GetString(496043319), False)
+        ' Overwrites the file with one line per item text; ReadSavedList reads it back.
+        Dim writer As System.IO.StreamWriter = New System.IO.StreamWriter(startupPath & EmbeddedStringTable.GetString(496043319), False)
 
         Try
             For Each item As System.Windows.Forms.ListViewItem In LV.Items
-                reader.WriteLine(item.Text)
+                writer.WriteLine(item.Text)
             Next
         Catch exception As Exception
             System.Windows.Forms.MessageBox.Show(exception.Message, EmbeddedStringTable.GetString(496049591), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk)
         Finally
-            reader.Close()
+            writer.Close()
         End Try
     End Sub
     'Read saved list
-    Private Function ReadRijnSet() As String()
+    Private Function ReadSavedList() As String()
         Dim reader As StreamReader = New StreamReader(startupPath & EmbeddedStringTable.GetString(496043319))
         Dim str As String() = Nothing
-        Dim num As Short = 0
+        Dim count As Short = 0
 
         Try
 
             ' An empty file returns Nothing, which callers treat as no saved list.
             Do While reader.Peek >= 0
 
-                ReDim Preserve str(num)
+                ReDim Preserve str(count)
 
-                str(num) = reader.ReadLine()
+                str(count) = reader.ReadLine()
 
-                num = num + 1S
+                count = count + 1S
             Loop
         Catch exception As Exception
             System.Windows.Forms.MessageBox.Show(exception.Message, EmbeddedStringTable.GetString(496049591), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk)
@@ -416,7 +416,7 @@ Public NotInheritable Class ShortcutManager
         ' then s containing the shortcut name. Names containing the marker and shortcuts whose
         ' folder or target has the marker at position 3 are skipped. An empty string is returned
         ' if nothing matches.
-        For Each filePath As String In programfiles
+        For Each filePath As String In startMenuFiles
             Dim c = System.IO.Path.GetFileNameWithoutExtension(filePath).ToLower
             s = s.ToLower
             If Not (Not c.Contains(EmbeddedStringTable.GetString(496049621)) AndAlso s = c) OrElse _
@@ -427,7 +427,7 @@ Public NotInheritable Class ShortcutManager
             Return filePath
         Next
 
-        For Each filePath As String In programfiles
+        For Each filePath As String In startMenuFiles
             Dim c = System.IO.Path.GetFileNameWithoutExtension(filePath).ToLower
             s = s.ToLower
             If Not (Not c.Contains(EmbeddedStringTable.GetString(496049621)) AndAlso c.Contains(s)) OrElse _
@@ -438,7 +438,7 @@ Public NotInheritable Class ShortcutManager
             Return filePath
         Next
 
-        For Each filePath As String In programfiles
+        For Each filePath As String In startMenuFiles
             Dim c = System.IO.Path.GetFileNameWithoutExtension(filePath).ToLower
             s = s.ToLower
             If Not (Not c.Contains(EmbeddedStringTable.GetString(496049621)) AndAlso s.Contains(c)) OrElse _
@@ -454,30 +454,30 @@ Public NotInheritable Class ShortcutManager
     'Get uninstall info
     Public Function GetUninstallInfo(ByVal path As String) As String()
         ' Each of the three values falls back to the same default text when empty or missing.
-        Dim str2 As String() = New String(2) {}
+        Dim info As String() = New String(2) {}
         Dim key As RegistryKey = regkey.OpenSubKey(path)
 
         If (regkey.OpenSubKey(path).GetValue(EmbeddedStringTable.GetString(496043114), String.Empty) <> String.Empty) Then
-            str2(0) = regkey.OpenSubKey(path).GetValue(EmbeddedStringTable.GetString(496043114))
+            info(0) = regkey.OpenSubKey(path).GetValue(EmbeddedStringTable.GetString(496043114))
         Else
-            str2(0) = EmbeddedStringTable.GetString(496043161)
+            info(0) = EmbeddedStringTable.GetString(496043161)
         End If
 
 
         If (regkey.OpenSubKey(path).GetValue(EmbeddedStringTable.GetString(496043150), String.Empty) <> String.Empty) Then
-            str2(1) = regkey.OpenSubKey(path).GetValue(EmbeddedStringTable.GetString(496043150))
+            info(1) = regkey.OpenSubKey(path).GetValue(EmbeddedStringTable.GetString(496043150))
         Else
-            str2(1) = EmbeddedStringTable.GetString(496043161)
+            info(1) = EmbeddedStringTable.GetString(496043161)
         End If
 
 
         If (regkey.OpenSubKey(path).GetValue(EmbeddedStringTable.GetString(496043185), String.Empty) <> String.Empty) Then
-            str2(2) = regkey.OpenSubKey(path).GetValue(EmbeddedStringTable.GetString(496043185))
-            Return str2
+            info(2) = regkey.OpenSubKey(path).GetValue(EmbeddedStringTable.GetString(496043185))
+            Return info
         End If
 
-        str2(2) = EmbeddedStringTable.GetString(496043161)
-        Return str2
+        info(2) = EmbeddedStringTable.GetString(496043161)
+        Return info
     End Function
     'Check key exists
     Public Function HasSubKey(ByVal appname As String) As Boolean
@@ -489,7 +489,7 @@ Public NotInheritable Class ShortcutManager
         Dim root As String = Environment.GetFolderPath(Environment.SpecialFolder.StartMenu)
         ' The user's Start menu is scanned first, then a path built from it with the user name
         ' replaced. Both results go into foundFiles.
-        GetFilesSize(root, True, EmbeddedStringTable.GetString(496049625))
+        CollectFiles(root, True, EmbeddedStringTable.GetString(496049625))
         If InStr(root, EmbeddedStringTable.GetString(496049470) & Environment.UserName & EmbeddedStringTable.GetString(496049470)) > 0 Then
             root = root.Replace(Environment.UserName, EmbeddedStringTable.GetString(496049645))
         Else
@@ -505,7 +505,7 @@ Public NotInheritable Class ShortcutManager
             Next
             root = s
         End If
-        GetFilesSize(root, False, EmbeddedStringTable.GetString(496049625))
+        CollectFiles(root, False, EmbeddedStringTable.GetString(496049625))
         Return Me.foundFiles
     End Function
     'Get highlight setting
