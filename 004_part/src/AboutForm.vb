@@ -8,13 +8,13 @@ Public NotInheritable Class AboutForm
         InitializeComponent()
         'Add any constructor code after InitializeComponent() returns.
 
-        UoAbOnLoad()
+        InitializeApp()
     End Sub
     'Private Sub-procedures
     Private Sub AboutBox_Load(ByVal sender As Object, ByVal e As EventArgs)
     End Sub
     'Sub-procedures
-    Private Sub UoAbOnLoad()
+    Private Sub InitializeApp()
         ' The title here is fixed text and does not use the product name.
         Me.Text = "About BETA"
 

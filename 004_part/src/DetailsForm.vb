@@ -1,6 +1,6 @@
 Public NotInheritable Class DetailsForm
     Public Shared ListWindow As MainForm
-    Private PagePanel As ShortcutManager
+    Private Manager As ShortcutManager
 
     'Constructors
     Public Sub New()
@@ -51,17 +51,17 @@ Public NotInheritable Class DetailsForm
             Dim Item As ListViewItem = ListWindow.ResultsListView.Items.Item(Me.Method_CB.SelectedIndex)
 
             Me.PreviewIcon_Label.ImageIndex = Item.ImageIndex
-            PagePanel = New ShortcutManager()
+            Manager = New ShortcutManager()
             ' The fifth column's text is the key for both calls, and the result must have at least
             ' three entries.
-            Dim NeededInfo As String() = PagePanel.GetUninstallInfo(Item.SubItems(4).Text)
+            Dim NeededInfo As String() = Manager.GetUninstallInfo(Item.SubItems(4).Text)
 
             LinkLabel1.Text = NeededInfo(0)
             LinkLabel2.Text = NeededInfo(1)
             LinkLabel3.Text = NeededInfo(2)
 
             Me.ListView1.Items.Clear()
-            PagePanel.PopulateDetailItems(Item.SubItems(4).Text, ListView1)
+            Manager.PopulateDetailItems(Item.SubItems(4).Text, ListView1)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try

@@ -5,9 +5,9 @@ Partial Public NotInheritable Class ProgramFilesForm
 
         'This call is required by the Windows Form Designer.
         Me.InitializeComponent()
-        Me.SetForm2()
+        Me.InitializeApp()
     End Sub
-    Private Sub SetForm2()
+    Private Sub InitializeApp()
         Me.Text = AppInfo.GetProductName()
         Me.Icon = LocalizedResources.GetIcon2()
     End Sub
