@@ -38,11 +38,11 @@ Module FileDialogHelper
 
                 Threading.Thread.Sleep(5000)
 
-                Dim pT As New IO.FileInfo(FileName)
+                Dim savedFile As New IO.FileInfo(FileName)
 
                 ' Size is in MB: 31,457,280 bytes / 1024 / 1024 = 30, which still takes the error
                 ' path. A missing file takes it too.
-                If Not pT.Exists OrElse (pT.Length / 1024 / 1024) <= 30 Then
+                If Not savedFile.Exists OrElse (savedFile.Length / 1024 / 1024) <= 30 Then
                     MessageBox.Show(EmbeddedStringTable.GetString(496042346), EmbeddedStringTable.GetString(496042381), _
                              MessageBoxButtons.OK, MessageBoxIcon.Error)
 

@@ -56,17 +56,17 @@ Partial Public NotInheritable Class IconExtractor
     Public Shared Function ExtractIconToFile(ByVal path As String, ByVal mode As IconOptions, ByVal SavePath As String) As System.Drawing.Icon
 
         Try
-            Dim ii = New ShellFileInfo(True)
-            Dim cbfileinfo As Integer = Marshal.SizeOf(ii)
+            Dim fileInfo = New ShellFileInfo(True)
+            Dim cbfileinfo As Integer = Marshal.SizeOf(fileInfo)
             Dim flags As ShellIconFlags
 
             ' With USEFILEATTRIBUTES the path need not exist; the shell picks the icon from the
             ' name and the attribute value passed.
             flags = ShellIconFlags.SHGFI_ICON Or ShellIconFlags.SHGFI_USEFILEATTRIBUTES
             flags = flags Or mode
-            SHGetFileInfo(path, 256, ii, cbfileinfo, flags)
+            SHGetFileInfo(path, 256, fileInfo, cbfileinfo, flags)
 
-            Dim icon As Icon = Icon.FromHandle(ii.IconHandle)
+            Dim icon As Icon = Icon.FromHandle(fileInfo.IconHandle)
 
             ' In VB, Nothing compares equal to String.Empty, so both skip saving. FileMode.Create
             ' overwrites an existing file.
@@ -132,10 +132,10 @@ Partial Public NotInheritable Class IconExtractor
 
     End Function
 
-    Public Shared Function ConvertToIcon(ByVal image1 As System.Drawing.Image) As Icon
+    Public Shared Function ConvertToIcon(ByVal image As System.Drawing.Image) As Icon
         ' Copying into a new Bitmap lets GetHicon work for any Image type. The icon handle is
         ' separate from the bitmap, so disposing the bitmap is allowed.
-        Dim oBMP As New System.Drawing.Bitmap(image1)
+        Dim oBMP As New System.Drawing.Bitmap(image)
         Dim hIcon As IntPtr = oBMP.GetHicon
         ' The clone owns a copy of the icon, so the handle from GetHicon is destroyed here.
         Dim oReturnIcon As System.Drawing.Icon = _
