@@ -96,7 +96,7 @@ Partial Public NotInheritable Class ProgramFilesForm
     Private Sub btCheckAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Me.Cursor = Cursors.WaitCursor
         ListView1.Items.Clear()
-        Dim location As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ProgramFiles).ToString
+        Dim location As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ProgramFiles)
         ProgramScanner.GetBrokenPrograms(location, Me.ListView1, Me.ToolStripStatusLabel1)
         Me.Cursor = Cursors.Default
         ListView1_SelectedIndexChanged(Nothing, Nothing)

@@ -26,15 +26,13 @@ Public NotInheritable Class AppInfo
     ''' Returning the application's major file version part.
     ''' </summary>
     Public Shared Function GetFileMajorPart() As Integer
-        GetFileMajorPart = ThisFileVersionInfo.FileMajorPart
-        Return GetFileMajorPart
+        Return ThisFileVersionInfo.FileMajorPart
     End Function
     ''' <summary>
     ''' Returning the application's minor file version part.
     ''' </summary>
     Public Shared Function GetFileMinorPart() As Integer
-        GetFileMinorPart = ThisFileVersionInfo.FileMinorPart
-        Return GetFileMinorPart
+        Return ThisFileVersionInfo.FileMinorPart
     End Function
     ''' <summary>
     ''' Gets the application's actually executed process name.
@@ -88,7 +86,7 @@ Friend Module Program
                 Case Else
                     ' Shows the full exception text, with its stack trace. Main then returns and
                     ' the process ends.
-                    Dim severe As DialogResult = MessageBox.Show(ex.ToString(), EmbeddedStringTable.GetString(496045184), MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show(ex.ToString(), EmbeddedStringTable.GetString(496045184), MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Select
         End Try
     End Sub
