@@ -11,10 +11,10 @@ Public NotInheritable Class DetailsForm
         InitializeComponent()
         'Add any constructor code after InitializeComponent() returns.
 
-        Call CustomUninstall_Form_Load()
+        Call InitializeApp()
     End Sub
     'Sub procedures
-    Private Sub CustomUninstall_Form_Load()
+    Private Sub InitializeApp()
         ' The title comes from the entry assembly's file version info, so it follows the product
         ' name set at build time.
         Me.Text = AppInfo.GetProductName()
