@@ -1,4 +1,4 @@
-/* Stand-in for kernel32 LoadLibraryA / FreeLibrary as 002 ProgressDialog2.cs declares them (int module handles):
+/* Stand-in for kernel32 LoadLibraryA / FreeLibrary as 002 ProgressDialog.cs declares them (int module handles):
  * it loads the module for the progress dialog's animation. LoadLibraryA loads the named library with dlopen, from
  * the name as given (the product passes its hidden-string stand-in, a decimal number), and answers with a small
  * handle number, since the declared int can't hold a 64-bit one; 0 and error 126 (ERROR_MOD_NOT_FOUND) when it can't

@@ -2,7 +2,7 @@
  * LD_LIBRARY_PATH) to create a [ComImport] class or a Type.GetTypeFromCLSID type. It creates the two classes the
  * product uses, each a C object with its interfaces' vtables in the Windows SDK order (shobjidl.h, oleidl.h, objidl.h):
  *  - the shell's progress dialog ProgressDialogClass (002 Snippets/System/Windows/Forms/Interops/Forms.Interops.cs,
- *    called by ProgressDialog2.cs), CLSID F8383852-FCD3-11D1-A6B9-006097DF5BD4, with IProgressDialog and IOleWindow.
+ *    called by ProgressDialog.cs), CLSID F8383852-FCD3-11D1-A6B9-006097DF5BD4, with IProgressDialog and IOleWindow.
  *    The dialog is a host's window that can't be had here: the object writes what it is told to the stub log, as the
  *    window would show it, has no window and is never cancelled. Argument types are those Forms.Interops.cs marshals
  *    on 64-bit Mono: int window and module handles; SetProgress64's decimals come as Mono's decimal itself (its
