@@ -173,7 +173,7 @@ static const void *progress_vtbl[] = {QueryInterface, AddRef, Release, StartProg
                                       SetCancelMsg, Timer};
 static const void *window_vtbl[] = {OleQueryInterface, OleAddRef, OleRelease, GetWindow, ContextSensitiveHelp};
 
-/* The shell link object, as ShellShortcut uses it (g.IShellLinkA and g.IPersistFile in 002 ShellLinkInterop.cs):
+/* The shell link object, as ShellShortcut uses it (ShellLinkInterop.IShellLinkA and ShellLinkInterop.IPersistFile in 002 ShellLinkInterop.cs):
  * IPersistFile::Load reads the .lnk file (MS-SHLLINK: the 76-byte header, LinkFlags at offset 20; the
  * LinkTargetIDList, skipped; the LinkInfo's LocalBasePath and CommonPathSuffix, in the file's ANSI bytes) and
  * IShellLinkA::GetPath gives that target path, empty when the link has none. Nothing else is called: the other

@@ -2,7 +2,7 @@ using System;
 using System.Runtime.InteropServices;
 using System.Text;
 
-namespace g
+namespace ShellLinkInterop
 {
     /// <summary>
     /// The shell link object's interfaces that ShellShortcut uses, in the order of their native
@@ -13,7 +13,7 @@ namespace g
     [InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     public interface IShellLinkA
     {
-        void GetPath([Out, MarshalAs(UnmanagedType.LPStr)] StringBuilder pszFile, int cch, out PathFlags pfd, PathResolveFlags fFlags);
+        void GetPath([Out, MarshalAs(UnmanagedType.LPStr)] StringBuilder pszFile, int cch, out FindData pfd, PathResolveFlags fFlags);
         void GetIDList(out IntPtr ppidl);
         void SetIDList(IntPtr pidl);
         void GetDescription([Out, MarshalAs(UnmanagedType.LPStr)] StringBuilder pszName, int cch);
@@ -51,7 +51,7 @@ namespace g
     /// The find data of the link's target (WIN32_FIND_DATAA) that GetPath fills.
     /// </summary>
     [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Ansi, Pack = 4)]
-    public struct PathFlags
+    public struct FindData
     {
         public int dwFileAttributes;
         public long ftCreationTime;

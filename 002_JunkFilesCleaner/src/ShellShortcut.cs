@@ -16,18 +16,18 @@ using System.Text;
 			public static extern bool DestroyIcon(IntPtr pIcon);
 		}
 
-		private g.IShellLinkA shellLink;
+		private ShellLinkInterop.IShellLinkA shellLink;
 		private string shortcutPath;
 		public ShellShortcut(string path)
 		{
 			Guid rclsid = new Guid("00021401-0000-0000-C000-000000000046");
 			Guid guid = rclsid;
 			Type typeFromCLSID = Type.GetTypeFromCLSID(guid);
-			shellLink = (g.IShellLinkA)Activator.CreateInstance(typeFromCLSID);
+			shellLink = (ShellLinkInterop.IShellLinkA)Activator.CreateInstance(typeFromCLSID);
 			shortcutPath = path;
 			if (File.Exists(path))
 			{
-				((g.IPersistFile)shellLink).Load(path, 0);
+				((ShellLinkInterop.IPersistFile)shellLink).Load(path, 0);
 			}
 		}
 		public void Dispose()
@@ -40,7 +40,7 @@ using System.Text;
 		}
 		public void Save()
 		{
-			((g.IPersistFile)shellLink).Save(shortcutPath, true);
+			((ShellLinkInterop.IPersistFile)shellLink).Save(shortcutPath, true);
 		}
 		public string GetArguments()
 		{
@@ -107,9 +107,9 @@ using System.Text;
 		}
 		public string GetTargetPath()
 		{
-			g.PathFlags data;
+			ShellLinkInterop.FindData data;
 			StringBuilder stringBuilder = new StringBuilder(260);
-			shellLink.GetPath(stringBuilder, stringBuilder.Capacity, out data, g.PathResolveFlags.UncPriority);
+			shellLink.GetPath(stringBuilder, stringBuilder.Capacity, out data, ShellLinkInterop.PathResolveFlags.UncPriority);
 			return stringBuilder.ToString();
 		}
 		public void SetTargetPath(string targetPath)
