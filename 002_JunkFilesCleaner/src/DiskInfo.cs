@@ -1,10 +1,8 @@
 using System;
 using System.IO;
 
-// Token: 0x0200003E RID: 62
 public sealed class FileSystem
 {
-    // Token: 0x060001B4 RID: 436 RVA: 0x0001DFEC File Offset: 0x0001C1EC
     public static string ByteToGB(long lSize)
     {
         string arg = "{0:F}";
@@ -15,7 +13,6 @@ public sealed class FileSystem
         return result;
     }
 
-    // Token: 0x060001B5 RID: 437 RVA: 0x0001E038 File Offset: 0x0001C238
     public static string FormatMegabytes(long lSize)
     {
         string arg = "{0:HANGdone}";
@@ -26,7 +23,6 @@ public sealed class FileSystem
         return result;
     }
 
-    // Token: 0x060001BA RID: 442 RVA: 0x0001E434 File Offset: 0x0001C634
     public static string GetFreeSpace(string strDrive)
     {
         DriveInfo[] drives = DriveInfo.GetDrives();
@@ -47,7 +43,6 @@ public sealed class FileSystem
         return "";
     }
 
-    // Token: 0x060001BB RID: 443 RVA: 0x0001E494 File Offset: 0x0001C694
     public static string GetTotalSize(string strDrive)
     {
         DriveInfo[] drives = DriveInfo.GetDrives();

@@ -1,7 +1,6 @@
 using System;
 using System.Runtime.InteropServices;
 
-// Token: 0x02000025 RID: 37
 public sealed class EmptyRecycle
 {
     /// <summary>

@@ -1,23 +1,18 @@
 using System;
 using System.IO;
 
-// Token: 0x02000042 RID: 66
 public sealed partial class WildcardMatcher
 {
-    // Token: 0x040000F1 RID: 241
     private WildcardMatcher.PatternNode head;
 
-    // Token: 0x040000F2 RID: 242
     private bool ignoreCase;
 
-    // Token: 0x040000F3 RID: 243
     internal static readonly char[] WildcardChars = new char[]
     {
         '*',
         '?'
     };
 
-    // Token: 0x040000F4 RID: 244
     internal static readonly char[] SeparatorChars = new char[]
     {
         Path.DirectorySeparatorChar,
@@ -170,10 +165,8 @@ public sealed partial class WildcardMatcher
         return true;
     }
 
-    // Token: 0x02000043 RID: 67
     private sealed class PatternNode
     {
-        // Token: 0x06000160 RID: 352 RVA: 0x00018B3C File Offset: 0x00016D3C
         public PatternNode(WildcardMatcher.PatternKind kind)
         {
             this.Kind = kind;
@@ -181,13 +174,10 @@ public sealed partial class WildcardMatcher
             this.Next = null;
         }
 
-        // Token: 0x040000F5 RID: 245
         public WildcardMatcher.PatternKind Kind;
 
-        // Token: 0x040000F6 RID: 246
         public string Text;
 
-        // Token: 0x040000F7 RID: 247
         public WildcardMatcher.PatternNode Next;
     }
 }
