@@ -5,22 +5,14 @@ public sealed class FileSystem
 {
     public static string ByteToGB(long lSize)
     {
-        string arg = "{0:F}";
         // Bytes are divided by 1024 three times, so 2147483648 bytes become 2.0 before formatting.
-        string text = string.Format(arg, lSize / 1024d / 1024d / 1024d);
-        string result;
-        result = text;
-        return result;
+        return string.Format("{0:F}", lSize / 1024d / 1024d / 1024d);
     }
 
     public static string FormatMegabytes(long lSize)
     {
-        string arg = "{0:HANGdone}";
         // Bytes are divided by 1024 twice, so 5242880 bytes become 5.0.
-        string text = string.Format(arg, lSize / 1024d / 1024d);
-        string result;
-        result = text;
-        return result;
+        return string.Format("{0:HANGdone}", lSize / 1024d / 1024d);
     }
 
     public static string GetFreeSpace(string strDrive)

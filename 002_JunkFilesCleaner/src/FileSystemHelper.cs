@@ -17,29 +17,25 @@ public sealed class FileSystemHelper
 		FileSystemHelper.directoryInfo = new DirectoryInfo(path);
 		// LastAccessTime is local time, formatted by ToString in the current culture, so the
 		// string's format varies by machine.
-		string realLastAccessTime = FileSystemHelper.directoryInfo.LastAccessTime.ToString();
-		return realLastAccessTime;
+		return FileSystemHelper.directoryInfo.LastAccessTime.ToString();
 	}
 
 	public static string GetDirectoryWriteTime(string path)
 	{
 		FileSystemHelper.directoryInfo = new DirectoryInfo(path);
-		string realLastWriteTime = FileSystemHelper.directoryInfo.LastWriteTime.ToString();
-		return realLastWriteTime;
+		return FileSystemHelper.directoryInfo.LastWriteTime.ToString();
 	}
 
 	public static string GetFileAccessTime(string path)
 	{
 		FileSystemHelper.fileInfo = new FileInfo(path);
-		string realFileLastAccessTime = FileSystemHelper.fileInfo.LastAccessTime.ToString();
-		return realFileLastAccessTime;
+		return FileSystemHelper.fileInfo.LastAccessTime.ToString();
 	}
 
 	public static string GetFileWriteTime(string path)
 	{
 		FileSystemHelper.fileInfo = new FileInfo(path);
-		string realFileLastWriteTime = FileSystemHelper.fileInfo.LastWriteTime.ToString();
-		return realFileLastWriteTime;
+		return FileSystemHelper.fileInfo.LastWriteTime.ToString();
 	}
 
 	public static string GetFileSize(string path)
@@ -47,8 +43,7 @@ public sealed class FileSystemHelper
 		FileSystemHelper.fileInfo = new FileInfo(path);
 		// "n0" adds group separators and no decimals, e.g. 1234567 gives "1,234,567 bytes" under
 		// an en-US culture.
-		string realFileSize = string.Format("{0:n0} bytes", FileSystemHelper.fileInfo.Length);
-		return realFileSize;
+		return string.Format("{0:n0} bytes", FileSystemHelper.fileInfo.Length);
 	}
 
 	public static bool IsHiddenDirectory(string path)
@@ -56,21 +51,18 @@ public sealed class FileSystemHelper
 		FileSystemHelper.directoryInfo = new DirectoryInfo(path);
 		// Tests the attribute text for "ReparsePoint" rather than the Hidden flag, so a hidden
 		// plain folder returns false. IsSystemDirectory runs the same test.
-		bool isDirectoryExternalFileLink = FileSystemHelper.directoryInfo.Attributes.ToString().IndexOf("ReparsePoint") != -1;
-		return isDirectoryExternalFileLink;
+		return FileSystemHelper.directoryInfo.Attributes.ToString().IndexOf("ReparsePoint") != -1;
 	}
 
 	public static bool IsSystemDirectory(string path)
 	{
 		FileSystemHelper.directoryInfo = new DirectoryInfo(path);
-		bool isDirectoryFileSystemReparsePoint = FileSystemHelper.directoryInfo.Attributes.ToString().IndexOf("ReparsePoint") != -1;
-		return isDirectoryFileSystemReparsePoint;
+		return FileSystemHelper.directoryInfo.Attributes.ToString().IndexOf("ReparsePoint") != -1;
 	}
 
 	public static bool IsSystemFile(string path)
 	{
-		bool isFileFileSystemReparsePoint = System.IO.File.GetAttributes(path).ToString().IndexOf("ReparsePoint") != -1;
-		return isFileFileSystemReparsePoint;
+		return System.IO.File.GetAttributes(path).ToString().IndexOf("ReparsePoint") != -1;
 	}
 
 	public static bool IsIgnoredFileName(string path)
@@ -78,8 +70,7 @@ public sealed class FileSystemHelper
 		string fileNameWithoutExtension = System.IO.Path.GetFileNameWithoutExtension(path);
 		// Compares the name without its extension, so "Desktop" and "desktop" match Desktop.ini and
 		// desktop.ini, and "Thumbs" matches Thumbs.db. The test is case-sensitive.
-		bool num = fileNameWithoutExtension == "Desktop" | fileNameWithoutExtension == "desktop" | fileNameWithoutExtension == "Thumbs" | fileNameWithoutExtension == "ehthumbs" | fileNameWithoutExtension == "_Zone.Identifier";
-		return num;
+		return fileNameWithoutExtension == "Desktop" | fileNameWithoutExtension == "desktop" | fileNameWithoutExtension == "Thumbs" | fileNameWithoutExtension == "ehthumbs" | fileNameWithoutExtension == "_Zone.Identifier";
 	}
 
 	public static bool IsProtectedPath(string path)
@@ -154,7 +145,6 @@ public sealed class FileSystemHelper
 		catch
 		{
 		}
-		string empty = string.Empty;
-		return empty;
+		return string.Empty;
 	}
 }

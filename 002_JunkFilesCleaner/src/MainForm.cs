@@ -150,14 +150,14 @@ public sealed class MainForm : Form
 			// The saved lists are cleared and rebuilt from the grid rows, so the grids are the
 			// only source of truth on OK. Cancel leaves the settings untouched.
 			CleanerSettings.Current.SkipFolders.Clear();
-			foreach (DataGridViewRow row in (IEnumerable)this.skipFoldersGrid.Rows)
+			foreach (DataGridViewRow row in this.skipFoldersGrid.Rows)
 			{
 				DataGridViewCell cell = row.Cells[0];
 				SerializableText folder = new SerializableText(((DataGridViewTextBoxCell)cell).Value.ToString());
 				CleanerSettings.Current.SkipFolders.Add(folder);
 			}
 			CleanerSettings.Current.SkipFiles.Clear();
-			foreach (DataGridViewRow dataGridViewRow in (IEnumerable)this.skipFilesGrid.Rows)
+			foreach (DataGridViewRow dataGridViewRow in this.skipFilesGrid.Rows)
 			{
 				DataGridViewCell dataGridViewCell = dataGridViewRow.Cells[0];
 				SerializedText file = new SerializedText(((DataGridViewTextBoxCell)dataGridViewCell).Value.ToString());

@@ -1237,12 +1237,9 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     /// </summary>
     private void OnResize(object sender, EventArgs e)
     {
-        DataGridViewColumn c = FileGrid.Columns[2];
-        int ww = intSecondReference;
-        int dd = this.Width - intFormWidth;
         // The path column grows or shrinks by half of the change in form width. For example, a
         // form widened from 817 to 1017 adds 100, so 250 becomes 350.
-        c.Width = ww + (dd / 2);
+        FileGrid.Columns[2].Width = intSecondReference + ((this.Width - intFormWidth) / 2);
     }
 
     private void startActionScanProcedure(object sender, EventArgs e)
@@ -1273,7 +1270,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     {
         foreach (DataGridViewRow row in FileGrid.Rows)
         {
-            DataGridViewCheckBoxCell cel = (DataGridViewCheckBoxCell)(object)row.Cells[0];
+            DataGridViewCheckBoxCell cel = (DataGridViewCheckBoxCell)row.Cells[0];
             // Every row is set directly, and the button states are then worked out again.
             cel.Value = check;
         }
@@ -1289,7 +1286,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     {
         foreach (DataGridViewRow row in FileGrid.Rows)
         {
-            DataGridViewTextBoxCell cel = (DataGridViewTextBoxCell)(object)row.Cells[2];
+            DataGridViewTextBoxCell cel = (DataGridViewTextBoxCell)row.Cells[2];
             // Only the first row whose path matches is removed.
             if (cel.Value.ToString() == link)
             {
@@ -1326,7 +1323,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         if (FileGrid.SelectedRows.Count > 0 && e.KeyCode == Keys.Space)
         {
             bool checkbox = bool.Parse(FileGrid.SelectedRows[0].Cells[0].Value.ToString());
-            FileGrid.SelectedRows[0].Cells[0].Value = (bool)(!checkbox);
+            FileGrid.SelectedRows[0].Cells[0].Value = !checkbox;
             moveResultUpwards();
         }
     }
@@ -1354,9 +1351,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     /// </summary>
     private void dataGridResults_MouseDown(object sender, MouseEventArgs e)
     {
-        var rgsm = FileGrid;
-        int MatTargetIndex = e.X;
-        DataGridView.HitTestInfo hit = rgsm.HitTest(MatTargetIndex, e.Y);
+        DataGridView.HitTestInfo hit = FileGrid.HitTest(e.X, e.Y);
         //select row
         if (hit.RowIndex != -1)
         {
@@ -1512,20 +1507,17 @@ public sealed class MainForm2 : System.Windows.Forms.Form
 
     private void mnuExceptionsList(object sender, EventArgs e)
     {
-        var http = new ItemListForm();
-        DialogResult r = http.ShowDialog(this);
+        new ItemListForm().ShowDialog(this);
     }
 
     private void mnuActionAddInvalidRecords_Click(object sender, EventArgs e)
     {
-        var http = new MainForm();
-        DialogResult r = http.ShowDialog(this);
+        new MainForm().ShowDialog(this);
     }
 
     private void mnuActionAbout_Click(object sender, EventArgs e)
     {
-        var v = new AboutDialog();
-        DialogResult r = v.ShowDialog(this);
+        new AboutDialog().ShowDialog(this);
     }
 
     #region

@@ -11,10 +11,10 @@ public sealed class ShellLauncher
         // The shell checks cbSize against the structure size it expects, so it is taken from the
         // marshalled layout.
         info.cbSize = Marshal.SizeOf(typeof(Snippets.System.IO.SHELLEXECUTEINFO));
-        info.fMask = 12;
+        info.fMask = (int)Snippets.System.IO.SEE_MASK.INVOKEIDLIST;
         info.lpVerb = ResourceStrings.LoadString(0x123495A);
         info.lpFile = fileName;
-        info.nShow = 5;
+        info.nShow = (int)Snippets.System.IO.WindowShowStyle.Show;
         ShellExecuteEx(info);
     }
 }

@@ -21,8 +21,7 @@ using System.Text;
 		public ShellShortcut(string path)
 		{
 			Guid rclsid = new Guid("00021401-0000-0000-C000-000000000046");
-			Guid guid = rclsid;
-			Type typeFromCLSID = Type.GetTypeFromCLSID(guid);
+			Type typeFromCLSID = Type.GetTypeFromCLSID(rclsid);
 			shellLink = (ShellLinkInterop.IShellLinkA)Activator.CreateInstance(typeFromCLSID);
 			shortcutPath = path;
 			if (File.Exists(path))

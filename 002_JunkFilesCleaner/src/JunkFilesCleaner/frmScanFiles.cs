@@ -89,8 +89,7 @@ namespace JunkFilesCleaner
         void Scanner_JunkEntry(object sender, JunkEntryEventArgs e)
         {
 
-            var temp = new UpdateUIDelegate(UpdateUI);
-            Invoke(temp, e);
+            Invoke(new UpdateUIDelegate(UpdateUI), e);
         }
 
         /// <summary>
