@@ -75,12 +75,12 @@ public sealed class FileSystemHelper
 
 	public static bool IsProtectedPath(string path)
 	{
-		bool num;
-		WildcardMatcher value = new WildcardMatcher("Taskbar", true);
-		WildcardMatcher str = new WildcardMatcher("NDF_EN.txt", true);
+		bool isProtected;
+		WildcardMatcher taskbarPattern = new WildcardMatcher("Taskbar", true);
+		WildcardMatcher ndfPattern = new WildcardMatcher("NDF_EN.txt", true);
 		// The path's file name is lowercased before matching. A name matching either pattern is
 		// never protected, even if it is a reparse point.
-		if (!value.IsMatch(Path.GetFileName(path).ToLower()) && !str.IsMatch(Path.GetFileName(path).ToLower()))
+		if (!taskbarPattern.IsMatch(Path.GetFileName(path).ToLower()) && !ndfPattern.IsMatch(Path.GetFileName(path).ToLower()))
 		{
 			// The path goes to DirectoryInfo even if it names a file. The attributes come from the
 			// same entry either way.
@@ -88,32 +88,32 @@ public sealed class FileSystemHelper
 			bool isDirectoryFileSystemReparsePoint = FileSystemHelper.directoryInfo.Attributes.ToString().IndexOf("ReparsePoint") != -1;
 			if (isDirectoryFileSystemReparsePoint)
 			{
-				num = true;
+				isProtected = true;
 			}
 			else
 			{
-				num = false;
+				isProtected = false;
 			}
 		}
 		else
 		{
-			num = false;
+			isProtected = false;
 		}
-		return num;
+		return isProtected;
 	}
 
 	public static bool IsHiddenFile(string path)
 	{
-		bool num;
+		bool isHidden;
 		if (System.IO.File.GetAttributes(path).ToString().IndexOf("ReparsePoint") != -1)
 		{
-			num = true;
+			isHidden = true;
 		}
 		else
 		{
-			num = false;
+			isHidden = false;
 		}
-		return num;
+		return isHidden;
 	}
 
 	public static string ComputeFileHash(string path)
@@ -130,15 +130,15 @@ public sealed class FileSystemHelper
 				{
 					mD5CryptoServiceProvider.ComputeHash(fileStreams);
 					byte[] digest = mD5CryptoServiceProvider.Hash;
-					StringBuilder str = new StringBuilder();
-					int num = 0;
-					while (num < digest.Length)
+					StringBuilder result = new StringBuilder();
+					int index = 0;
+					while (index < digest.Length)
 					{
-						byte value = digest[num];
-						str.Append(string.Format("{0:x2}", value));
-						num++;
+						byte value = digest[index];
+						result.Append(string.Format("{0:x2}", value));
+						index++;
 					}
-					return str.ToString();
+					return result.ToString();
 				}
 			}
 		}

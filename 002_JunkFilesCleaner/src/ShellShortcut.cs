@@ -63,22 +63,22 @@ using System.Text;
 		}
 		public Icon GetIcon()
 		{
-			int num = 0;
+			int iconIndex = 0;
 			StringBuilder stringBuilder = new StringBuilder(260);
-			shellLink.GetIconLocation(stringBuilder, stringBuilder.Capacity, ref num);
-			IntPtr intPtr = ShellNativeMethods.ExtractIcon(Marshal.GetHINSTANCE(GetType().Module), stringBuilder.ToString(), num);
+			shellLink.GetIconLocation(stringBuilder, stringBuilder.Capacity, ref iconIndex);
+			IntPtr iconHandle = ShellNativeMethods.ExtractIcon(Marshal.GetHINSTANCE(GetType().Module), stringBuilder.ToString(), iconIndex);
 			Icon result;
-			if (intPtr.ToInt32() == 0)
+			if (iconHandle.ToInt32() == 0)
 			{
 				result = null;
 			}
 			else
 			{
-				Icon icon = Icon.FromHandle(intPtr);
-				Icon icon2 = (Icon)icon.Clone();
+				Icon icon = Icon.FromHandle(iconHandle);
+				Icon iconCopy = (Icon)icon.Clone();
 				icon.Dispose();
-				ShellNativeMethods.DestroyIcon(intPtr);
-				result = icon2;
+				ShellNativeMethods.DestroyIcon(iconHandle);
+				result = iconCopy;
 			}
 			return result;
 		}
@@ -95,9 +95,9 @@ using System.Text;
 		}
 		public string GetIconPath()
 		{
-			int num = 0;
+			int iconIndex = 0;
 			StringBuilder stringBuilder = new StringBuilder(260);
-			shellLink.GetIconLocation(stringBuilder, stringBuilder.Capacity, ref num);
+			shellLink.GetIconLocation(stringBuilder, stringBuilder.Capacity, ref iconIndex);
 			return stringBuilder.ToString();
 		}
 		public void SetIconPath(string iconPath)
@@ -121,10 +121,10 @@ using System.Text;
 		}
 		public ProcessWindowStyle GetWindowStyle()
 		{
-			int num = 0;
-			shellLink.GetShowCmd(ref num);
+			int cmdShow = 0;
+			shellLink.GetShowCmd(ref cmdShow);
 			ProcessWindowStyle result;
-			switch (num)
+			switch (cmdShow)
 			{
 				case 2:
 					result = ProcessWindowStyle.Minimized;

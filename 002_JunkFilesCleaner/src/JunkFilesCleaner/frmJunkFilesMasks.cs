@@ -211,15 +211,15 @@ namespace JunkFilesCleaner
 		private void InsertJunkFileType(JunkFileType file)
 		{
 			DataGridViewRow row = new DataGridViewRow();
-			DataGridViewCheckBoxCell Column1 = new DataGridViewCheckBoxCell();
-			Column1.Value = file.Enable;
-			row.Cells.Add(Column1);
-			DataGridViewTextBoxCell Column2 = new DataGridViewTextBoxCell();
-			Column2.Value = file.Mask;
-			row.Cells.Add(Column2);
-			DataGridViewTextBoxCell Column3 = new DataGridViewTextBoxCell();
-			Column3.Value = file.Descr;
-			row.Cells.Add(Column3);
+			DataGridViewCheckBoxCell enableCell = new DataGridViewCheckBoxCell();
+			enableCell.Value = file.Enable;
+			row.Cells.Add(enableCell);
+			DataGridViewTextBoxCell maskCell = new DataGridViewTextBoxCell();
+			maskCell.Value = file.Mask;
+			row.Cells.Add(maskCell);
+			DataGridViewTextBoxCell descrCell = new DataGridViewTextBoxCell();
+			descrCell.Value = file.Descr;
+			row.Cells.Add(descrCell);
 			dgvJunkFileMasks.Rows.Add(row);
 		}
 
@@ -377,14 +377,14 @@ namespace JunkFilesCleaner
 			Config.Instance.JunkFileTypes.Clear();
 			foreach (DataGridViewRow row in dgvJunkFileMasks.Rows)
 			{
-				DataGridViewCheckBoxCell cell1 = (DataGridViewCheckBoxCell)row.Cells[0];
-				bool enabled = Boolean.Parse(cell1.Value.ToString());
+				DataGridViewCheckBoxCell enableCell = (DataGridViewCheckBoxCell)row.Cells[0];
+				bool enabled = Boolean.Parse(enableCell.Value.ToString());
 
-				DataGridViewTextBoxCell cell2 = (DataGridViewTextBoxCell)row.Cells[1];
-				string mask = cell2.Value.ToString();
+				DataGridViewTextBoxCell maskCell = (DataGridViewTextBoxCell)row.Cells[1];
+				string mask = maskCell.Value.ToString();
 
-				DataGridViewTextBoxCell cell3 = (DataGridViewTextBoxCell)row.Cells[2];
-				string descr = cell3.Value.ToString();
+				DataGridViewTextBoxCell descrCell = (DataGridViewTextBoxCell)row.Cells[2];
+				string descr = descrCell.Value.ToString();
 
 				Config.Instance.JunkFileTypes.Add(new JunkFileType(mask, descr, enabled));
 			}
