@@ -17,7 +17,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     /// <summary>
     /// Initial width of the path column
     /// </summary>
-    private int intSecondReference;
+    private int intPathColumnWidth;
     private ProgressDialog2 clsWorker;
     private ToolStrip toolStrip;
     private StatusStrip statusStrip;
@@ -124,7 +124,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         intFormWidth = this.Width;
         // Column 2 is the File/Folder path column, and its width at startup is the base for
         // OnResize.
-        intSecondReference = this.FileGrid.Columns[2].Width;
+        intPathColumnWidth = this.FileGrid.Columns[2].Width;
         this.toolStripBtnStart.Image = miStart.Image = AppIcons.getIconStartScan().ToBitmap();
         this.toolStripBtnCheck.Image = miCheckAll.Image = tsmenuCheck.Image = AppIcons.getIconActionButtonCheckAll().ToBitmap();
         this.toolStripBtnUnCheck.Image = miUncheckAll.Image = tsmenuUncheck.Image = AppIcons.getIconActionButtonUncheckAll().ToBitmap();
@@ -139,15 +139,15 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         miExceptionsList.Image = AppIcons.getIconExceptions().ToBitmap();
 
         var searchAnyway = new TreeNode(Strings_.MainJFC("SearchAnywayPartner.GroupTargetsLabel.Text"));
-        searchAnyway.Nodes.Add(generateCheckingTargetBins(Strings_.MainJFC("MainForm.CustomScanLabel.Text"), SearchKind.search_by_custom_masks));
-        searchAnyway.Nodes.Add(generateCheckingTargetBins(Strings_.MainJFC("TargetedArtifact.ObsoleteStartMenuShortcuts"), SearchKind.search_invalid_start_menu));
-        searchAnyway.Nodes.Add(generateCheckingTargetBins(Strings_.MainJFC("TargetedArtifact.TemporaryFiles"), SearchKind.search_temporary_files));
-        searchAnyway.Nodes.Add(generateCheckingTargetBins(Strings_.MainJFC("TargetedArtifact.ObsoleteFilesInProgramFiles"), SearchKind.search_obsolete_files_in_Program_Files));
-        searchAnyway.Nodes.Add(generateCheckingTargetBins(Strings_.MainJFC("TargetedArtifact.UnusableShortcuts"), SearchKind.search_invalid_shortcuts));
-        searchAnyway.Nodes.Add(generateCheckingTargetBins(Strings_.MainJFC("TargetedArtifact.UnwantedMSI"), SearchKind.search_invalid_msi_files));
-        searchAnyway.Nodes.Add(generateCheckingTargetBins(Strings_.MainJFC("TargetedArtifact.UnwantedFolders"), SearchKind.search_invalid_folders));
-        searchAnyway.Nodes.Add(generateCheckingTargetBins(Strings_.MainJFC("TargetedArtifact.EmptyFolders"), SearchKind.search_empty_folder));
-        searchAnyway.Nodes.Add(generateCheckingTargetBins(Strings_.MainJFC("TargetedArtifact.EmptyFiles"), SearchKind.search_empty_files));
+        searchAnyway.Nodes.Add(createCategoryNode(Strings_.MainJFC("MainForm.CustomScanLabel.Text"), SearchKind.search_by_custom_masks));
+        searchAnyway.Nodes.Add(createCategoryNode(Strings_.MainJFC("TargetedArtifact.ObsoleteStartMenuShortcuts"), SearchKind.search_invalid_start_menu));
+        searchAnyway.Nodes.Add(createCategoryNode(Strings_.MainJFC("TargetedArtifact.TemporaryFiles"), SearchKind.search_temporary_files));
+        searchAnyway.Nodes.Add(createCategoryNode(Strings_.MainJFC("TargetedArtifact.ObsoleteFilesInProgramFiles"), SearchKind.search_obsolete_files_in_Program_Files));
+        searchAnyway.Nodes.Add(createCategoryNode(Strings_.MainJFC("TargetedArtifact.UnusableShortcuts"), SearchKind.search_invalid_shortcuts));
+        searchAnyway.Nodes.Add(createCategoryNode(Strings_.MainJFC("TargetedArtifact.UnwantedMSI"), SearchKind.search_invalid_msi_files));
+        searchAnyway.Nodes.Add(createCategoryNode(Strings_.MainJFC("TargetedArtifact.UnwantedFolders"), SearchKind.search_invalid_folders));
+        searchAnyway.Nodes.Add(createCategoryNode(Strings_.MainJFC("TargetedArtifact.EmptyFolders"), SearchKind.search_empty_folder));
+        searchAnyway.Nodes.Add(createCategoryNode(Strings_.MainJFC("TargetedArtifact.EmptyFiles"), SearchKind.search_empty_files));
         this.CategoryTree.Nodes.Add(searchAnyway);
         this.CategoryTree.AfterCheck += new TreeViewEventHandler(NodeAfterCheckedInterceptor);
         // Checking the group after AfterCheck is hooked cascades through the handler, so every
@@ -207,25 +207,25 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         }
     }
 
-    private TreeNode generateCheckingTargetBins(string prefix, SearchKind _args)
+    private TreeNode createCategoryNode(string caption, SearchKind kind)
     {
-        var ret = new TreeNode(prefix);
-        ret.Tag = _args;
+        var ret = new TreeNode(caption);
+        ret.Tag = kind;
         return ret;
     }
 
     /// <summary>
     /// Shows the file in Explorer
     /// </summary>
-    /// <param name="file2call"></param>
-    private void redirectDesktop(string file2call)
+    /// <param name="path"></param>
+    private void openFolder(string path)
     {
         try
         {
             string URL = @"explorer.exe";
             // Explorer opens a new window with the item highlighted; the path is quoted so that
             // spaces survive. Any failure to start it is ignored.
-            string Arguments = @"shell:::{645FF040-5081-101B-9F08-00AA002F954E} /n,/e,/select," + "\"" + file2call + "\"";
+            string Arguments = @"shell:::{645FF040-5081-101B-9F08-00AA002F954E} /n,/e,/select," + "\"" + path + "\"";
             Process.Start(URL, Arguments);
         }
         catch { }
@@ -548,7 +548,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     /// <summary>
     /// Collects items checked for deletion
     /// </summary>
-    private void KillProcess()
+    private void cleanCheckedItems()
     {
         List<string> filesToClear = new List<string>();
         foreach (DataGridViewRow dataRow in FileGrid.Rows)
@@ -575,7 +575,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
             KillEm(filesToClear);
             // Rows were removed during cleaning, so the button states are worked out again
             // afterwards.
-            moveResultUpwards();
+            updateButtons();
         }
     }
 
@@ -622,17 +622,17 @@ public sealed class MainForm2 : System.Windows.Forms.Form
             CleanupSettings.AppState.Files.Clear();
             CleanupSettings.AppState.Folders.Clear();
             CleanupSettings.AppState.Drives.Clear();
-            moveResultUpwards();
+            updateButtons();
         }
     }
 
     /// <summary>
     /// Updates the action buttons from the number of found and checked results
     /// </summary>
-    private void moveResultUpwards()
+    private void updateButtons()
     {
-        int intResultsScannedVerificate = this.FileGrid.Rows.Count;
-        int actual_pozitions_counter = 0;
+        int intTotalRows = this.FileGrid.Rows.Count;
+        int intCheckedRows = 0;
 
         foreach (DataGridViewRow dataRow in FileGrid.Rows)
         {
@@ -641,7 +641,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
 
             if (bool.Parse(booleanFlagCell.Value.ToString()))
             {
-                actual_pozitions_counter++;
+                intCheckedRows++;
             }
         }
         // Commits any pending edit of a cell so the grid shows the new check values.
@@ -649,19 +649,19 @@ public sealed class MainForm2 : System.Windows.Forms.Form
 
         // Button states depend on the results. With no rows, everything is off. With none checked,
         // only Check all is on. With all checked, Check all is off. Mixed states enable all three.
-        if (intResultsScannedVerificate == 0)
+        if (intTotalRows == 0)
         {
             toolStripBtnCheck.Enabled = miCheckAll.Enabled = false;
             toolStripBtnUnCheck.Enabled = miUncheckAll.Enabled = false;
             toolStripBtnClean.Enabled = cleanToolStripMenuItem.Enabled = false;
         }
-        else if (actual_pozitions_counter == 0)
+        else if (intCheckedRows == 0)
         {
             toolStripBtnCheck.Enabled = miCheckAll.Enabled = true;
             toolStripBtnUnCheck.Enabled = miUncheckAll.Enabled = false;
             toolStripBtnClean.Enabled = cleanToolStripMenuItem.Enabled = false;
         }
-        else if (intResultsScannedVerificate == actual_pozitions_counter)
+        else if (intTotalRows == intCheckedRows)
         {
             toolStripBtnCheck.Enabled = miCheckAll.Enabled = false;
             toolStripBtnUnCheck.Enabled = miUncheckAll.Enabled = true;
@@ -924,15 +924,15 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         tsmenuDelete.Name = "itemDelete";
         tsmenuDelete.Size = new System.Drawing.Size(212, 22);
         tsmenuDelete.Text = "Remove item";
-        // "Remove item" runs tsmenuCheck_Click, which cleans that one path through KillEm.
-        tsmenuDelete.Click += new System.EventHandler(this.tsmenuCheck_Click);
+        // "Remove item" runs itemDelete_Click, which cleans that one path through KillEm.
+        tsmenuDelete.Click += new System.EventHandler(this.itemDelete_Click);
         toolStripSeparator2.Name = "toolStripSeparator10";
         toolStripSeparator2.Size = new System.Drawing.Size(209, 6);
         tsmenuCheck.Name = "itemCheck";
         tsmenuCheck.Size = new System.Drawing.Size(212, 22);
         tsmenuCheck.Text = "Check item";
-        // "Check item" runs itemDelete_Click, which only sets the check mark.
-        tsmenuCheck.Click += new System.EventHandler(this.itemDelete_Click);
+        // "Check item" runs itemCheck_Click, which only sets the check mark.
+        tsmenuCheck.Click += new System.EventHandler(this.itemCheck_Click);
         tsmenuUncheck.Name = "itemUncheck";
         tsmenuUncheck.Size = new System.Drawing.Size(212, 22);
         tsmenuUncheck.Text = "Uncheck item";
@@ -952,7 +952,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         tsmenuAddToList.Name = "itemAddToList";
         tsmenuAddToList.Size = new System.Drawing.Size(212, 22);
         tsmenuAddToList.Text = "Add to exceptions";
-        tsmenuAddToList.Click += new System.EventHandler(this.removeItemFromListB);
+        tsmenuAddToList.Click += new System.EventHandler(this.itemAddToList_Click);
         // 
         // pnlSplitterContainer
         // 
@@ -1229,7 +1229,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         CleanupSettings.AppState.Files = new ArrayList();
         CleanupSettings.AppState.Drives = new ArrayList();
         // With an empty grid, this disables the check, uncheck and clean commands at startup.
-        this.moveResultUpwards();
+        this.updateButtons();
     }
 
     /// <summary>
@@ -1239,7 +1239,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     {
         // The path column grows or shrinks by half of the change in form width. For example, a
         // form widened from 817 to 1017 adds 100, so 250 becomes 350.
-        FileGrid.Columns[2].Width = intSecondReference + ((this.Width - intFormWidth) / 2);
+        FileGrid.Columns[2].Width = intPathColumnWidth + ((this.Width - intFormWidth) / 2);
     }
 
     private void startActionScanProcedure(object sender, EventArgs e)
@@ -1259,7 +1259,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
 
     private void clean_Click(object sender, EventArgs e)
     {
-        KillProcess();
+        cleanCheckedItems();
     }
 
     /// <summary>
@@ -1275,7 +1275,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
             cel.Value = check;
         }
 
-        moveResultUpwards();
+        updateButtons();
     }
 
     /// <summary>
@@ -1324,7 +1324,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         {
             bool checkbox = bool.Parse(FileGrid.SelectedRows[0].Cells[0].Value.ToString());
             FileGrid.SelectedRows[0].Cells[0].Value = !checkbox;
-            moveResultUpwards();
+            updateButtons();
         }
     }
 
@@ -1341,7 +1341,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
             if (hit.RowIndex == FileGrid.SelectedRows[0].Index)
             {
                 string path = FileGrid.SelectedRows[0].Cells[2].Value.ToString();
-                redirectDesktop(path);
+                openFolder(path);
             }
         }
     }
@@ -1370,7 +1370,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
                 if (hit.ColumnIndex == 0)
                 {
                     chkCell.Value = !checkbox;
-                    moveResultUpwards();
+                    updateButtons();
                 }
             }
 
@@ -1403,7 +1403,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     /// <summary>
     /// Cleans the selected element of the list
     /// </summary>
-    private void tsmenuCheck_Click(object sender, EventArgs e)
+    private void itemDelete_Click(object sender, EventArgs e)
     {
         // A single row goes through KillEm, so it gets the same confirmation, the same limit for
         // unactivated copies and the same removal from the grid.
@@ -1412,7 +1412,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         List<string> filesList = new List<string>();
         filesList.Add(fileLink);
         KillEm(filesList);
-        moveResultUpwards();
+        updateButtons();
     }
 
     /// <summary>
@@ -1421,17 +1421,17 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     private void mnuOpenFolder_Click(object sender, EventArgs e)
     {
         string path = FileGrid.SelectedRows[0].Cells[2].Value.ToString();
-        redirectDesktop(path);
+        openFolder(path);
     }
 
     /// <summary>
     /// Check the selected item
     /// </summary>
-    private void itemDelete_Click(object sender, EventArgs e)
+    private void itemCheck_Click(object sender, EventArgs e)
     {
         DataGridViewCheckBoxCell chkCell = (DataGridViewCheckBoxCell)FileGrid.SelectedRows[0].Cells[0];
         chkCell.Value = true;
-        moveResultUpwards();
+        updateButtons();
     }
 
     /// <summary>
@@ -1443,7 +1443,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     {
         DataGridViewCheckBoxCell chkCell = (DataGridViewCheckBoxCell)FileGrid.SelectedRows[0].Cells[0];
         chkCell.Value = false;
-        moveResultUpwards();
+        updateButtons();
     }
 
     private void mnuView_opener(object sender, EventArgs e)
@@ -1460,7 +1460,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         }
     }
 
-    private void removeItemFromListB(object sender, EventArgs e)
+    private void itemAddToList_Click(object sender, EventArgs e)
     {
         string aValue = FileGrid.SelectedRows[0].Cells[2].Value.ToString();
 
