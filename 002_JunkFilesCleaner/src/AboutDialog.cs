@@ -22,7 +22,6 @@ public sealed class AboutDialog : Form
     {
         this.InitializeComponent();
         this.LoadSettings();
-        return;
     }
 
     protected override void Dispose(bool disposing)
@@ -32,7 +31,6 @@ public sealed class AboutDialog : Form
             components.Dispose();
         }
         base.Dispose(disposing);
-        return;
     }
 
     private void InitializeComponent()
@@ -128,7 +126,6 @@ public sealed class AboutDialog : Form
         this.Load += new EventHandler(this.AboutDialog_Load);
         this.ResumeLayout(false);
         this.PerformLayout();
-        return;
     }
 
     public void LoadSettings()
@@ -160,7 +157,6 @@ public sealed class AboutDialog : Form
         {
             this.folderTextBox.Text = Application.StartupPath + ResourceStrings.LoadString(0x1237BA6);
         }
-        return;
     }
 
     private void AboutDialog_Load(object sender, EventArgs e)

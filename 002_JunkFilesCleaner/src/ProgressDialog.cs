@@ -31,7 +31,6 @@ public sealed partial class ProgressDialog : IDisposable
         SetLine1(ResourceStrings.LoadString(0x1234949));
         SetLine2(ResourceStrings.LoadString(0x1234973));
         SetTitle(ResourceStrings.LoadString(0x123489E));
-        return;
     }
 
     public void Dispose()
@@ -77,7 +76,6 @@ public sealed partial class ProgressDialog : IDisposable
     public void Start(string title, string line1)
     {
         this.StartWithAnimation(title, line1, this.GetAnimation());
-        return;
     }
 
     public void StartWithAnimation(string title, string line1, ProgressStage animation)
@@ -85,19 +83,16 @@ public sealed partial class ProgressDialog : IDisposable
         this.SetTitle(title);
         this.SetLine1(line1);
         this.SetAnimation(animation);
-        return;
     }
 
     public void StartWithId(int ownerHandle)
     {
         this.Show(ownerHandle, this.GetTitle(), this.GetLine1());
-        return;
     }
 
     public void Show(int ownerHandle, string title, string line1)
     {
         this.Show(ownerHandle, title, line1, this.GetMaximum());
-        return;
     }
 
     public void Show(int ownerHandle, string title, string line1, decimal maximum)
@@ -159,7 +154,6 @@ public sealed partial class ProgressDialog : IDisposable
     {
         this.progressDialog.SetCancelMsg(message, IntPtr.Zero);
         this.cancelMessage = message;
-        return;
     }
 
     public string GetLine1()
@@ -171,7 +165,6 @@ public sealed partial class ProgressDialog : IDisposable
     {
         this.progressDialog.SetLine(1, text, 1, IntPtr.Zero);
         this.line1 = text;
-        return;
     }
 
     public string GetLine2()
@@ -183,7 +176,6 @@ public sealed partial class ProgressDialog : IDisposable
     {
         this.progressDialog.SetLine(2, text, 1, IntPtr.Zero);
         this.line2 = text;
-        return;
     }
 
     public string GetLine3()
@@ -195,7 +187,6 @@ public sealed partial class ProgressDialog : IDisposable
     {
         this.progressDialog.SetLine(3, text, 1, IntPtr.Zero);
         this.line3 = text;
-        return;
     }
 
     public string GetTitle()
@@ -207,7 +198,6 @@ public sealed partial class ProgressDialog : IDisposable
     {
         this.progressDialog.SetTitle(text);
         this.title = text;
-        return;
     }
 
     public decimal GetMaximum()
@@ -218,7 +208,6 @@ public sealed partial class ProgressDialog : IDisposable
     public void SetMaximum(decimal value)
     {
         this.maximum = value;
-        return;
     }
 
     public ProgressStage GetAnimation()
@@ -240,7 +229,6 @@ public sealed partial class ProgressDialog : IDisposable
             this.progressDialog.SetAnimation(this.animationModule, (short)animation);
         }
         this.animation = animation;
-        return;
     }
 
     public bool GetAutoEstimate()
@@ -251,7 +239,6 @@ public sealed partial class ProgressDialog : IDisposable
     public void SetAutoEstimate(bool value)
     {
         this.autoEstimate = value;
-        return;
     }
 }
 }
