@@ -18,7 +18,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     /// Initial width of the path column
     /// </summary>
     private int intPathColumnWidth;
-    private ProgressDialog2 clsWorker;
+    private ProgressDialog2 progressWindow;
     private ToolStrip toolStrip;
     private StatusStrip statusStrip;
     private ToolStripButton toolStripBtnCheck;
@@ -262,11 +262,11 @@ public sealed class MainForm2 : System.Windows.Forms.Form
                 hd_total = Double.Parse(DiskInfo.FormatGigabytes(hDrive.TotalSize));
                 // The free fraction is computed from the formatted gigabyte strings. For example,
                 // 50 free of 200 total gives 0.25.
-                double pn = hd_free / hd_total;
+                double freeFraction = hd_free / hd_total;
                 arr[4] = DiskInfo.FormatGigabytes(hDrive.TotalSize) + " G" + Strings_.CommonJFC("File.Unit.Bytes");
                 // The % format specifier multiplies by 100, so 0.25 shows as "25%" and 0.123 as
                 // "12.3%". Because of the optional "#" digits, a fraction of zero shows just "%".
-                arr[5] = DiskInfo.FormatGigabytes(hDrive.TotalFreeSpace) + " G" + Strings_.CommonJFC("File.Unit.Bytes") + string.Format(", {0:###.#%}", pn);
+                arr[5] = DiskInfo.FormatGigabytes(hDrive.TotalFreeSpace) + " G" + Strings_.CommonJFC("File.Unit.Bytes") + string.Format(", {0:###.#%}", freeFraction);
                 var item = new ListViewItem(arr);
                 // Each icon is appended to IconList and the item points at the last index. If
                 // extraction fails, the item is listed without an icon.
@@ -283,11 +283,11 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         {
             // With no saved selection, only the drive holding the system directory is checked. For
             // example, a system directory of "C:\Windows\system32" gives 'c', which matches "C:\".
-            char mp = System.Environment.SystemDirectory.ToLower()[0];
+            char systemDrive = System.Environment.SystemDirectory.ToLower()[0];
 
             foreach (ListViewItem di in pnlTargetSelector.Items)
             {
-                if (di.Text.ToLower()[0] == mp)
+                if (di.Text.ToLower()[0] == systemDrive)
                 {
                     di.Checked = true;
                 }
@@ -360,14 +360,14 @@ public sealed class MainForm2 : System.Windows.Forms.Form
             {
                 string safetyOne;
 
-                clsWorker = new ProgressDialog2();
+                progressWindow = new ProgressDialog2();
 
                 switch (CleanupSettings.AppState.DeleteMode)
                 {
                     case JunkFilesCleaner.JunkDeleteType.Delete:
                         {
-                            clsWorker.printBar(ProgressDialog2.ProgressStage.Deleting);
-                            clsWorker.assignValN(0, Strings_.MainJFC("TargetedArtifact.method3Basic"), Strings_.CommonJFC("WarningDialog.Button.Yes"));
+                            progressWindow.printBar(ProgressDialog2.ProgressStage.Deleting);
+                            progressWindow.assignValN(0, Strings_.MainJFC("TargetedArtifact.method3Basic"), Strings_.CommonJFC("WarningDialog.Button.Yes"));
                             Application.DoEvents();
 
                             StatusLabel.Text = Strings_.MainJFC("MainForm.ActionStatusLabel.DisappearingFiles");
@@ -378,7 +378,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
                                 // assignVal returning false ends the loop early; the files not yet
                                 // reached are left alone. i is the zero-based position that drives
                                 // the progress bar.
-                                if (!clsWorker.assignVal(i, files.Count, Strings_.MainJFC("TargetedArtifact.SubLabel.Deletion") + fname)) break;
+                                if (!progressWindow.assignVal(i, files.Count, Strings_.MainJFC("TargetedArtifact.SubLabel.Deletion") + fname)) break;
 
                                 try
                                 {
@@ -425,8 +425,8 @@ public sealed class MainForm2 : System.Windows.Forms.Form
                                 RecycleBinNative.Empty();
                                 System.Threading.Thread.Sleep(3000);
                             }
-                            clsWorker.printBar(ProgressDialog2.ProgressStage.Recycling);
-                            clsWorker.assignValN(0, Strings_.MainJFC("TargetedArtifact.method3Basic"), Strings_.MainJFC("MESSAGES.Title.SkipRecycled"), files.Count);
+                            progressWindow.printBar(ProgressDialog2.ProgressStage.Recycling);
+                            progressWindow.assignValN(0, Strings_.MainJFC("TargetedArtifact.method3Basic"), Strings_.MainJFC("MESSAGES.Title.SkipRecycled"), files.Count);
                             Application.DoEvents();
 
                             StatusLabel.Text = Strings_.MainJFC("MainForm.ActionStatusLabel.EmptyRecycleJunk");
@@ -434,7 +434,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
 
                             foreach (string fname in files)
                             {
-                                if (!clsWorker.assignVal(i, files.Count, Strings_.MainJFC("TargetedArtifact.SubLabel.Deletion") + fname)) break;
+                                if (!progressWindow.assignVal(i, files.Count, Strings_.MainJFC("TargetedArtifact.SubLabel.Deletion") + fname)) break;
 
                                 try
                                 {
@@ -486,8 +486,8 @@ public sealed class MainForm2 : System.Windows.Forms.Form
                                 }
                             }
 
-                            clsWorker.printBar(ProgressDialog2.ProgressStage.Moving);
-                            clsWorker.assignValN(0, Strings_.MainJFC("TargetedArtifact.method3Basic"), Strings_.MainJFC("MESSAGES.Title.PreliminarySettings"));
+                            progressWindow.printBar(ProgressDialog2.ProgressStage.Moving);
+                            progressWindow.assignValN(0, Strings_.MainJFC("TargetedArtifact.method3Basic"), Strings_.MainJFC("MESSAGES.Title.PreliminarySettings"));
                             Application.DoEvents();
 
                             StatusLabel.Text = Strings_.MainJFC("MainForm.ActionStatusLabel.Containement");
@@ -495,7 +495,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
 
                             foreach (string fname in files)
                             {
-                                if (!clsWorker.assignVal(i, files.Count, Strings_.MainJFC("TargetedArtifact.SubLabel.Relocation") + fname)) break;
+                                if (!progressWindow.assignVal(i, files.Count, Strings_.MainJFC("TargetedArtifact.SubLabel.Relocation") + fname)) break;
 
                                 try
                                 {
@@ -536,7 +536,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
             StatusLabel.Text = Strings_.MainJFC("TargetedArtifact.MessageSuccess1erNr") + countCleaned + Strings_.MainJFC("TargetedArtifact.MessageSuccess1erNr2ndPartOfMessage");
             // The progress dialog is disposed and the form is re-enabled before the drive list is
             // rebuilt, so free-space figures reflect what was just removed.
-            clsWorker.Dispose();
+            progressWindow.Dispose();
             this.Enabled = true;
             // loadDiscs clears the drive list and builds it again, restoring the drive check marks
             // from the saved selection.
