@@ -34,79 +34,79 @@ internal sealed class LocalizedResources
     {
         resourceCulture = culture;
     }
-    internal static Icon GetIconEntry01()
+    internal static Icon GetDocIcon()
     {
         return (Icon)GetResourceManager().GetObject("doc", resourceCulture);
     }
-    internal static Icon GetIconEntry02()
+    internal static Icon GetEmptyIcon()
     {
         return (Icon)GetResourceManager().GetObject("empty_icon", resourceCulture);
     }
-    internal static Icon GetIconEntry03()
+    internal static Icon GetBookmarksListIcon()
     {
         return (Icon)GetResourceManager().GetObject("bookmarks_list", resourceCulture);
     }
-    internal static Icon GetIconEntry04()
+    internal static Icon GetCloseIcon()
     {
         return (Icon)GetResourceManager().GetObject("close", resourceCulture);
     }
-    internal static Icon GetIconEntry05()
+    internal static Icon GetCogsIcon()
     {
         return (Icon)GetResourceManager().GetObject("cogs", resourceCulture);
     }
-    internal static Icon GetIconEntry06()
+    internal static Icon GetCogsAddIcon()
     {
         return (Icon)GetResourceManager().GetObject("cogs_add", resourceCulture);
     }
-    internal static Icon GetIconEntry07()
+    internal static Icon GetEjectRecordIcon()
     {
         return (Icon)GetResourceManager().GetObject("eject_record", resourceCulture);
     }
-    internal static Icon GetIconEntry08()
+    internal static Icon GetExecuteIcon()
     {
         return (Icon)GetResourceManager().GetObject("execute", resourceCulture);
     }
-    internal static Icon GetIconEntry09()
+    internal static Icon GetFindIcon()
     {
         return (Icon)GetResourceManager().GetObject("find", resourceCulture);
     }
-    internal static Icon GetIconEntry10()
+    internal static Icon GetFolderMagnifyIcon()
     {
         return (Icon)GetResourceManager().GetObject("folder_magnify", resourceCulture);
     }
-    internal static Icon GetIconEntry11()
+    internal static Icon GetFolderWebIcon()
     {
         return (Icon)GetResourceManager().GetObject("folder_web", resourceCulture);
     }
-    internal static Icon GetIconEntry12()
+    internal static Icon GetInformationIcon()
     {
         return (Icon)GetResourceManager().GetObject("information", resourceCulture);
     }
-    internal static Icon GetIconEntry13()
+    internal static Icon GetOpenMagIcon()
     {
         return (Icon)GetResourceManager().GetObject("open_mag", resourceCulture);
     }
-    internal static Icon GetIconEntry14()
+    internal static Icon GetPageWhiteFindIcon()
     {
         return (Icon)GetResourceManager().GetObject("page_white_find", resourceCulture);
     }
-    internal static Icon GetIconEntry15()
+    internal static Icon GetPageEditIcon()
     {
         return (Icon)GetResourceManager().GetObject("page_edit", resourceCulture);
     }
-    internal static Icon GetIconEntry16()
+    internal static Icon GetPagePictureIcon()
     {
         return (Icon)GetResourceManager().GetObject("page_picture", resourceCulture);
     }
-    internal static Icon GetIconEntry17()
+    internal static Icon GetPageWhiteZipIcon()
     {
         return (Icon)GetResourceManager().GetObject("page_white_zip", resourceCulture);
     }
-    internal static Icon GetIconEntry18()
+    internal static Icon GetSongAddIcon()
     {
         return (Icon)GetResourceManager().GetObject("song_add", resourceCulture);
     }
-    internal static Bitmap GetBitmapEntry()
+    internal static Bitmap GetStockExitBitmap()
     {
         return (Bitmap)GetResourceManager().GetObject("stock_exit", resourceCulture);
     }

@@ -98,25 +98,25 @@ public sealed class MainForm : Form
 	private void LoadImages()
 	{
 		Text = ApplicationInfo.GetProductName();
-		Icon = LocalizedResources.GetIconEntry02();
-		exitMenuItem.Image = LocalizedResources.GetIconEntry03().ToBitmap();
-		searchMenuItem.Image = LocalizedResources.GetIconEntry14().ToBitmap();
-		selectAllMenuItem.Image = LocalizedResources.GetIconEntry15().ToBitmap();
-		unselectAllMenuItem.Image = LocalizedResources.GetIconEntry06().ToBitmap();
-		deleteSelectedMenuItem.Image = LocalizedResources.GetIconEntry05().ToBitmap();
-		drivesMenuItem.Image = LocalizedResources.GetIconEntry04().ToBitmap();
-		preferencesMenuItem.Image = LocalizedResources.GetIconEntry17().ToBitmap();
-		optionsMenuItem.Image = LocalizedResources.GetIconEntry13().ToBitmap();
-		aboutMenuItem.Image = LocalizedResources.GetIconEntry01().ToBitmap();
-		searchToolButton.Image = LocalizedResources.GetIconEntry14().ToBitmap();
-		selectAllToolButton.Image = LocalizedResources.GetIconEntry15().ToBitmap();
-		unselectAllToolButton.Image = LocalizedResources.GetIconEntry06().ToBitmap();
-		deleteSelectedToolButton.Image = LocalizedResources.GetIconEntry05().ToBitmap();
-		deleteContextMenuItem.Image = LocalizedResources.GetIconEntry05().ToBitmap();
-		checkContextMenuItem.Image = LocalizedResources.GetIconEntry15().ToBitmap();
-		uncheckContextMenuItem.Image = LocalizedResources.GetIconEntry06().ToBitmap();
-		openFolderContextMenuItem.Image = LocalizedResources.GetIconEntry09().ToBitmap();
-		openFileContextMenuItem.Image = LocalizedResources.GetIconEntry11().ToBitmap();
+		Icon = LocalizedResources.GetEmptyIcon();
+		exitMenuItem.Image = LocalizedResources.GetBookmarksListIcon().ToBitmap();
+		searchMenuItem.Image = LocalizedResources.GetPageWhiteFindIcon().ToBitmap();
+		selectAllMenuItem.Image = LocalizedResources.GetPageEditIcon().ToBitmap();
+		unselectAllMenuItem.Image = LocalizedResources.GetCogsAddIcon().ToBitmap();
+		deleteSelectedMenuItem.Image = LocalizedResources.GetCogsIcon().ToBitmap();
+		drivesMenuItem.Image = LocalizedResources.GetCloseIcon().ToBitmap();
+		preferencesMenuItem.Image = LocalizedResources.GetPageWhiteZipIcon().ToBitmap();
+		optionsMenuItem.Image = LocalizedResources.GetOpenMagIcon().ToBitmap();
+		aboutMenuItem.Image = LocalizedResources.GetDocIcon().ToBitmap();
+		searchToolButton.Image = LocalizedResources.GetPageWhiteFindIcon().ToBitmap();
+		selectAllToolButton.Image = LocalizedResources.GetPageEditIcon().ToBitmap();
+		unselectAllToolButton.Image = LocalizedResources.GetCogsAddIcon().ToBitmap();
+		deleteSelectedToolButton.Image = LocalizedResources.GetCogsIcon().ToBitmap();
+		deleteContextMenuItem.Image = LocalizedResources.GetCogsIcon().ToBitmap();
+		checkContextMenuItem.Image = LocalizedResources.GetPageEditIcon().ToBitmap();
+		uncheckContextMenuItem.Image = LocalizedResources.GetCogsAddIcon().ToBitmap();
+		openFolderContextMenuItem.Image = LocalizedResources.GetFindIcon().ToBitmap();
+		openFileContextMenuItem.Image = LocalizedResources.GetFolderWebIcon().ToBitmap();
 		UpdateCommandStates();
 	}
 

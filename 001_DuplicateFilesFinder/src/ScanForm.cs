@@ -136,10 +136,10 @@ public sealed class ScanForm : Form
   {
     this.Text = StringTable.ResolveString(1331103369);
 
-    this.Icon = LocalizedResources.GetIconEntry02();
+    this.Icon = LocalizedResources.GetEmptyIcon();
     this.progressBar1.Visible = true;
 
-    this.pictureBox1.Image = LocalizedResources.GetBitmapEntry();
+    this.pictureBox1.Image = LocalizedResources.GetStockExitBitmap();
     this.label1.Text = StringTable.ResolveString(1331103396);
 
     UpdateLabelMessage();
