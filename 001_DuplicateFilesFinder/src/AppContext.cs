@@ -14,7 +14,7 @@ public sealed class AppContext : System.Runtime.Serialization.ISerializable {
     public global::DuplicateFilesFinder.DupFileTypes FileTypes = new global::DuplicateFilesFinder.DupFileTypes();
     public global::DuplicateFilesFinder.DupSkipFolders SkipFolders = new global::DuplicateFilesFinder.DupSkipFolders();
     public global::DuplicateFilesFinder.DupDeleteType DeleteType = global::DuplicateFilesFinder.DupDeleteType.Recycle;
-    public string Note = global::System.String.Empty;
+    public string MoveFolder = global::System.String.Empty;
     public global::DuplicateFilesFinder.ScanMode Mode = global::DuplicateFilesFinder.ScanMode.ScanAllFiles;
     public global::DuplicateFilesFinder.SelectedDrives Drives = new global::DuplicateFilesFinder.SelectedDrives();
     public AppContext() {}
@@ -26,7 +26,7 @@ public sealed class AppContext : System.Runtime.Serialization.ISerializable {
         this.FileTypes = (global::DuplicateFilesFinder.DupFileTypes) info.GetValue(StringTable.ResolveString(1331101728), typeof (global::DuplicateFilesFinder.DupFileTypes));
         this.SkipFolders = (global::DuplicateFilesFinder.DupSkipFolders) info.GetValue(StringTable.ResolveString(1331101779), typeof (global::DuplicateFilesFinder.DupSkipFolders));
         this.DeleteType = (global::DuplicateFilesFinder.DupDeleteType) info.GetValue(StringTable.ResolveString(1331101816), typeof (global::DuplicateFilesFinder.DupDeleteType));
-        this.Note = info.GetString(StringTable.ResolveString(1331101796));
+        this.MoveFolder = info.GetString(StringTable.ResolveString(1331101796));
         this.Mode = (global::DuplicateFilesFinder.ScanMode) info.GetValue(StringTable.ResolveString(1331101832), typeof (global::DuplicateFilesFinder.ScanMode));
         this.Drives = (global::DuplicateFilesFinder.SelectedDrives) info.GetValue(StringTable.ResolveString(1331101887), typeof (global::DuplicateFilesFinder.SelectedDrives));
     }
@@ -81,7 +81,7 @@ public sealed class AppContext : System.Runtime.Serialization.ISerializable {
         info.AddValue(StringTable.ResolveString(1331101728), this.FileTypes, typeof (global::DuplicateFilesFinder.DupFileTypes));
         info.AddValue(StringTable.ResolveString(1331101779), this.SkipFolders, typeof (global::DuplicateFilesFinder.DupSkipFolders));
         info.AddValue(StringTable.ResolveString(1331101816), this.DeleteType, typeof (global::DuplicateFilesFinder.DupDeleteType));
-        info.AddValue(StringTable.ResolveString(1331101796), this.Note, typeof (global::System.String));
+        info.AddValue(StringTable.ResolveString(1331101796), this.MoveFolder, typeof (global::System.String));
         info.AddValue(StringTable.ResolveString(1331101832), this.Mode, typeof (global::DuplicateFilesFinder.ScanMode));
         info.AddValue(StringTable.ResolveString(1331101887), this.Drives, typeof (global::DuplicateFilesFinder.SelectedDrives));
     }

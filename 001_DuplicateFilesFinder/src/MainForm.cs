@@ -407,12 +407,12 @@ public sealed class MainForm : Form
 			else if (AppContext.Instance.DeleteType == DuplicateFilesFinder.DupDeleteType.MoveToFolder)
 			{
 				// An empty target folder falls back to a folder under the startup path, and the
-				// choice is stored back in AppContext.Instance.Note for later runs.
-				if (AppContext.Instance.Note == string.Empty)
+				// choice is stored back in AppContext.Instance.MoveFolder for later runs.
+				if (AppContext.Instance.MoveFolder == string.Empty)
 				{
-					AppContext.Instance.Note = Application.StartupPath + StringTable.ResolveString(1331108721);
+					AppContext.Instance.MoveFolder = Application.StartupPath + StringTable.ResolveString(1331108721);
 				}
-				string moveFolder = AppContext.Instance.Note;
+				string moveFolder = AppContext.Instance.MoveFolder;
 				if (!Directory.Exists(moveFolder))
 				{
 					try
@@ -422,7 +422,7 @@ public sealed class MainForm : Form
 					catch
 					{
 						// If the chosen folder cannot be created, the startup-path folder is
-						// created instead and takes the moves below; AppContext.Instance.Note keeps
+						// created instead and takes the moves below; AppContext.Instance.MoveFolder keeps
 						// the chosen folder.
 						moveFolder = Application.StartupPath + StringTable.ResolveString(1331108721);
 						Directory.CreateDirectory(moveFolder);

@@ -5,7 +5,7 @@ using DuplicateFilesFinder;
 
 /// <summary>
 /// Tools → Options: what happens to the checked duplicates (AppContext.DeleteType) and the folder
-/// they are moved to (AppContext.Note; empty means the folder under the program's own folder).
+/// they are moved to (AppContext.MoveFolder; empty means the folder under the program's own folder).
 /// </summary>
 public sealed class OptionsForm : Form
 {
@@ -50,7 +50,7 @@ public sealed class OptionsForm : Form
     deleteRadio.Checked = AppContext.Instance.DeleteType == DupDeleteType.Delete;
     recycleRadio.Checked = AppContext.Instance.DeleteType == DupDeleteType.Recycle;
     moveRadio.Checked = AppContext.Instance.DeleteType == DupDeleteType.MoveToFolder;
-    moveFolderTextBox.Text = AppContext.Instance.Note;
+    moveFolderTextBox.Text = AppContext.Instance.MoveFolder;
   }
 
   private void browseButton_Click(object sender, EventArgs e)
@@ -76,7 +76,7 @@ public sealed class OptionsForm : Form
     {
       AppContext.Instance.DeleteType = DupDeleteType.MoveToFolder;
     }
-    AppContext.Instance.Note = moveFolderTextBox.Text;
+    AppContext.Instance.MoveFolder = moveFolderTextBox.Text;
     AppContext.Save();
     DialogResult = DialogResult.OK;
   }

@@ -84,7 +84,7 @@ public sealed class PreferencesForm : Form
   private void AddFileType(FolderPair fileType)
   {
     fileTypes.Add(fileType);
-    fileTypeList.Items.Add(fileType.Source + "  " + fileType.Target, fileType.Recursive);
+    fileTypeList.Items.Add(fileType.Mask + "  " + fileType.Description, fileType.Enabled);
   }
 
   private void addTypeButton_Click(object sender, EventArgs e)
@@ -129,7 +129,7 @@ public sealed class PreferencesForm : Form
     AppContext.Instance.FileTypes.Clear();
     for (int i = 0; i < fileTypes.Count; i++)
     {
-      AppContext.Instance.FileTypes.Add(new FolderPair(fileTypes[i].Source, fileTypes[i].Target, fileTypeList.GetItemChecked(i)));
+      AppContext.Instance.FileTypes.Add(new FolderPair(fileTypes[i].Mask, fileTypes[i].Description, fileTypeList.GetItemChecked(i)));
     }
     AppContext.Instance.SkipFolders.Clear();
     foreach (string folder in skipFolderList.Items)

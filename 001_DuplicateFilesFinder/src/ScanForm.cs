@@ -575,15 +575,15 @@ public sealed class ScanForm : Form
 [Serializable()]
 public sealed class FolderPair : ISerializable
 {
-  public string Source;
-  public string Target;
-  public bool Recursive;
+  public string Mask;
+  public string Description;
+  public bool Enabled;
 
-  public FolderPair(string _source, string _target, bool _recursive)
+  public FolderPair(string _mask, string _description, bool _enabled)
   {
-    this.Source = _source;
-    this.Target = _target;
-    this.Recursive = _recursive;
+    this.Mask = _mask;
+    this.Description = _description;
+    this.Enabled = _enabled;
   }
 
   //Deserialization constructor
@@ -591,17 +591,17 @@ public sealed class FolderPair : ISerializable
   {
     // These key names must match GetObjectData, or data written earlier will no longer
     // deserialize.
-    this.Source = info.GetString("fileName");
-    this.Target = info.GetString("filePath");
-    this.Recursive = info.GetBoolean("isItemChecked");
+    this.Mask = info.GetString("fileName");
+    this.Description = info.GetString("filePath");
+    this.Enabled = info.GetBoolean("isItemChecked");
   }
 
   //Serialization function
   public void GetObjectData(SerializationInfo info, StreamingContext context)
   {
-    info.AddValue("fileName", this.Source, typeof(string));
-    info.AddValue("filePath", this.Target, typeof(string));
-    info.AddValue("isItemChecked", this.Recursive, typeof(bool));
+    info.AddValue("fileName", this.Mask, typeof(string));
+    info.AddValue("filePath", this.Description, typeof(string));
+    info.AddValue("isItemChecked", this.Enabled, typeof(bool));
   }
 }
 

@@ -70,10 +70,10 @@ namespace DuplicateFilesFinder
 		{
 			string msk = mask.ToLower();
 
-			// Only entries with Recursive set can match. Source is compared without regard to
+			// Only entries with Enabled set can match. Mask is compared without regard to
 			// case, using the current culture's lower-casing.
 			foreach (FolderPair ft in this.list)
-			if (ft.Recursive && ft.Source.ToLower() == msk)
+			if (ft.Enabled && ft.Mask.ToLower() == msk)
 				return true;
 
 			return false;

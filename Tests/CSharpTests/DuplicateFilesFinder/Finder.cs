@@ -37,7 +37,7 @@ namespace CSharpTests.DuplicateFilesFinder
             settings.Mode = ScanMode.ScanAllFiles;
             settings.SkipFolders.Clear();
             settings.DeleteType = DupDeleteType.Delete;
-            settings.Note = string.Empty;
+            settings.MoveFolder = string.Empty;
             return settings;
         }
 

@@ -23,7 +23,7 @@ namespace CSharpTests.DuplicateFilesFinder
             string dir = Finder.Folder("keep.txt=alpha", "copy.txt=alpha", "trash/Trash/files/old.txt=old", "moved/x=x");
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(dir, "trash"));
             settings.DeleteType = deleteType;
-            settings.Note = Path.Combine(dir, "moved");
+            settings.MoveFolder = Path.Combine(dir, "moved");
             string copy;
             using (MainForm form = Finder.Scan(dir))
             {

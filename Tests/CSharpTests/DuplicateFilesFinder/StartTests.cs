@@ -31,7 +31,7 @@ namespace CSharpTests.DuplicateFilesFinder
         {
             // The settings file is named by a hidden string: its stand-in, a number, in the current folder.
             File.Delete("1331101916");
-            AppContext.Instance.Note = "saved";
+            AppContext.Instance.MoveFolder = "saved";
             List<string> opened = new List<string>();
             Timer timer = new Timer { Interval = 300 };
             timer.Tick += (sender, e) =>
@@ -52,9 +52,9 @@ namespace CSharpTests.DuplicateFilesFinder
                 typeof(MainForm).Assembly.GetType("Program").GetMethod("Main", BindingFlags.Static | BindingFlags.NonPublic).Invoke(null, null);
             }
             Assert.Equal(new[] { "frmAbout" }, opened);
-            AppContext.Instance.Note = string.Empty;
+            AppContext.Instance.MoveFolder = string.Empty;
             typeof(AppContext).TypeInitializer.Invoke(null, null);
-            Assert.Equal("saved", AppContext.Instance.Note);
+            Assert.Equal("saved", AppContext.Instance.MoveFolder);
         }
     }
 }

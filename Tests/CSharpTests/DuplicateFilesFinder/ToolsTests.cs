@@ -52,7 +52,7 @@ namespace CSharpTests.DuplicateFilesFinder
                 typeof(AppContext).TypeInitializer.Invoke(null, null);
                 AppContext settings = AppContext.Instance;
                 Assert.Equal(DupDeleteType.MoveToFolder, settings.DeleteType);
-                Assert.Equal(Path.Combine(dir, "moved"), settings.Note);
+                Assert.Equal(Path.Combine(dir, "moved"), settings.MoveFolder);
                 Assert.Equal(ScanMode.ScanOnlyUserDefindFiles, settings.Mode);
                 Assert.True(settings.Drives.Contains("/"));
 
