@@ -1,8 +1,8 @@
 using System.Drawing;
 
 /// <summary>
-/// One file found by a scan, kept in the Tag of its result row. FileFolder is the grouping key
-/// (FileUtil.GetFileExtenstion), and ItemBackColor the colour of its group.
+/// One file found by a scan, kept in the Tag of its result row. Checksum is the grouping key
+/// (FileUtil.GetFileChecksum), and ItemBackColor the colour of its group.
 /// </summary>
 public sealed class DuplicateFileEntry
 {
@@ -10,6 +10,6 @@ public sealed class DuplicateFileEntry
   public string FilePath;
   public string FileSize;
   public string CreationDate;
-  public string FileFolder;
+  public string Checksum;
   public Color ItemBackColor;
 }

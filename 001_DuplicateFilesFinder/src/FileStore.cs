@@ -17,7 +17,7 @@ public sealed class FileStore
 
   public void Sort()
   {
-    files = files.OrderBy(file => file.FileFolder, StringComparer.Ordinal).ToList();
+    files = files.OrderBy(file => file.Checksum, StringComparer.Ordinal).ToList();
   }
 
   public int GetFilesCount()

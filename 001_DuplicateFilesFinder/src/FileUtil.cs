@@ -12,7 +12,7 @@ public sealed class FileUtil
     return FileDirInfo.GetFileSize(path);
   }
 
-  public static string GetFileExtenstion(string path)
+  public static string GetFileChecksum(string path)
   {
     return FileDirInfo.GetMD5Checksum(path);
   }

@@ -228,7 +228,7 @@ public sealed class MainForm : Form
 		{
 			// Rows are matched by the three fields of the entry, not by reference, and only the
 			// first match is removed.
-			if (entry.FileFolder == ((DuplicateFileEntry)row.Tag).FileFolder && entry.FilePath == ((DuplicateFileEntry)row.Tag).FilePath && entry.CreationDate == ((DuplicateFileEntry)row.Tag).CreationDate)
+			if (entry.Checksum == ((DuplicateFileEntry)row.Tag).Checksum && entry.FilePath == ((DuplicateFileEntry)row.Tag).FilePath && entry.CreationDate == ((DuplicateFileEntry)row.Tag).CreationDate)
 			{
 				ResultGrid.Rows.Remove(row);
 				break;

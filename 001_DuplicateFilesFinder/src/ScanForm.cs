@@ -307,7 +307,7 @@ public sealed class ScanForm : Form
               userFile.FilePath = file;
               userFile.FileSize = FileUtil.GetFileSizeString(file);
               userFile.CreationDate = File.GetLastWriteTime(file).ToString();
-              userFile.FileFolder = FileUtil.GetFileExtenstion(file);
+              userFile.Checksum = FileUtil.GetFileChecksum(file);
 
               _UserFilesCollection.SetDataItem(userFile);
 
@@ -406,7 +406,7 @@ public sealed class ScanForm : Form
     end_counter = start_counter + 1;
 
     // Runs are found by comparing each entry with the first entry of the current run, which relies
-    // on Sort leaving entries with equal FileFolder values next to each other. For keys A, A, A,
+    // on Sort leaving entries with equal Checksum values next to each other. For keys A, A, A,
     // B, entry 0 is added unchecked and entries 1 and 2 are added checked, all in one colour,
     // giving a count of 3.
     while (end_counter < totalCount)
@@ -420,8 +420,8 @@ public sealed class ScanForm : Form
         DuplicateFileEntry start = _UserFilesCollection.GetFile(start_counter);
         DuplicateFileEntry end = _UserFilesCollection.GetFile(end_counter);
 
-        // An empty FileFolder never forms a group, so entries without a key are never listed.
-        bool condition = (start.FileFolder != end.FileFolder) || (start.FileFolder == string.Empty);
+        // An empty Checksum never forms a group, so entries without a key are never listed.
+        bool condition = (start.Checksum != end.Checksum) || (start.Checksum == string.Empty);
 
         if (!condition)
         {
@@ -552,7 +552,7 @@ public sealed class ScanForm : Form
       rw.Cells.Add(cell4);//4
 
       DataGridViewTextBoxCell cell5 = new DataGridViewTextBoxCell();
-      cell5.Value = item.FileFolder;
+      cell5.Value = item.Checksum;
       rw.Cells.Add(cell5);//5
 
       foreach (DataGridViewCell cell in rw.Cells)

@@ -82,10 +82,10 @@ namespace CSharpTests.DuplicateFilesFinder
         public void GroupingKeyIsTheContentAndAFileThatCannotBeReadHasNone()
         {
             string dir = Finder.Folder("a.txt=same", "b.dat=same", "c.txt=diff");
-            string key = FileUtil.GetFileExtenstion(Path.Combine(dir, "a.txt"));
-            Assert.Equal(key, FileUtil.GetFileExtenstion(Path.Combine(dir, "b.dat")));
-            Assert.NotEqual(key, FileUtil.GetFileExtenstion(Path.Combine(dir, "c.txt")));
-            Assert.Equal(string.Empty, FileUtil.GetFileExtenstion(Path.Combine(dir, "missing.txt")));
+            string key = FileUtil.GetFileChecksum(Path.Combine(dir, "a.txt"));
+            Assert.Equal(key, FileUtil.GetFileChecksum(Path.Combine(dir, "b.dat")));
+            Assert.NotEqual(key, FileUtil.GetFileChecksum(Path.Combine(dir, "c.txt")));
+            Assert.Equal(string.Empty, FileUtil.GetFileChecksum(Path.Combine(dir, "missing.txt")));
         }
     }
 }
