@@ -15,7 +15,7 @@ public sealed partial class IconHelper
 
     public enum AttributeFlags
     {
-        IconAsBitmap = 0x0,
+        LargeIcon = 0x0,
         SmallIcon = 0x1
     }
 }

@@ -174,7 +174,7 @@ public sealed class MainForm : Form
 				{
 					// A drive without an extractable icon is still listed, just with no image
 					// index. The image list keeps its own copy, so the shell's icon is destroyed.
-					Icon icon = IconHelper.ExtractFileIconToFile(items[0], IconHelper.AttributeFlags.IconAsBitmap, string.Empty);
+					Icon icon = IconHelper.ExtractFileIconToFile(items[0], IconHelper.AttributeFlags.LargeIcon, string.Empty);
 					DriveImages.Images.Add(icon);
 					listViewItem.ImageIndex = DriveImages.Images.Count - 1;
 					IconHelper.DestroyIcon(icon.Handle);
