@@ -32,11 +32,11 @@ public sealed class ApplicationInfo
     /// </summary>
     public static bool IsFirstInstance()
     {
-        bool flag;
+        bool createdNew;
         System.Threading.Mutex mutex = new System.Threading.Mutex(false,
-            "runningProg" + GetProcessName(), out flag);
+            "runningProg" + GetProcessName(), out createdNew);
         // Kept in a static field so the mutex is not collected while the process runs.
         instanceMutex = mutex;
-        return flag;
+        return createdNew;
     }
 }

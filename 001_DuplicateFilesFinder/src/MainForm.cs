@@ -164,11 +164,11 @@ public sealed class MainForm : Form
 				// Free space and size are round-tripped through the gigabyte string, so the ratio
 				// uses the rounded values; e.g. 12.5 free of 50 total gives 0.25. A size that
 				// formats as zero makes the ratio infinite or NaN.
-				double num = double.Parse(SizeFormatter.FormatGigabytes(driveInfo.TotalFreeSpace));
-				double num2 = double.Parse(SizeFormatter.FormatGigabytes(driveInfo.TotalSize));
-				double num3 = num / num2;
+				double freeSpace = double.Parse(SizeFormatter.FormatGigabytes(driveInfo.TotalFreeSpace));
+				double size = double.Parse(SizeFormatter.FormatGigabytes(driveInfo.TotalSize));
+				double freeRatio = freeSpace / size;
 				items[4] = SizeFormatter.FormatGigabytes(driveInfo.TotalSize) + StringTable.ResolveString(1331109513);
-				items[5] = SizeFormatter.FormatGigabytes(driveInfo.TotalFreeSpace) + StringTable.ResolveString(1331109507) + string.Format(StringTable.ResolveString(1331109558), num3);
+				items[5] = SizeFormatter.FormatGigabytes(driveInfo.TotalFreeSpace) + StringTable.ResolveString(1331109507) + string.Format(StringTable.ResolveString(1331109558), freeRatio);
 				ListViewItem listViewItem = new ListViewItem(items);
 				try
 				{
@@ -208,11 +208,11 @@ public sealed class MainForm : Form
 		}
 		else
 		{
-			foreach (ListViewItem item2 in driveListView.Items)
+			foreach (ListViewItem item in driveListView.Items)
 			{
-				if (AppContext.Instance.Drives.Contains(item2.Text.Trim()))
+				if (AppContext.Instance.Drives.Contains(item.Text.Trim()))
 				{
-					item2.Checked = true;
+					item.Checked = true;
 					Application.DoEvents();
 				}
 				Application.DoEvents();
@@ -315,7 +315,7 @@ public sealed class MainForm : Form
 		Enabled = false;
 		try
 		{
-			int result = 0;
+			int progress = 0;
 			progressForm = new ProgressDialog();
 			if (AppContext.Instance.DeleteType == DuplicateFilesFinder.DupDeleteType.Delete)
 			{
@@ -327,7 +327,7 @@ public sealed class MainForm : Form
 				foreach (DuplicateFileEntry item in filesToDelete)
 				{
 					// A true return from UpdateProgress ends the batch; the rows already removed stay removed.
-					if (progressForm.UpdateProgress(result, filesToDelete.Count, StringTable.ResolveString(1331107973) + item.FilePath))
+					if (progressForm.UpdateProgress(progress, filesToDelete.Count, StringTable.ResolveString(1331107973) + item.FilePath))
 					{
 						break;
 					}
@@ -343,10 +343,10 @@ public sealed class MainForm : Form
 							StatusLabel.Text = StringTable.ResolveString(1331108283);
 							break;
 						}
-						string str = item.FilePath;
+						string filePath = item.FilePath;
 						// processedCount only grows, and the row only leaves the grid, when the call
 						// returns 0; a file that was not handled keeps its row.
-						if (FileOperate.ShellDirectDelete(ref str, false) == 0)
+						if (FileOperate.ShellDirectDelete(ref filePath, false) == 0)
 						{
 							processedCount++;
 							RemoveResultRow(item);
@@ -356,7 +356,7 @@ public sealed class MainForm : Form
 					{
 					}
 					StatusLabel.Text = processedCount + StringTable.ResolveString(1331108021);
-					result++;
+					progress++;
 					Application.DoEvents();
 				}
 			}
@@ -374,9 +374,9 @@ public sealed class MainForm : Form
 				Application.DoEvents();
 				StatusLabel.Text = StringTable.ResolveString(1331108659);
 				Application.DoEvents();
-				foreach (DuplicateFileEntry item2 in filesToDelete)
+				foreach (DuplicateFileEntry item in filesToDelete)
 				{
-					if (progressForm.UpdateProgress(result, filesToDelete.Count, StringTable.ResolveString(1331107973) + item2.FilePath))
+					if (progressForm.UpdateProgress(progress, filesToDelete.Count, StringTable.ResolveString(1331107973) + item.FilePath))
 					{
 						break;
 					}
@@ -389,18 +389,18 @@ public sealed class MainForm : Form
 							StatusLabel.Text = StringTable.ResolveString(1331108283);
 							break;
 						}
-						string str2 = item2.FilePath;
-						if (FileOperate.ShellDelToRecycled(ref str2, false) == 0)
+						string filePath = item.FilePath;
+						if (FileOperate.ShellDelToRecycled(ref filePath, false) == 0)
 						{
 							processedCount++;
-							RemoveResultRow(item2);
+							RemoveResultRow(item);
 						}
 					}
 					catch
 					{
 					}
 					StatusLabel.Text = processedCount + StringTable.ResolveString(1331108021);
-					result++;
+					progress++;
 					Application.DoEvents();
 				}
 			}
@@ -433,9 +433,9 @@ public sealed class MainForm : Form
 				Application.DoEvents();
 				StatusLabel.Text = StringTable.ResolveString(1331108771);
 				Application.DoEvents();
-				foreach (DuplicateFileEntry item3 in filesToDelete)
+				foreach (DuplicateFileEntry item in filesToDelete)
 				{
-					if (progressForm.UpdateProgress(result, filesToDelete.Count, StringTable.ResolveString(1331108832) + item3.FilePath))
+					if (progressForm.UpdateProgress(progress, filesToDelete.Count, StringTable.ResolveString(1331108832) + item.FilePath))
 					{
 						break;
 					}
@@ -448,10 +448,10 @@ public sealed class MainForm : Form
 							StatusLabel.Text = StringTable.ResolveString(1331108283);
 							break;
 						}
-						if (FileOperate.ShellMove(item3.FilePath, moveFolder, false, true) == 0)
+						if (FileOperate.ShellMove(item.FilePath, moveFolder, false, true) == 0)
 						{
 							processedCount++;
-							RemoveResultRow(item3);
+							RemoveResultRow(item);
 						}
 					}
 					catch
@@ -459,7 +459,7 @@ public sealed class MainForm : Form
 					}
 					Application.DoEvents();
 					StatusLabel.Text = processedCount + StringTable.ResolveString(1331108021);
-					result++;
+					progress++;
 				}
 			}
 		}
@@ -497,7 +497,7 @@ public sealed class MainForm : Form
 	private void UpdateCommandStates()
 	{
 		int rowCount = ResultGrid.Rows.Count;
-		int num = 0;
+		int checkedCount = 0;
 		foreach (DataGridViewRow row in ResultGrid.Rows)
 		{
 			DataGridViewCheckBoxCell dataGridViewCheckBoxCell = (DataGridViewCheckBoxCell)row.Cells[0];
@@ -505,7 +505,7 @@ public sealed class MainForm : Form
 			{
 				unchecked
 				{
-					num++;
+					checkedCount++;
 				}
 			}
 		}
@@ -519,7 +519,7 @@ public sealed class MainForm : Form
 			unselectAllMenuItem.Enabled = false;
 			deleteSelectedMenuItem.Enabled = false;
 		}
-		else if (num == 0)
+		else if (checkedCount == 0)
 		{
 			selectAllToolButton.Enabled = true;
 			unselectAllToolButton.Enabled = false;
@@ -528,7 +528,7 @@ public sealed class MainForm : Form
 			unselectAllMenuItem.Enabled = false;
 			deleteSelectedMenuItem.Enabled = false;
 		}
-		else if (rowCount == num)
+		else if (rowCount == checkedCount)
 		{
 			selectAllToolButton.Enabled = false;
 			unselectAllToolButton.Enabled = true;
@@ -653,14 +653,14 @@ public sealed class MainForm : Form
 		{
 			// A folder scan temporarily replaces the drive selection with the chosen path and
 			// restores the previous set after the scan dialog closes.
-			DuplicateFilesFinder.SelectedDrives value = AppContext.Instance.Drives.Clone();
+			DuplicateFilesFinder.SelectedDrives previousDrives = AppContext.Instance.Drives.Clone();
 			AppContext.Instance.Drives.Clear();
 			AppContext.Instance.Drives.Add(new ExcludedPath(folderBrowserDialog.SelectedPath));
 			processedCount = 0L;
 			StatusLabel.Text = StringTable.ResolveString(1331108459);
 			ResultGrid.Rows.Clear();
 			new ScanForm().ShowDialog(this);
-			AppContext.Instance.Drives = value;
+			AppContext.Instance.Drives = previousDrives;
 			UpdateCommandStates();
 		}
 	}
@@ -686,15 +686,15 @@ public sealed class MainForm : Form
 			// toggles when it lands on the checkbox column, because the column itself is
 			// read-only.
 			DataGridViewCheckBoxCell dataGridViewCheckBoxCell = (DataGridViewCheckBoxCell)ResultGrid.SelectedRows[0].Cells[0];
-			bool flag = bool.Parse(dataGridViewCheckBoxCell.Value.ToString());
+			bool isChecked = bool.Parse(dataGridViewCheckBoxCell.Value.ToString());
 			if (e.Button == MouseButtons.Left && hitTest.ColumnIndex == 0)
 			{
-				dataGridViewCheckBoxCell.Value = !flag;
+				dataGridViewCheckBoxCell.Value = !isChecked;
 				UpdateCommandStates();
 			}
 			if (e.Button == MouseButtons.Right)
 			{
-				if (flag)
+				if (isChecked)
 				{
 					checkContextMenuItem.Enabled = false;
 					uncheckContextMenuItem.Enabled = true;
