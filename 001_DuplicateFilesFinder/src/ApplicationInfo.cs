@@ -33,10 +33,9 @@ public sealed class ApplicationInfo
     public static bool IsFirstInstance()
     {
         bool createdNew;
-        System.Threading.Mutex mutex = new System.Threading.Mutex(false,
-            "runningProg" + GetProcessName(), out createdNew);
         // Kept in a static field so the mutex is not collected while the process runs.
-        instanceMutex = mutex;
+        instanceMutex = new System.Threading.Mutex(false,
+            "runningProg" + GetProcessName(), out createdNew);
         return createdNew;
     }
 }

@@ -246,8 +246,7 @@ public sealed class MainForm : Form
 			// null value throws here.
 			if (bool.Parse(dataGridViewCheckBoxCell.Value.ToString()))
 			{
-				DuplicateFileEntry item = (DuplicateFileEntry)row.Tag;
-				list.Add(item);
+				list.Add((DuplicateFileEntry)row.Tag);
 			}
 		}
 		if (list.Count == 0)
@@ -644,7 +643,7 @@ public sealed class MainForm : Form
 
 	private void aboutMenuItem_Click(object sender, EventArgs e)
 	{
-		DialogResult dialogResult = new JunkFilesCleaner.frmAbout().ShowDialog(this);
+		new JunkFilesCleaner.frmAbout().ShowDialog(this);
 	}
 
 	private void browseFolderLinkLabel_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
@@ -680,8 +679,7 @@ public sealed class MainForm : Form
 		DataGridView.HitTestInfo hitTest = ResultGrid.HitTest(e.X, e.Y);
 		if (hitTest.RowIndex != -1)
 		{
-			DataGridViewRow dataGridViewRow = ResultGrid.Rows[hitTest.RowIndex];
-			dataGridViewRow.Selected = true;
+			ResultGrid.Rows[hitTest.RowIndex].Selected = true;
 			// The hit row is selected first so SelectedRows[0] is that row; a left click only
 			// toggles when it lands on the checkbox column, because the column itself is
 			// read-only.
@@ -719,10 +717,9 @@ public sealed class MainForm : Form
 	{
 		// Assumes a selected row exists, which holds when the menu was opened through
 		// ResultGrid_MouseDown.
-		DataGridViewRow dataGridViewRow = ResultGrid.SelectedRows[0];
 		List<DuplicateFileEntry> filesToDelete = new List<DuplicateFileEntry>
 		{
-			(DuplicateFileEntry)dataGridViewRow.Tag
+			(DuplicateFileEntry)ResultGrid.SelectedRows[0].Tag
 		};
 		ProcessFiles(filesToDelete);
 		UpdateCommandStates();
@@ -732,8 +729,7 @@ public sealed class MainForm : Form
 	{
 		if (ResultGrid.SelectedRows.Count > 0)
 		{
-			DataGridViewRow dataGridViewRow = ResultGrid.SelectedRows[0];
-			dataGridViewRow.Cells[0].Value = true;
+			ResultGrid.SelectedRows[0].Cells[0].Value = true;
 			UpdateCommandStates();
 		}
 	}
@@ -742,8 +738,7 @@ public sealed class MainForm : Form
 	{
 		if (ResultGrid.SelectedRows.Count > 0)
 		{
-			DataGridViewRow dataGridViewRow = ResultGrid.SelectedRows[0];
-			dataGridViewRow.Cells[0].Value = false;
+			ResultGrid.SelectedRows[0].Cells[0].Value = false;
 			UpdateCommandStates();
 		}
 	}
@@ -752,8 +747,7 @@ public sealed class MainForm : Form
 	{
 		if (ResultGrid.SelectedRows.Count > 0)
 		{
-			DataGridViewRow dataGridViewRow = ResultGrid.SelectedRows[0];
-			DuplicateFileEntry entry = (DuplicateFileEntry)dataGridViewRow.Tag;
+			DuplicateFileEntry entry = (DuplicateFileEntry)ResultGrid.SelectedRows[0].Tag;
 			try
 			{
 				Process.Start(StringTable.ResolveString(1331107127), StringTable.ResolveString(1331107110) + entry.FilePath);
@@ -769,8 +763,7 @@ public sealed class MainForm : Form
 	{
 		if (ResultGrid.SelectedRows.Count > 0)
 		{
-			DataGridViewRow dataGridViewRow = ResultGrid.SelectedRows[0];
-			DuplicateFileEntry entry = (DuplicateFileEntry)dataGridViewRow.Tag;
+			DuplicateFileEntry entry = (DuplicateFileEntry)ResultGrid.SelectedRows[0].Tag;
 			try
 			{
 				ShellLauncher.OpenWithShell(entry.FilePath);
@@ -784,20 +777,17 @@ public sealed class MainForm : Form
 
 	private void optionsMenuItem_Click(object sender, EventArgs e)
 	{
-		OptionsForm optionsForm = new OptionsForm();
-		DialogResult dialogResult = optionsForm.ShowDialog(this);
+		new OptionsForm().ShowDialog(this);
 	}
 
 	private void preferencesMenuItem_Click(object sender, EventArgs e)
 	{
-		PreferencesForm preferencesForm = new PreferencesForm();
-		DialogResult dialogResult = preferencesForm.ShowDialog(this);
+		new PreferencesForm().ShowDialog(this);
 	}
 
 	private void drivesMenuItem_Click(object sender, EventArgs e)
 	{
-		DriveSelectionForm driveSelectionForm = new DriveSelectionForm();
-		DialogResult dialogResult = driveSelectionForm.ShowDialog(this);
+		DialogResult dialogResult = new DriveSelectionForm().ShowDialog(this);
 		// The drive list is checked again from the new selection, which the next search takes.
 		if (dialogResult == DialogResult.OK)
 		{

@@ -276,10 +276,9 @@ public sealed class ScanForm : Form
   {
     try
     {
-      string[] SubDir = System.IO.Directory.GetFiles(path, "*.*");
+      string[] files = System.IO.Directory.GetFiles(path, "*.*");
 
-      var files = SubDir;
-      for (int i = 0; i < SubDir.Length; i++)
+      for (int i = 0; i < files.Length; i++)
       {
         string file = files[i];
 
@@ -503,8 +502,7 @@ public sealed class ScanForm : Form
     {
       colorIndexer = 0;
     }
-    Color result = myColors[colorIndexer++];
-    return result;
+    return myColors[colorIndexer++];
   }
 
   private void UpdateAppStatus(string item)
@@ -630,7 +628,6 @@ public sealed class SerializableText : ISerializable
   public SerializableText Copy()
   {
     // Value must not be null here, or the call to Clone throws.
-    SerializableText result = new SerializableText(this.Value.Clone().ToString());
-    return result;
+    return new SerializableText(this.Value.Clone().ToString());
   }
 }
