@@ -82,7 +82,7 @@ public sealed class MainForm : Form
 	private DataGridViewTextBoxColumn fileNameColumn;
 	private DataGridViewTextBoxColumn filePathColumn;
 	private DataGridViewTextBoxColumn fileSizeColumn;
-	private DataGridViewTextBoxColumn fileTypeColumn;
+	private DataGridViewTextBoxColumn creationDateColumn;
 	private DataGridViewTextBoxColumn groupColumn;
 
 	public MainForm()
@@ -848,7 +848,7 @@ public sealed class MainForm : Form
 		fileNameColumn = new DataGridViewTextBoxColumn();
 		filePathColumn = new DataGridViewTextBoxColumn();
 		fileSizeColumn = new DataGridViewTextBoxColumn();
-		fileTypeColumn = new DataGridViewTextBoxColumn();
+		creationDateColumn = new DataGridViewTextBoxColumn();
 		groupColumn = new DataGridViewTextBoxColumn();
 		resultsHeaderButton = new Button();
 		menuStrip = new MenuStrip();
@@ -969,7 +969,7 @@ public sealed class MainForm : Form
 		ResultGrid.BackgroundColor = SystemColors.Control;
 		ResultGrid.BorderStyle = BorderStyle.None;
 		ResultGrid.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize;
-		ResultGrid.Columns.AddRange(new DataGridViewColumn[6] { checkColumn, fileNameColumn, filePathColumn, fileSizeColumn, fileTypeColumn, groupColumn });
+		ResultGrid.Columns.AddRange(new DataGridViewColumn[6] { checkColumn, fileNameColumn, filePathColumn, fileSizeColumn, creationDateColumn, groupColumn });
 		ResultGrid.Dock = DockStyle.Fill;
 		ResultGrid.Location = new System.Drawing.Point(0, 23);
 		ResultGrid.MultiSelect = false;
@@ -1005,10 +1005,10 @@ public sealed class MainForm : Form
 		fileSizeColumn.HeaderText = StringTable.ResolveString(1331107032);
 		fileSizeColumn.Name = StringTable.ResolveString(1331107027);
 		fileSizeColumn.ReadOnly = true;
-		fileTypeColumn.FillWeight = 113.6127f;
-		fileTypeColumn.HeaderText = StringTable.ResolveString(1331107009);
-		fileTypeColumn.Name = StringTable.ResolveString(1331107053);
-		fileTypeColumn.ReadOnly = true;
+		creationDateColumn.FillWeight = 113.6127f;
+		creationDateColumn.HeaderText = StringTable.ResolveString(1331107009);
+		creationDateColumn.Name = StringTable.ResolveString(1331107053);
+		creationDateColumn.ReadOnly = true;
 		groupColumn.FillWeight = 114.4539f;
 		groupColumn.HeaderText = StringTable.ResolveString(1331107043);
 		groupColumn.Name = StringTable.ResolveString(1331107605);
